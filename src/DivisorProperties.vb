@@ -1,0 +1,126 @@
+''' <summary>
+''' Divisor generation settings shown in the Smart PropertyGrid. The default range is 10 to 99.
+''' </summary>
+Public Class DivisorProperties
+    Implements ICloneable
+
+    Private _rangeHigh As Long = 99
+    ''' <summary>
+    ''' These validator bounds must stay in step with the "Valid values" text built in
+    ''' GetProperties. RangeLow is not checked against RangeHigh.
+    ''' </summary>
+    <System.ComponentModel.Browsable(True), VisualHint.SmartPropertyGrid.PropertyValidator(GetType(VisualHint.SmartPropertyGrid.PropertyValidatorMinMax), -99999L, 99999L)> _
+    Public Property RangeHigh() As Long
+        Get
+            Return Me._rangeHigh
+        End Get
+        Set(ByVal value As Long)
+            Me._rangeHigh = value
+        End Set
+    End Property
+
+    Private _rangeLow As Long = 10
+    <VisualHint.SmartPropertyGrid.PropertyValidator(GetType(VisualHint.SmartPropertyGrid.PropertyValidatorMinMax), -99999L, 99999L), System.ComponentModel.Browsable(True)> _
+    Public Property RangeLow() As Long
+        Get
+            Return Me._rangeLow
+        End Get
+        Set(ByVal value As Long)
+            Me._rangeLow = value
+        End Set
+    End Property
+
+    Private _distribution As Enumerations.DistributionEnumeration = Enumerations.DistributionEnumeration.Normal
+    <VisualHint.SmartPropertyGrid.PropertyValueDisplayedAs(New String() {"Normal", "Balanced"}), System.ComponentModel.Browsable(True)> _
+    Public Property Distribution() As Enumerations.DistributionEnumeration
+        Get
+            Return Me._distribution
+        End Get
+        Set(ByVal value As Enumerations.DistributionEnumeration)
+            Me._distribution = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Decimals is held as a string edited through EditorDecimals, and defaults to "0".
+    ''' </summary>
+    Private _decimals As String = CStr(0)
+    <System.ComponentModel.TypeConverter(GetType(Properties.TypeConverters.ConverterGeneric)), System.ComponentModel.Editor(GetType(Properties.Editors.EditorDecimals), GetType(System.Drawing.Design.UITypeEditor)), System.ComponentModel.Browsable(True)> _
+    Public Property Decimals() As String
+        Get
+            Return Me._decimals
+        End Get
+        Set(ByVal value As String)
+            Me._decimals = value
+        End Set
+    End Property
+
+    Private _round As Boolean
+    ''' <summary>
+    ''' Both displayed values are empty, so the checkbox shows no text beside it.
+    ''' </summary>
+    <System.ComponentModel.Browsable(True), VisualHint.SmartPropertyGrid.PropertyValueDisplayedAs(New String() {"", ""})> _
+    Public Property Round() As Boolean
+        Get
+            Return Me._round
+        End Get
+        Set(ByVal value As Boolean)
+            Me._round = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Unlike DividendProperties, there is no currency argument, so Decimals always stays editable.
+    ''' </summary>
+    Public Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid, _
+       ByVal categoryEnum As VisualHint.SmartPropertyGrid.PropertyEnumerator, _
+       ByVal subcategoryName As String)
+
+        If (propGrid Is Nothing) Then
+            Throw New ArgumentNullException("propGrid")
+        End If
+
+        Dim subcategoryEnum As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
+        Dim propEnum As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
+
+        'range
+        subcategoryEnum = propGrid.AppendSubCategory(categoryEnum, 1, subcategoryName)
+        ' Formatted in the current culture, so en-US shows "-99,999 to 99,999".
+        Dim validValues As String = (-99999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture) & " to " & (99999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
+        propEnum = propGrid.AppendProperty(subcategoryEnum, 1, "Range High", Me, "RangeHigh", "")
+        propEnum.Property.Comment = "Sets the high end of the value range. Valid values: " & validValues
+        propEnum.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
+
+        propEnum = propGrid.AppendProperty(subcategoryEnum, 1, "Range Low", Me, "RangeLow", "")
+        propEnum.Property.Comment = "Sets the low end of the value range. Valid values: " & validValues
+        propEnum.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
+
+        'distribution
+        propEnum = propGrid.AppendProperty(subcategoryEnum, 3, "Distribution", Me, "Distribution", "")
+        propEnum.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
+        propEnum.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyRadioButtonLook()
+        ' The height covers one row per displayed value, so both radio buttons are visible.
+        propEnum.Property.HeightMultiplier = propEnum.Property.Value.GetDisplayedValues().Length
+        propEnum.Property.Comment = "Determines whether numbers have a normal or balanced distribution of values across the selected range."
+        propEnum.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
+
+        'decimals
+        propEnum = propGrid.AppendProperty(subcategoryEnum, 8002, "Decimals", Me, "Decimals", "")
+        propEnum.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetUpdate
+        propEnum.Property.Comment = "Sets the number of decimal places in each number."
+
+        'round
+        propEnum = propGrid.AppendProperty(subcategoryEnum, 2, "Round", Me, "Round", "")
+        propEnum.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
+        propEnum.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyCheckboxLook()
+        propEnum.Property.Comment = "Determines whether numbers are rounded down to highest value. Example: 289 becomes 200."
+        propEnum.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetUpdate
+
+    End Sub
+
+    Public Function Clone() As Object Implements System.ICloneable.Clone
+        ' A shallow copy is enough because every field is a value type or a string.
+        Dim prop As DivisorProperties = CType(Me.MemberwiseClone(), DivisorProperties)
+        Return prop
+    End Function
+End Class

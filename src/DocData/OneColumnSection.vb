@@ -1,0 +1,108 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports System.Xml
+Imports System.Xml.XPath
+Imports Keyoti.RapidSpell
+Imports ZallaLor.MathResourceStudio5.Enumerations
+Imports ZallaLor.MathResourceStudio5.DocData
+
+Namespace DocData
+    ''' <summary>
+    ''' Single-column section. Its grid leaves out column spacing and width, though both properties
+    ''' still exist on Section.
+    ''' </summary>
+    Public Class OneColumnSection : Inherits Section
+        ''' <summary>
+        ''' populate passed propGrid with properties of section
+        ''' </summary>
+        Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
+            If propGrid Is Nothing Then Throw New ArgumentNullException("propGrid")
+            Dim editorPropertyEnumerator As VisualHint.SmartPropertyGrid.PropertyEnumerator = propGrid.AppendRootCategory(1, "Section Options")
+            editorPropertyEnumerator.Property.Tag = DirectCast(PropertyTagEnumeration.Category, Object)
+            Dim editorProperty As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
+            editorProperty = propGrid.AppendProperty(editorPropertyEnumerator, 1, "Background Color", Me, "BackgroundColor", String.Empty)
+            editorProperty.Property.Tag = PropertyTagEnumeration.DocumentRefresh
+            editorProperty.Property.Comment = "The color used to display the section background. Press the ellipsis button to display the " _
+                & "color selection dialog."
+            editorProperty = propGrid.AppendProperty(editorPropertyEnumerator, 2, "Restart Numbering", Me, "RestartNumbering", String.Empty)
+            editorProperty.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
+            editorProperty.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyCheckboxLook
+            editorProperty.Property.Tag = PropertyTagEnumeration.DocumentRefresh
+            editorProperty.Property.Comment = "Specifies whether document wide-numbering is restarted from this section."
+            editorProperty = propGrid.AppendProperty(editorPropertyEnumerator, 2, "Begin On New Page", Me, "StartOnNewPage", String.Empty)
+            editorProperty.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
+            editorProperty.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyCheckboxLook
+            ' Here this property is tagged ChangePage, while the two-column types tag it
+            ' DocumentRefresh.
+            editorProperty.Property.Tag = PropertyTagEnumeration.ChangePage
+            editorProperty.Property.Comment = "Specifies whether section begins at top of new page."
+            Me.Padding.GetProperties(propGrid, editorPropertyEnumerator, "Padding")
+            Border.GetProperties(propGrid, editorPropertyEnumerator, "Border")
+        End Sub
+
+        Public Sub New()
+            Me.SectionType = SectionTypeEnumeration.OneColumn
+            Me.ColumnType = "(One Column)"
+        End Sub
+
+        Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
+            If writer Is Nothing Then Throw New ArgumentNullException("writer")
+            ' The element name is the SectionType enum member name, so renaming that member
+            ' changes the saved XML tag.
+            writer.WriteStartElement(Me.SectionType.ToString, "http://www.zallalor.com")
+            writer = ZallaLor.MathResourceStudio5.XmlUtilities.WriteProperties(writer, Me, "General")
+            writer = Me.Border.WriteProperties(writer)
+            writer = Me.Padding.WriteProperties(writer)
+            writer.WriteStartElement("Elements", "http://www.zallalor.com")
+            For Each element As Element In Me.DataElements
+                writer = element.WriteElement(writer)
+            Next
+            ' The first end tag closes "Elements" and the second closes the section element.
+            writer.WriteEndElement()
+            writer.WriteEndElement()
+            Return writer
+        End Function
+
+        Public Overrides Function WriteOptions(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
+            If writer Is Nothing Then Throw New ArgumentNullException("writer")
+            writer.WriteStartElement(Me.SectionType.ToString, "http://www.zallalor.com")
+            ' Both flags are cleared on the live section, not just in the output, and they stay
+            ' False after this call. No elements are written here.
+            Me.RestartNumbering = False
+            Me.StartOnNewPage = False
+            writer = ZallaLor.MathResourceStudio5.XmlUtilities.WriteProperties(writer, Me, "General")
+            writer = Me.Border.WriteProperties(writer)
+            writer = Me.Padding.WriteProperties(writer)
+            writer.WriteEndElement()
+            Return writer
+        End Function
+
+        ''' <summary>
+        ''' A null iterator leaves every value unchanged without error, unlike the write methods.
+        ''' </summary>
+        Public Overrides Sub ReadElement(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+            If iterator IsNot Nothing Then
+                ZallaLor.MathResourceStudio5.XmlUtilities.ReadProperties(iterator, Me, "General", "MySectionOneColumnProperties")
+                Me.Border.ReadProperties(iterator)
+                Me.Padding.ReadProperties(iterator)
+            End If
+        End Sub
+
+        Public Overrides Sub ReadOptions(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+            If iterator IsNot Nothing Then
+                ZallaLor.MathResourceStudio5.XmlUtilities.ReadProperties(iterator, Me, "General", "MySectionOneColumnProperties")
+                Me.Border.ReadProperties(iterator)
+                Me.Padding.ReadProperties(iterator)
+            End If
+        End Sub
+
+        Public Overrides Function Clone() As Object
+            ' The shallow copy shares references until the Clone overload replaces elements,
+            ' border and padding with copies of their own.
+            Dim copySection As Section = DirectCast(Me.MemberwiseClone, Section)
+            copySection = Me.Clone(copySection)
+            Return copySection
+        End Function
+
+    End Class
+End Namespace
