@@ -1,0 +1,2 @@
+' Mono's Windows Forms is not safe for parallel test runs.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
