@@ -95,6 +95,13 @@ Namespace MetricConversion
         End Property
 
         ''' <summary>
+        ''' Values of ConversionDirection.
+        ''' </summary>
+        Public Enum ConversionDirectionEnum
+            MetricToUS = 0
+        End Enum
+
+        ''' <summary>
         ''' 0 converts metric to customary. Any other value converts customary to metric.
         ''' </summary>
         Public Property ConversionDirection() As Integer

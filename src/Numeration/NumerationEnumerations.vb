@@ -1,0 +1,11 @@
+Namespace Numeration
+
+    ''' <summary>
+    ''' "Ascending", "Descending".
+    ''' </summary>
+    Public Enum CountingPatternsDirectionEnumeration
+        Ascend
+        Descend
+    End Enum
+
+End Namespace
