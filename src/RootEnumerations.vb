@@ -208,3 +208,16 @@ Public Enum USMeasureRemaindersEnumeration
     NoRemainders
     DecimalRemainders
 End Enum
+
+''' <summary>
+''' The number-word sets of the options, in the order of their combo box (the selected index is
+''' stored as the number).
+''' </summary>
+Public Enum NumberWordSet
+    English
+    French
+    Spanish
+    Alternate1
+    Alternate2
+    Alternate3
+End Enum
