@@ -936,7 +936,7 @@ Public MustInherit Class BasicOperationsExercise
     ''' Note, that the passed object must inherit from
     ''' the current object.
     ''' </remarks>
-    Public Function Clone(ByVal clonedExercise As BasicOperationsExercise) As BasicOperationsExercise
+    Public Overloads Function Clone(ByVal clonedExercise As BasicOperationsExercise) As BasicOperationsExercise
 
         ' The argument is checked before any member of the target is touched.
         If clonedExercise Is Nothing Then

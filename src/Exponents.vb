@@ -109,7 +109,7 @@ Public Class Exponents
     ''' The base initial properties come first and GetFinalProperties comes last, so this set's
     ''' properties must be appended between them.
     ''' </summary>
-    Overrides Sub GetProperties(ByVal propGrid As PropertyGrid)
+    Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
 
         If propGrid Is Nothing Then
             Throw New ArgumentNullException("propGrid")

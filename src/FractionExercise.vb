@@ -527,7 +527,7 @@ Public MustInherit Class FractionExercise
     ''' through its own Clone, so the copy does not share collections or labels with this
     ''' exercise.
     ''' </summary>
-    Public Function Clone(ByVal clonedExercise As FractionExercise) As FractionExercise
+    Public Overloads Function Clone(ByVal clonedExercise As FractionExercise) As FractionExercise
         If clonedExercise Is Nothing Then
             Throw New ArgumentNullException("clonedExercise")
         End If

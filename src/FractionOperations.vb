@@ -201,7 +201,7 @@ Public MustInherit Class FractionOperations
         Next
     End Sub
 
-    Public Function Clone(ByVal clonedExerciseSet As FractionOperations) As FractionOperations
+    Public Overloads Function Clone(ByVal clonedExerciseSet As FractionOperations) As FractionOperations
         If clonedExerciseSet Is Nothing Then
             Throw New ArgumentNullException("clonedExerciseSet")
         End If

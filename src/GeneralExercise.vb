@@ -247,7 +247,7 @@ Public MustInherit Class GeneralExercise
     ''' Note, that the passed object must inherit from
     ''' the current object.
     ''' </remarks>
-    Public Function Clone(ByVal clonedExercise As GeneralExercise) As GeneralExercise
+    Public Overloads Function Clone(ByVal clonedExercise As GeneralExercise) As GeneralExercise
 
         ' The argument is checked before any member of the target is touched.
         If clonedExercise Is Nothing Then

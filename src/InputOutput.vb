@@ -486,7 +486,7 @@ Public Class InputOutput : Inherits ExerciseSet
     ''' </summary>
     Public Sub CreateExercises()
         Items.Clear()
-        For index = 0 To ValueSets.Count - 1
+        For index As Integer = 0 To ValueSets.Count - 1
             Dim exercise As New InputOutputExercise(ValueSets(index))
             exercise.ExerciseIndex = index
             Items.Add(exercise)

@@ -138,7 +138,7 @@ Public MustInherit Class LabelLineExercise
     ''' The caller passes a fresh instance of the concrete subclass. Only labels, lines, number
     ''' group and exercise number are copied here, each through its own Clone.
     ''' </summary>
-    Public Function Clone(ByVal clonedExercise As LabelLineExercise) As LabelLineExercise
+    Public Overloads Function Clone(ByVal clonedExercise As LabelLineExercise) As LabelLineExercise
         If (clonedExercise Is Nothing) Then
             Throw New ArgumentNullException("clonedExercise")
         End If

@@ -17,6 +17,11 @@ Imports System.Xml
 ''' </summary>
 Friend Module XmlUtilities
 
+    ''' <summary>
+    ''' The XML namespace of the elements a document file is written in.
+    ''' </summary>
+    Public Const XmlSchemaURI As String = "http://www.zallalor.com"
+
 #Region "Write properties"
 
 

@@ -473,7 +473,7 @@ Public Class CircleDrillMultiplication
 
         '--> write value sets
         writer.WriteStartElement("ValueSets", "http://www.zallalor.com")
-        For Each Data In ValueSets
+        For Each Data As CircleDrillValueSet In ValueSets
             writer = Data.WriteXml(writer)
         Next
         writer.WriteEndElement()

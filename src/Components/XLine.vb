@@ -164,6 +164,34 @@ Namespace Components
     End Sub
 
     ''' <summary>
+    ''' Draws the line in Color, Width and DashStyle, scaled by zoom and shifted by the offsets,
+    ''' as the other components draw. A line that is not Visible is not drawn. Style "division"
+    ''' adds the long-division bracket: an arm that curves from the left end of the line down
+    ''' ArmHeight, bowing ArmDepth to the right.
+    ''' </summary>
+    Public Sub Draw(ByVal graphics As Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, ByVal zoom As Single)
+      If graphics Is Nothing Then Throw New ArgumentNullException("graphics")
+      If Not Me.Visible Then Exit Sub
+
+      Dim x1 As Single = Me.X1 * zoom - offsetLeft
+      Dim y1 As Single = Me.Y1 * zoom - offsetTop
+      Dim x2 As Single = Me.X2 * zoom - offsetLeft
+      Dim y2 As Single = Me.Y2 * zoom - offsetTop
+
+      Using pen As New Pen(Me.Color, Me.Width * zoom)
+        pen.DashStyle = Me.DashStyle
+        graphics.DrawLine(pen, x1, y1, x2, y2)
+
+        If Me.Style = "division" AndAlso Me.ArmHeight > 0 Then
+          Dim armBottom As Single = y1 + Me.ArmHeight * zoom
+          Dim bow As Single = Me.ArmDepth * zoom
+          Dim third As Single = Me.ArmHeight * zoom / 3
+          graphics.DrawBezier(pen, x1, y1, x1 + bow, y1 + third, x1 + bow, armBottom - third, x1, armBottom)
+        End If
+      End Using
+    End Sub
+
+    ''' <summary>
     ''' Both ends move together, so the length and direction of the line stay the same.
     ''' </summary>
     Public Sub AdjustLocationLeft(ByVal leftAdjustment As Integer)

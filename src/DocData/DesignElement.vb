@@ -56,10 +56,10 @@ Namespace DocData
     End Sub
 
     ''' <summary>
-    ''' Shadows rather than overrides, so a call made through an Element reference runs the base
+    ''' Overloads rather than overrides, so a call made through an Element reference runs the base
     ''' Clone instead. Throws InvalidCastException when the base result is not a DesignElement.
     ''' </summary>
-    Public Shadows Function Clone(ByVal clonedDesignElement As Element) As DesignElement
+    Public Overloads Function Clone(ByVal clonedDesignElement As Element) As DesignElement
       clonedDesignElement = DirectCast(MyBase.Clone(clonedDesignElement), DesignElement)
 
       Return DirectCast(clonedDesignElement, DesignElement)

@@ -156,7 +156,7 @@ Partial Public MustInherit Class Element
     ''' The caller supplies the new instance. Its items are replaced by a clone of this element's
     ''' items before CloneBase copies the base state. Throws when the instance is Nothing.
     ''' </summary>
-    Public Function Clone(ByVal clonedElement As Element) As Element
+    Public Overloads Function Clone(ByVal clonedElement As Element) As Element
         If clonedElement Is Nothing Then
             Throw New ArgumentNullException("clonedElement")
         End If

@@ -134,7 +134,7 @@ Public Class ShoppingPricelist
 
     Public Overrides Function Edit() As Boolean
         ' Price lists cannot be edited. With no Return, the function yields False.
-        MessageBox.Show(My.Resources.MessageNoEditor, My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, ZallaLor.MathResourceStudio5.Utilities.GetMessageBoxOptions())
+        MessageBox.Show(My.Resources.MessageNoEditor, My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, MyMath.Utilities.GetMessageBoxOptions())
     End Function
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)

@@ -717,7 +717,7 @@ Public Class LowestCommonMultipleValueSet
     ''' </summary>
     Private Shared Function AcquireMultiples(ByVal value As Integer, ByVal multipleCount As Integer, ByVal lowestCommonMultiple As Integer) As String
 
-        Dim sb As New Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder
         Dim mult As Integer
 
         For i As Integer = 1 To multipleCount
