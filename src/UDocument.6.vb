@@ -239,6 +239,7 @@ Partial Public Class UDocument
                         element.AddToDisplayColumn(displaySection.Columns(0))
                     Next
             End Select
+            displaySection.TakePrintFlagsFromClasses(dataSection)
             DocumentDisplay.Sections.Add(displaySection)
         Next
         'number the document.
