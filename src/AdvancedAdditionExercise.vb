@@ -613,7 +613,7 @@ Public Class AdvancedAdditionExercise
                     singleNumber.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(decTempNumber)
                     If singleNumber.Currency = True Then
                         If singleNumber.DecimalPlaces = 1 Then
-                            decTempNumber = decTempNumber * 10
+                            decTempNumber = decTempNumber * 100
                         End If
                         If singleNumber.DecimalPlaces = 0 Then
                             decTempNumber = decTempNumber * 100

@@ -545,10 +545,10 @@ Public Class AdvancedDivisionExercise
                     temp = editor.TextBoxArray(i).Text
                     num.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(temp)
                     ' Currency is fixed at 2 decimal places. Input with 1 or 0 places is first
-                    ' scaled by 10 or 100, so 7 becomes 700 before RemoveDecimals.
+                    ' scaled by 10 or 100, so 7 becomes 700 and 3.5 becomes 350 before RemoveDecimals.
                     If (num.Currency = True) Then
                         If (num.DecimalPlaces = 1) Then
-                            temp *= 10
+                            temp *= 100
                         End If
                         If (num.DecimalPlaces = 0) Then
                             temp *= 100

@@ -440,10 +440,10 @@ Public Class AdvancedDivisionNoRemaindersExercise
                     dblNumber = CDec(defEditor.TextBoxArray(iCount).Text)
                     defNumber.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(dblNumber)
                     ' Currency values always leave with two decimal places: whole amounts are
-                    ' first multiplied by 100 and one-place amounts by 10.
+                    ' first multiplied by 100, and so are one-place amounts.
                     If defNumber.Currency = True Then
                         If defNumber.DecimalPlaces = 1 Then
-                            dblNumber = dblNumber * 10
+                            dblNumber = dblNumber * 100
                         End If
                         If defNumber.DecimalPlaces = 0 Then
                             dblNumber = dblNumber * 100

@@ -482,10 +482,10 @@ Public Class AdvancedDivisionRemaindersExercise
           tempValue = CType(frmEditor.TextBoxArray(counter).Text, Decimal)
           currentNumber.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(tempValue)
           ' Currency entries with 0 or 1 decimal places are scaled up to hundredths: 12 becomes
-          ' 1200 and 12.5 becomes 125. DecimalPlaces then always ends at 2.
+          ' 1200 and 12.5 becomes 1250. DecimalPlaces then always ends at 2.
           If currentNumber.Currency Then
             If currentNumber.DecimalPlaces = 1 Then
-              tempValue = tempValue * 10
+              tempValue = tempValue * 100
             End If
             If currentNumber.DecimalPlaces = 0 Then
               tempValue = tempValue * 100

@@ -328,10 +328,10 @@ Public Class AdvancedMultiplicationExercise
                     decValue = CDec(Editor.TextBoxArray(i).Text)
                     Num.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(decValue)
                     ' Currency numbers are kept with two decimal places. Example: "3.5" has
-                    ' one place and becomes 35, "3" has none and becomes 300.
+                    ' one place and becomes 350, "3" has none and becomes 300.
                     If Num.Currency = True Then 'need to multiply the value
                         If Num.DecimalPlaces = 1 Then
-                            decValue = decValue * 10D
+                            decValue = decValue * 100D
                         End If
                         If Num.DecimalPlaces = 0 Then
                             decValue = decValue * 100D

@@ -410,10 +410,10 @@ Public Class AdvancedMultiplicationPowersExercise
                     item.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(value)
 
                     ' Currency numbers always end up with two decimal places. Whole amounts are
-                    ' multiplied by 100 and one-place amounts by 10, so 3 becomes 300 and 3.5
-                    ' becomes 35.0 before RemoveDecimals.
+                    ' multiplied by 100, and so are one-place amounts, so 3 becomes 300 and 3.5
+                    ' becomes 350.0 before RemoveDecimals.
                     If item.Currency Then
-                        If item.DecimalPlaces = 1 Then value = Decimal.Multiply(value, 10)
+                        If item.DecimalPlaces = 1 Then value = Decimal.Multiply(value, 100)
                         If item.DecimalPlaces = 0 Then value = Decimal.Multiply(value, 100)
                         item.DecimalPlaces = 2
                     End If

@@ -392,11 +392,11 @@ Public Class AdvancedSubtractionExercise
                 If panelText <> String.Empty Then
                     tempValue = CDec(editor.TextBoxArray(i).Text)
                     n.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(tempValue)
-                    ' Currency values keep two places. One place multiplies by 10 and none by 100,
-                    ' so 4.5 becomes 45.0 and 4 becomes 400 before RemoveDecimals.
+                    ' Currency values keep two places. One place or none multiplies by 100,
+                    ' so 4.5 becomes 450.0 and 4 becomes 400 before RemoveDecimals.
                     If n.Currency = True Then
                         If n.DecimalPlaces = 1 Then
-                            tempValue = tempValue * 10
+                            tempValue = tempValue * 100
                         End If
                         If n.DecimalPlaces = 0 Then
                             tempValue = tempValue * 100

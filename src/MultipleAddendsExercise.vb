@@ -321,9 +321,9 @@ Public Class MultipleAddendsExercise
                     D = CDec(editor.TextBoxArray(I).Text)
                     number.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(D)
                     ' Currency values always end with two decimal places: 3 becomes 300 and 2.5
-                    ' becomes 25.0 before DecimalPlaces is set to 2.
+                    ' becomes 250.0 before DecimalPlaces is set to 2.
                     If number.Currency Then
-                        If number.DecimalPlaces = 1 Then D = D * 10
+                        If number.DecimalPlaces = 1 Then D = D * 100
                         If number.DecimalPlaces = 0 Then D = D * 100
                         number.DecimalPlaces = 2
                     End If
