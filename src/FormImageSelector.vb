@@ -258,7 +258,7 @@ Public Class FormImageSelector
 
         'Loop through each item
         xmlNav = xmlDoc.CreateNavigator
-        Dim xmlIterator As XPathNodeIterator = xmlNav.SelectDescendants("ImageItems", "http://www.zallalor.example", True)
+        Dim xmlIterator As XPathNodeIterator = xmlNav.SelectDescendants("ImageItems", "http://www.zallalor.com", True)
         xmlIterator.MoveNext()
         xmlIterator = xmlIterator.Current.SelectChildren(XPathNodeType.Element)
 
@@ -430,13 +430,13 @@ Public Class FormImageSelector
             w.WriteComment(My.Resources.MessageXMLWarning)
 
             'Begin ImageCollection
-            w.WriteStartElement("ImageCollection", "http://www.zallalor.example")
+            w.WriteStartElement("ImageCollection", "http://www.zallalor.com")
 
             'Write the application information
             w = XmlUtilities.WriteApplicationInfo(w, "ImageItemCollection")
 
             'Write ImageItems
-            w.WriteStartElement("ImageItems", "http://www.zallalor.example")
+            w.WriteStartElement("ImageItems", "http://www.zallalor.com")
 
             'Loop through each item and write its attributes
             Dim value As SmallImageItem

@@ -447,6 +447,19 @@ Public Class MyApplicationSettings : Implements IDisposable
             _templatesWagesFilePath = Value
         End Set
     End Property
+    Private _templatesShoppingFilePath As String = String.Empty
+    ''' <summary>
+    ''' Gets or sets the Shopping Data File.
+    ''' </summary>
+    <Browsable(True)> _
+    Public Property TemplatesShoppingFilePath() As String
+        Get
+            Return _templatesShoppingFilePath
+        End Get
+        Set(ByVal Value As String)
+            _templatesShoppingFilePath = Value
+        End Set
+    End Property
     Private _smallImageCollectionFilePath As String = String.Empty
     ''' <summary>
     ''' Gets or sets the Small Image Collection File.
@@ -1038,7 +1051,7 @@ Public Class MyApplicationSettings : Implements IDisposable
         ' Read in properties for the WindowLocationSize objects.
         Me.AppWindowLocationSize.ReadProperties(myBaseIterator, "AppWindowLocationSize")
 
-        Me.MyPrintDialogSettings.ReadProperties(myBaseIterator, "MyPrintMenuSettings")
+        Me.MyPrintDialogSettings.ReadProperties(myBaseIterator, "PrintMenuSettings")
         ' PrintSettings, like the header, footer, recent documents and InfoPops, reads under its
         ' own fixed name, so no prefix is passed.
         Me.PrintSettings.ReadProperties(myBaseIterator)

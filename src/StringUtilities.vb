@@ -170,7 +170,7 @@ Friend Module StringUtilities
         For Each label As XLabel In labels
             ' Every "<P>" is replaced, and "<p>" is matched as well. The number is converted
             ' to a string for the replacement.
-            label.Text = Regex.Replace(label.Text, pageTag, pageNumber, _
+            label.Text = Regex.Replace(label.Text, pageTag, CStr(pageNumber), _
                                         RegexOptions.IgnoreCase)
         Next
     End Sub

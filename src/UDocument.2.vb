@@ -369,8 +369,8 @@ Partial Public Class UDocument
     Private Shared Function HandleClassNameChanges(ByVal className As String) As String
 
         Select Case className
-            Case "ZallaLor.MathResourceStudio.MultipleOperations" ' Also handles the case where it was previously EverythingElse.MultipleOperations
-                Return "ZallaLor.MathResourceStudio.AdvancedOps.MultipleOperations"
+            Case "ZallaLor.MathResourceStudio5.MultipleOperations" ' Also handles the case where it was previously EverythingElse.MultipleOperations
+                Return "ZallaLor.MathResourceStudio5.AdvancedOps.MultipleOperations"
             Case Else
                 Return className
         End Select

@@ -312,7 +312,7 @@ Namespace ConsumerMath
 #Region " LoadTemplates "
 
         Private Sub LoadTemplates()
-            Dim FilePath As String = FileUtilities.VerifyFilePath(FormWorkspace.AppSettings.TemplatesSimpleInterestFilePath)
+            Dim FilePath As String = FileUtilities.VerifyFilePath(FormWorkspace.AppSettings.TemplatesCompoundInterestFilePath)
             ' Defaults are used when the path does not verify, the file cannot be read, the file
             ' type does not match, or no template is read. In the two middle cases the stored path
             ' is also cleared.
@@ -325,7 +325,7 @@ Namespace ConsumerMath
 
                 If XmlDocument Is Nothing Then
                     _problemTemplates = CompoundInterestUtilities.GetDefaultTemplates()
-                    FormWorkspace.AppSettings.TemplatesSimpleInterestFilePath = String.Empty
+                    FormWorkspace.AppSettings.TemplatesCompoundInterestFilePath = String.Empty
                 Else
                     'Setup the XPathNavigator
                     Dim XPathNavigatorFile As XPathNavigator = XmlDocument.CreateNavigator
@@ -335,7 +335,7 @@ Namespace ConsumerMath
 
                     If FileTypeIsCorrect = False Then
                         _problemTemplates = CompoundInterestUtilities.GetDefaultTemplates()
-                        FormWorkspace.AppSettings.TemplatesSimpleInterestFilePath = String.Empty
+                        FormWorkspace.AppSettings.TemplatesCompoundInterestFilePath = String.Empty
                     Else
                         'Create an iterator to query the document
                         Dim Iterator As XPathNodeIterator = XPathNavigatorFile.SelectDescendants("Templates", "http://www.zallalor.com", True)

@@ -359,7 +359,7 @@ Public Class CompoundInterestTemplateEditor
         nav = doc.CreateNavigator
         ' The element name and namespace must match what SaveCollection writes. Every child
         ' element of Templates is read, whatever its name.
-        Dim templateIterator As XPathNodeIterator = nav.SelectDescendants("Templates", "http://www.publisher.example", True)
+        Dim templateIterator As XPathNodeIterator = nav.SelectDescendants("Templates", "http://www.zallalor.com", True)
 
         'Select root node
         templateIterator.MoveNext()
@@ -524,13 +524,13 @@ Public Class CompoundInterestTemplateEditor
             xmlw.WriteComment(My.Resources.MessageXMLWarning)
 
             'Start Template Collection Element
-            xmlw.WriteStartElement("TemplateCollection", "http://www.publisher.example")
+            xmlw.WriteStartElement("TemplateCollection", "http://www.zallalor.com")
             ' The returned writer is used for the rest of the document, so the reassignment must
             ' stay.
             xmlw = XmlUtilities.WriteApplicationInfo(xmlw, "CompoundInterestProblemTemplates")
 
             'Write Templates
-            xmlw.WriteStartElement("Templates", "http://www.publisher.example")
+            xmlw.WriteStartElement("Templates", "http://www.zallalor.com")
             For Each template As CompoundInterestProblemTemplate In ProblemTemplates
                 xmlw.WriteStartElement("template")
                 ' CStr of a Boolean gives True or False, which Boolean.TryParse in OpenCollection

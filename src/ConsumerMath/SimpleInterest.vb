@@ -241,7 +241,7 @@ Public Class SimpleInterest
                 Else
                     ' Only the first Templates element is read. Its element children each become
                     ' one template.
-                    iterator = nav.SelectDescendants("Templates", "http://www.worksheets.example", True)
+                    iterator = nav.SelectDescendants("Templates", "http://www.zallalor.com", True)
                     iterator.MoveNext()
                     iterator = iterator.Current.SelectChildren(XPathNodeType.Element)
                     If iterator.Count > 0 Then

@@ -410,7 +410,7 @@ Namespace ConsumerMath
             balanceString = FormatCurrency(Balance, 2)
 
             'create the problem from the template
-            ProblemText = GetProblemText(principalString, rateString, timeString, interestString, balanceString, ProblemTemplate)
+            ProblemText = SimpleInterestUtilities.GetProblemText(principalString, rateString, timeString, interestString, balanceString, ProblemTemplate)
 
             Select Case SolveFor
                 Case 0

@@ -257,7 +257,7 @@ Public Class WagesValueSet
         ProblemText = Regex.Replace(ProblemText, "<nf>", GetRandomFemaleName)
         ' Arguments are positional: gross, net, rate, hours, percent, deductions, then template.
         ' Swapping two of them silently swaps their tokens.
-        ProblemText = GetProblemText(q, t, h, n, deductionsPercent, deductions, ProblemText)
+        ProblemText = WagesUtilities.GetProblemText(q, t, h, n, deductionsPercent, deductions, ProblemText)
 
         ' Set solution.
         Select Case SolveFor

@@ -293,7 +293,7 @@ Namespace GraphPaper
         Public Sub New()
             ' This string names the XML element in saved documents, so changing it affects reading
             ' existing files.
-            ElementName = "Graphing.BarGraphs"
+            ElementName = "GraphPaper.BarGraphs"
             Name = "Bar Graphs"
             Instructions.Text = My.Resources.InstructionsCompleteGraph
             HasAnswerBank = False

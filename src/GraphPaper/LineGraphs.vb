@@ -319,7 +319,7 @@ Namespace GraphPaper
         Public Sub New()
             ' ElementName becomes the XML element that WriteElement writes. Changing it changes
             ' the element name in saved files.
-            ElementName = "Graphing.LineGraphs"
+            ElementName = "GraphPaper.LineGraphs"
             Name = "Line Graphs"
             Instructions.Text = My.Resources.InstructionsCompleteGraph
             HasAnswerBank = False

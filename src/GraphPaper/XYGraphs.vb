@@ -199,7 +199,7 @@ Namespace GraphPaper
 
         Public Sub New()
 
-            ElementName = "Graphing.XYGraphs"
+            ElementName = "GraphPaper.XYGraphs"
             Name = "XY Graphs"
             Instructions.Text = My.Resources.InstructionsCompleteGraph
             HasAnswerBank = False

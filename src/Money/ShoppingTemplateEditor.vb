@@ -20,7 +20,7 @@ Public Class ShoppingTemplateEditor
 
         _problemTemplates = templates
 
-        Dim path As String = FileUtilities.VerifyFilePath(FormWorkspace.AppSettings.TemplatesWagesFilePath)
+        Dim path As String = FileUtilities.VerifyFilePath(FormWorkspace.AppSettings.TemplatesShoppingFilePath)
         ' When the stored path does not verify, m_filePath stays empty and the first Save turns
         ' into a Save As.
         If path <> String.Empty Then
@@ -106,7 +106,7 @@ Public Class ShoppingTemplateEditor
     End Sub
 
     Private Sub ButtonOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
-        FormWorkspace.AppSettings.TemplatesWagesFilePath = m_filePath
+        FormWorkspace.AppSettings.TemplatesShoppingFilePath = m_filePath
     End Sub
 
     Private Sub CheckBoxActivate_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxActivate.CheckedChanged
@@ -539,7 +539,7 @@ Public Class ShoppingTemplateEditor
             Me.Text = "Wages Problem Templates: " & m_filePath
 
             'set the default path for the next windows session
-            FormWorkspace.AppSettings.TemplatesWagesFilePath = m_filePath
+            FormWorkspace.AppSettings.TemplatesShoppingFilePath = m_filePath
             Return True
         End If
     End Function

@@ -22,7 +22,7 @@ Public Class ProbabilitySpinner4
     ''' Two exercises by default and no answer bank.
     ''' </summary>
     Public Sub New()
-        Me.ElementName = "ProbabilitySpinner4"
+        Me.ElementName = "Probability.ProbabilitySpinner4"
         Me.Name = "Probability with Spinner"
         Me.NumberOfExercises = 2
         Me.Instructions.Text = "Calculate the probability for the following:"

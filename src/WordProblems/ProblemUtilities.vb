@@ -32,7 +32,7 @@ Namespace WordProblems
                 Else
                     Dim nav As XPathNavigator
                     nav = dataDoc.CreateNavigator
-                    If Not XmlUtilities.DataFileTypeIsMatch(nav, "ProblemObjects") Then
+                    If Not XmlUtilities.DataFileTypeIsMatch(nav, "WordProblemObjects") Then
                         Return GetDefaultObjects()
                     Else
                         ' Only the first "Objects" element in the zallalor namespace is read, and

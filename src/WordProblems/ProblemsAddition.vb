@@ -146,7 +146,7 @@ Namespace WordProblems
 #End Region
 
 #Region " Methods: Public "
-        Public Overrides Sub GetProperties(ByVal propGrid As PropertyGrid)
+        Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
             If propGrid Is Nothing Then
                 Throw New ArgumentNullException("propGrid")
             End If

@@ -304,7 +304,7 @@ Public Class ProblemsAdditionTemplateEditor
         Dim active As Boolean
 
         xnav = xdoc.CreateNavigator
-        Dim iter As XPathNodeIterator = xnav.SelectDescendants("Templates", "http://www.publisher.example", True)
+        Dim iter As XPathNodeIterator = xnav.SelectDescendants("Templates", "http://www.zallalor.com", True)
         Dim result As Boolean
         iter.MoveNext()
         iter = iter.Current.SelectChildren(XPathNodeType.Element)
@@ -444,9 +444,9 @@ Public Class ProblemsAdditionTemplateEditor
             w.WriteComment(My.Resources.TextCompanyEmail)
             w.WriteComment(My.Resources.MessageXMLWarning)
 
-            w.WriteStartElement("TemplateCollection", "http://www.publisher.example")
+            w.WriteStartElement("TemplateCollection", "http://www.zallalor.com")
             w = XmlUtilities.WriteApplicationInfo(w, "AdditionProblemTemplates")
-            w.WriteStartElement("Templates", "http://www.publisher.example")
+            w.WriteStartElement("Templates", "http://www.zallalor.com")
             Dim d As ProblemTemplate
             For Each d In Me.ProblemTemplates
                 w.WriteStartElement("template")
