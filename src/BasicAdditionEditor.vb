@@ -1,8 +1,8 @@
 ''' <summary>
-''' Dialog for editing the two addends of a doubles exercise; OK closes only when every box parses
-''' as a Decimal.
+''' Dialog for editing the two numbers of a basic operations exercise; OK closes only when every
+''' box parses as a Decimal.
 ''' </summary>
-Public Class BasicAdditionDoublesEditor
+Public Class BasicAdditionEditor
 
     Friend TextBoxArray() As TextBox
 
