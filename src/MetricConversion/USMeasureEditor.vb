@@ -3,7 +3,7 @@ Namespace MetricConversion
 ''' Dialog for the value to convert. Closing with OK is refused until the text parses as a
 ''' non-negative Decimal.
 ''' </summary>
-Public Class MetricConversionEditor
+Public Class USMeasureEditor
     Public Sub New()
 
         ' This call is required by the Windows Form Designer.

@@ -1,0 +1,68 @@
+Imports System.Windows.Forms.Design
+
+Namespace Properties.Editors
+''' <summary>
+''' Drop-down grid of letter check boxes, a to z, for the VariableLetters properties of the
+''' equation sets. Letters is a pipe list such as "x|y|z" in and out.
+''' </summary>
+Partial Public Class EditorVariableLettersControl
+
+    Private arrChkBoxes() As CheckBox
+    Friend Property EditorService As IWindowsFormsEditorService
+    Friend Property Letters As String = String.Empty
+
+    ''' <summary>
+    ''' Must run before the drop-down is shown, because Close reads arrChkBoxes.
+    ''' </summary>
+    Friend Sub Setup()
+        ' Array order sets the order of values in the returned string, row by row across the grid.
+        arrChkBoxes = New CheckBox() {CheckBox1, CheckBox2, CheckBox3, CheckBox4, CheckBox5, _
+                                      CheckBox6, CheckBox7, CheckBox8, CheckBox9, CheckBox10, _
+                                      CheckBox11, CheckBox12, CheckBox13, CheckBox14, CheckBox15, _
+                                      CheckBox16, CheckBox17, CheckBox18, CheckBox19, CheckBox20, _
+                                      CheckBox21, CheckBox22, CheckBox23, CheckBox24, CheckBox25, _
+                                      CheckBox26}
+
+        If Letters Is Nothing Then Letters = String.Empty
+        Dim values As String() = Letters.Split("|"c)
+
+        For idx As Integer = 0 To arrChkBoxes.Length - 1
+            arrChkBoxes(idx).Checked = False
+        Next
+
+        ' Values that match no box label are ignored.
+        For Each value As String In values
+            For idx As Integer = 0 To arrChkBoxes.Length - 1
+                If arrChkBoxes(idx).Text = value.Trim Then
+                    arrChkBoxes(idx).Checked = True
+                    Exit For
+                End If
+            Next
+        Next
+    End Sub
+
+    Private Sub ButtonOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
+        Close()
+    End Sub
+
+    Private Sub ButtonOk_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles ButtonOk.KeyUp
+        If e.KeyCode = System.Windows.Forms.Keys.Enter Then
+            Close()
+        End If
+    End Sub
+
+    Private Sub Close()
+        Dim ticked As New List(Of String)
+        For i As Integer = 0 To arrChkBoxes.Length - 1
+            If arrChkBoxes(i).Checked Then ticked.Add(arrChkBoxes(i).Text)
+        Next
+
+        ' Nothing ticked falls back to "y", so the setting is never left empty.
+        If ticked.Count = 0 Then ticked.Add("y")
+        Letters = String.Join("|", ticked.ToArray())
+
+        EditorService.CloseDropDown()
+    End Sub
+
+End Class
+End Namespace
