@@ -1,75 +1,66 @@
 Imports System.Drawing.Printing
 
 ''' <summary>
-''' Holds the program's own event-argument classes, nested so that a handler's plain
-''' "e As EventArgs" keeps meaning System.EventArgs for every other event.
+''' Carries nothing. The property grid raises it to ask the document to refresh, generate or
+''' update.
 ''' </summary>
-Public Class EventArgs
+Public Class MyEventArgs
+    Inherits System.EventArgs
+End Class
+
+''' <summary>
+''' Names the property whose button was clicked in the property grid.
+''' </summary>
+Public Class EditEventArgs
     Inherits System.EventArgs
 
-    ''' <summary>
-    ''' Carries nothing. The property grid raises it to ask the document to refresh, generate or
-    ''' update.
-    ''' </summary>
-    Public Class MyEventArgs
-        Inherits System.EventArgs
-    End Class
+    Private ReadOnly _propertyId As Enumerations.PropertyIdEnumeration
 
-    ''' <summary>
-    ''' Names the property whose button was clicked in the property grid.
-    ''' </summary>
-    Public Class EditEventArgs
-        Inherits System.EventArgs
+    Public Sub New(ByVal propertyId As Enumerations.PropertyIdEnumeration)
+        _propertyId = propertyId
+    End Sub
 
-        Private ReadOnly _propertyId As Enumerations.PropertyIdEnumeration
+    Public ReadOnly Property PropertyId() As Enumerations.PropertyIdEnumeration
+        Get
+            Return _propertyId
+        End Get
+    End Property
+End Class
 
-        Public Sub New(ByVal propertyId As Enumerations.PropertyIdEnumeration)
-            _propertyId = propertyId
-        End Sub
+''' <summary>
+''' NextPage is True to move to the next page and False to move to the previous one.
+''' </summary>
+Public Class ChangePageEventArgs
+    Inherits System.EventArgs
 
-        Public ReadOnly Property PropertyId() As Enumerations.PropertyIdEnumeration
-            Get
-                Return _propertyId
-            End Get
-        End Property
-    End Class
+    Private ReadOnly _nextPage As Boolean
 
-    ''' <summary>
-    ''' NextPage is True to move to the next page and False to move to the previous one.
-    ''' </summary>
-    Public Class ChangePageEventArgs
-        Inherits System.EventArgs
+    Public Sub New(ByVal nextPage As Boolean)
+        _nextPage = nextPage
+    End Sub
 
-        Private ReadOnly _nextPage As Boolean
+    Public ReadOnly Property NextPage() As Boolean
+        Get
+            Return _nextPage
+        End Get
+    End Property
+End Class
 
-        Public Sub New(ByVal nextPage As Boolean)
-            _nextPage = nextPage
-        End Sub
+''' <summary>
+''' The printer settings chosen in the print dialog. The object is passed on, not copied.
+''' </summary>
+Public Class PrinterChangeEventArgs
+    Inherits System.EventArgs
 
-        Public ReadOnly Property NextPage() As Boolean
-            Get
-                Return _nextPage
-            End Get
-        End Property
-    End Class
+    Private ReadOnly _printerSettings As PrinterSettings
 
-    ''' <summary>
-    ''' The printer settings chosen in the print dialog. The object is passed on, not copied.
-    ''' </summary>
-    Public Class PrinterChangeEventArgs
-        Inherits System.EventArgs
+    Public Sub New(ByVal settings As PrinterSettings)
+        _printerSettings = settings
+    End Sub
 
-        Private ReadOnly _printerSettings As PrinterSettings
-
-        Public Sub New(ByVal settings As PrinterSettings)
-            _printerSettings = settings
-        End Sub
-
-        Public ReadOnly Property PrinterSettings() As PrinterSettings
-            Get
-                Return _printerSettings
-            End Get
-        End Property
-    End Class
-
+    Public ReadOnly Property PrinterSettings() As PrinterSettings
+        Get
+            Return _printerSettings
+        End Get
+    End Property
 End Class

@@ -2,9 +2,9 @@ Imports System.Drawing.Printing, System.ComponentModel
 Public Class FormPrintDialog
 
     'Dialog
-    Public Event OnPrinterChanged As EventHandler(Of EventArgs.PrinterChangeEventArgs)
+    Public Event OnPrinterChanged As EventHandler(Of PrinterChangeEventArgs)
     Public Sub DoPrinterChanged(ByVal printerSettings As PrinterSettings)
-        RaiseEvent OnPrinterChanged(Me, New EventArgs.PrinterChangeEventArgs(printerSettings))
+        RaiseEvent OnPrinterChanged(Me, New PrinterChangeEventArgs(printerSettings))
     End Sub
 
     Private _myPrinterSettings As New PrinterSettings

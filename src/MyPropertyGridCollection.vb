@@ -10,30 +10,30 @@ Public Class MyPropertyGridCollection
     ''' Raised from OnPropertyChanged according to the changed property's Tag. Also raised for
     ''' every property that has no Tag.
     ''' </summary>
-    Event OnDocumentRefresh As EventHandler(Of EventArgs.MyEventArgs)
+    Event OnDocumentRefresh As EventHandler(Of MyEventArgs)
     Sub DoDocumentRefresh()
-        RaiseEvent OnDocumentRefresh(Me, New EventArgs.MyEventArgs())
+        RaiseEvent OnDocumentRefresh(Me, New MyEventArgs())
     End Sub
-    Event OnChangePage As EventHandler(Of EventArgs.ChangePageEventArgs)
+    Event OnChangePage As EventHandler(Of ChangePageEventArgs)
     ''' <summary>
     ''' nextPage is the Boolean value of the ChangePage property that was changed.
     ''' </summary>
     Sub DoChangePage(ByVal nextPage As Boolean)
-        RaiseEvent OnChangePage(Me, New EventArgs.ChangePageEventArgs(nextPage))
+        RaiseEvent OnChangePage(Me, New ChangePageEventArgs(nextPage))
     End Sub
-    Event OnExerciseSetGenerate As EventHandler(Of EventArgs.MyEventArgs)
+    Event OnExerciseSetGenerate As EventHandler(Of MyEventArgs)
     Sub DoExerciseSetGenerate()
-        RaiseEvent OnExerciseSetGenerate(Me, New EventArgs.MyEventArgs())
+        RaiseEvent OnExerciseSetGenerate(Me, New MyEventArgs())
     End Sub
-    Event OnExerciseSetUpdate As EventHandler(Of EventArgs.MyEventArgs)
+    Event OnExerciseSetUpdate As EventHandler(Of MyEventArgs)
     Sub DoExerciseSetUpdate()
-        RaiseEvent OnExerciseSetUpdate(Me, New EventArgs.MyEventArgs())
+        RaiseEvent OnExerciseSetUpdate(Me, New MyEventArgs())
     End Sub
-    Event OnExerciseSetUpdateSecondary As EventHandler(Of EventArgs.MyEventArgs)
+    Event OnExerciseSetUpdateSecondary As EventHandler(Of MyEventArgs)
     Sub DoExerciseSetUpdateSecondary()
-        RaiseEvent OnExerciseSetUpdateSecondary(Me, New EventArgs.MyEventArgs())
+        RaiseEvent OnExerciseSetUpdateSecondary(Me, New MyEventArgs())
     End Sub
-    Event OnEdit As EventHandler(Of EventArgs.EditEventArgs)
+    Event OnEdit As EventHandler(Of EditEventArgs)
 
     ''' <summary>
     ''' The object whose properties are shown. Its ElementPropertyExpansion receives the grid's
@@ -292,7 +292,7 @@ Public Class MyPropertyGridCollection
     Protected Overrides Sub OnPropertyButtonClicked(ByVal e As PropertyButtonClickedEventArgs)
         ' The property Id is passed on as a PropertyIdEnumeration, so listeners can tell which
         ' property's button was clicked.
-        RaiseEvent OnEdit(Me, New EventArgs.EditEventArgs(CType(e.PropertyEnum.Property.Id, Enumerations.PropertyIdEnumeration)))
+        RaiseEvent OnEdit(Me, New EditEventArgs(CType(e.PropertyEnum.Property.Id, Enumerations.PropertyIdEnumeration)))
         MyBase.OnPropertyButtonClicked(e)
     End Sub
     Protected Overrides Sub OnPropertySelected(ByVal e As PropertySelectedEventArgs)

@@ -328,12 +328,12 @@ Partial Public Class UDocument
     'These are used to change the document properties
     'To acquire document properties, use Me.DocumentData.properties.xxxx
 
-    Private Sub OnDocumentRefresh(ByVal sender As Object, ByVal e As EventArgs.MyEventArgs)
+    Private Sub OnDocumentRefresh(ByVal sender As Object, ByVal e As MyEventArgs)
         IncrementProgressBar(2)
         RefreshActiveElementAndBuild()
     End Sub
 
-    Private Sub OnChangePage(ByVal sender As Object, ByVal e As EventArgs.ChangePageEventArgs)
+    Private Sub OnChangePage(ByVal sender As Object, ByVal e As ChangePageEventArgs)
         IncrementProgressBar(2)
         If e.NextPage Then
             CurrentPageIndex += 1
@@ -343,15 +343,15 @@ Partial Public Class UDocument
         RefreshActiveElementAndBuild()
     End Sub
 
-    Private Sub OnExerciseSetGenerate(ByVal sender As Object, ByVal e As EventArgs.MyEventArgs)
+    Private Sub OnExerciseSetGenerate(ByVal sender As Object, ByVal e As MyEventArgs)
         GenerateSet()
     End Sub
 
-    Private Sub OnExerciseSetUpdate(ByVal sender As Object, ByVal e As EventArgs.MyEventArgs)
+    Private Sub OnExerciseSetUpdate(ByVal sender As Object, ByVal e As MyEventArgs)
         UpdateSet()
     End Sub
 
-    Private Sub OnExerciseSetUpdateSecondary(ByVal sender As Object, ByVal e As EventArgs.MyEventArgs)
+    Private Sub OnExerciseSetUpdateSecondary(ByVal sender As Object, ByVal e As MyEventArgs)
         UpdateSetSecondary()
     End Sub
 
@@ -359,7 +359,7 @@ Partial Public Class UDocument
     ''' A True result from an edit means the element changed. Focus comes back to the control before
     ''' the rebuild.
     ''' </summary>
-    Private Sub OnEdit(ByVal sender As Object, ByVal e As EventArgs.EditEventArgs)
+    Private Sub OnEdit(ByVal sender As Object, ByVal e As EditEventArgs)
         'THIS IS FOR THE PROPERTY GRID ONLY
         Dim activeSection As DocData.Section = Me.AcquireActiveDataSection
         If activeSection Is Nothing Then Exit Sub

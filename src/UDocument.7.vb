@@ -384,7 +384,7 @@ Partial Public Class UDocument
         End If
     End Sub
 
-    Private Sub OnPrinterChanged(ByVal sender As Object, ByVal e As ZallaLor.MathResourceStudio5.EventArgs.PrinterChangeEventArgs)
+    Private Sub OnPrinterChanged(ByVal sender As Object, ByVal e As PrinterChangeEventArgs)
         Cursor.Current = Cursors.WaitCursor
         Try
 
