@@ -95,6 +95,10 @@ Public Class MetricMeasureValueSet
         Select Case steps
             Case -9
                 Return 0.000000001D
+            Case -8
+                Return 0.00000001D
+            Case -7
+                Return 0.0000001D
             Case -6
                 Return 0.000001D
             Case -5
@@ -121,6 +125,10 @@ Public Class MetricMeasureValueSet
                 Return 100000D
             Case 6
                 Return 1000000D
+            Case 7
+                Return 10000000D
+            Case 8
+                Return 100000000D
             Case 9
                 Return 1000000000D
             Case Else

@@ -284,7 +284,7 @@ Public Class WorksheetTests
         Assert.Equal({"250 mm", "25", "cm"}, {one.ValueSets(0).FormattedQuestion, WorksheetTests.Answers(one)(0), one.ValueSets(0).ConvertedUnit.Abbreviation})
     End Sub
 
-    <Fact(Skip:="Fault: MetricMeasureValueSet.GetMultiplier (src/MetricMeasureValueSet.vb:94-129) has no factor for 7 or 8 levels, so tonnes to centigrams or decigrams (and back) answer 0.")>
+    <Fact>
     Public Sub MetricMeasure_ConvertsTonnesToCentigrams()
         Dim exerciseSet = Generate(Of MetricMeasure)("Metric Weights and Measures", Sub(s)
             s.Measures(0).Checked = False : s.Measures(1).Checked = True
