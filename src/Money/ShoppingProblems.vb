@@ -44,6 +44,13 @@ Namespace Money
         Private _salesTaxRate As Decimal = 5
         Private _discount As Decimal = 10
         Private _selectProblems As String = String.Empty
+        Private _problemTemplates As New TCollection(Of ShoppingProblemTemplate)
+        Private _templateEditor As String = String.Empty
+        ''' <summary>
+        ''' The row id of the templates editor button. EditElement1 to 3 are taken, so its clicks
+        ''' reach EditItem(propertyId).
+        ''' </summary>
+        Private Const ButtonEditTemplates As Integer = 11
 
 #End Region
 
@@ -65,6 +72,28 @@ Namespace Money
             Get
                 Return _activeProblems
             End Get
+        End Property
+
+        ''' <summary>
+        ''' The templates from the templates editor; the active ones are drawn with the active
+        ''' problems.
+        ''' </summary>
+        Public ReadOnly Property ProblemTemplates() As TCollection(Of ShoppingProblemTemplate)
+            Get
+                Return _problemTemplates
+            End Get
+        End Property
+
+        <TypeConverter(GetType(Properties.TypeConverters.ConverterGeneric))> _
+        Public Property TemplateEditor() As String
+            Get
+                Return _templateEditor
+            End Get
+            Set(ByVal value As String)
+                ' As with EditShoppingItems, the row only hosts the edit button.
+                value = String.Empty
+                _templateEditor = value
+            End Set
         End Property
 
         Public ReadOnly Property ShoppingItems() As TCollection(Of ShoppingItem)
@@ -244,6 +273,12 @@ Namespace Money
             prop.Property.Tag = PropertyTagEnumeration.DocumentRefresh
             prop.Property.Comment = "Opens the problems selector."
 
+            prop = propGrid.AppendProperty(initial, ButtonEditTemplates, _
+                                           "Edit Problem Templates", Me, "TemplateEditor", "")
+            prop.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
+            prop.Property.Tag = PropertyTagEnumeration.DocumentRefresh
+            prop.Property.Comment = "Opens the problem templates editor."
+
             prop = propGrid.AppendProperty(initial, 3, _
                        "Round Prices To", Me, "RoundPrices", "")
             prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
@@ -322,6 +357,8 @@ Namespace Money
             LoadShoppingProblems()
 
             LoadShoppingItems()
+
+            LoadTemplates()
 
             ' A Nothing result falls back to the built-in default names.
             _problemNames = WordProblems.ProblemUtilities.LoadNames( _
@@ -404,6 +441,52 @@ Namespace Money
 
             If ShoppingItems.Count = 0 Then
                 _shoppingItems = ShoppingUtilities.GetDefaultShoppingItems()
+            End If
+
+        End Sub
+
+        Private Sub LoadTemplates()
+
+            ' As in Wages: a missing path, an unreadable file, a file of another type, or a file
+            ' with no templates all fall back to the default templates.
+            Dim filePath As String = FileUtilities.VerifyFilePath(FormWorkspace.AppSettings.TemplatesShoppingFilePath)
+            If filePath = String.Empty Then
+                _problemTemplates = ShoppingUtilities.GetDefaultTemplates()
+                Exit Sub
+            End If
+
+            Dim document As Xml.XmlDocument = XmlUtilities.GetNewXmlDocumentForRead(filePath)
+            If document Is Nothing Then
+                _problemTemplates = ShoppingUtilities.GetDefaultTemplates()
+                FormWorkspace.AppSettings.TemplatesShoppingFilePath = String.Empty
+                Exit Sub
+            End If
+
+            Dim navigator As Xml.XPath.XPathNavigator = document.CreateNavigator
+            If Not XmlUtilities.DataFileTypeIsMatch(navigator, "ShoppingProblemTemplates") Then
+                _problemTemplates = ShoppingUtilities.GetDefaultTemplates()
+                FormWorkspace.AppSettings.TemplatesShoppingFilePath = String.Empty
+                Exit Sub
+            End If
+
+            Dim iterator As Xml.XPath.XPathNodeIterator = _
+               navigator.SelectDescendants("Templates", "http://www.zallalor.com", True)
+            iterator.MoveNext()
+            iterator = iterator.Current.SelectChildren(Xml.XPath.XPathNodeType.Element)
+
+            ' Attributes by name, as ShoppingTemplateEditor.SaveCollection writes them.
+            Dim isActive As Boolean
+            Dim solveFor As Integer
+            While iterator.MoveNext
+                Dim template As New ShoppingProblemTemplate
+                If Boolean.TryParse(iterator.Current.GetAttribute("active", String.Empty), isActive) Then template.Active = isActive
+                If Integer.TryParse(iterator.Current.GetAttribute("solveFor", String.Empty), solveFor) Then template.SolveFor = solveFor
+                template.Text = iterator.Current.GetAttribute("text", String.Empty)
+                ProblemTemplates.Add(template)
+            End While
+
+            If ProblemTemplates.Count = 0 Then
+                _problemTemplates = ShoppingUtilities.GetDefaultTemplates()
             End If
 
         End Sub
@@ -536,9 +619,15 @@ Namespace Money
             itemsLow = Utilities.CheckMinValue(itemsLow, itemsHigh)
             quantityLow = Utilities.CheckMinValue(quantityLow, quantityHigh)
 
-            ' With no problem selected, the first entry of Problems is used, so the random draw
-            ' below never indexes an empty list.
-            If ActiveProblems.Count = 0 Then ActiveProblems.Add(CType(Problems(0).Clone, ShoppingProblem))
+            ' The active templates are drawn with the active problems.
+            Dim activeTemplates As New TCollection(Of ShoppingProblemTemplate)
+            For Each template As ShoppingProblemTemplate In ProblemTemplates
+                If template.Active Then activeTemplates.Add(CType(template.Clone, ShoppingProblemTemplate))
+            Next
+
+            ' With no problem or template selected, the first entry of Problems is used, so the
+            ' random draw below never indexes an empty list.
+            If ActiveProblems.Count = 0 AndAlso activeTemplates.Count = 0 Then ActiveProblems.Add(CType(Problems(0).Clone, ShoppingProblem))
 
             ' A fallback shopper keeps the name lookup below from indexing an empty list. It is
             ' added only to ActiveNames, not to ProblemNames, so it is never saved.
@@ -576,9 +665,17 @@ Namespace Money
                 Do
                     valueSet = New ShoppingProblemsValueSet
 
-                    rand = Utilities.GetRandomInteger(0, ActiveProblems.Count)
+                    rand = Utilities.GetRandomInteger(0, ActiveProblems.Count + activeTemplates.Count)
 
-                    valueSet.ProblemIndex = ActiveProblems(rand).Index
+                    If rand < ActiveProblems.Count Then
+                        valueSet.ProblemIndex = ActiveProblems(rand).Index
+                    Else
+                        ' A template keeps kind 1000, which takes no name from the index below;
+                        ' its shopper is drawn here.
+                        valueSet.ProblemTemplate = activeTemplates(rand - ActiveProblems.Count).Text
+                        valueSet.SolveFor = activeTemplates(rand - ActiveProblems.Count).SolveFor
+                        valueSet.ProblemName = CType(ActiveNames(Utilities.GetRandomInteger(0, ActiveNames.Count)).Clone, ProblemName)
+                    End If
 
                     ' Problem types 1000, 1005, 1008 and 1011 are built without a shopper name;
                     ' every other type takes the next entry of the shuffled name index.
@@ -598,11 +695,16 @@ Namespace Money
                     valueSet.SalesTaxRate = salesTax
                     valueSet.DiscountRate = discountRate
 
-                    selectedItems = GetShoppingItems(itemsLow, itemsHigh, quantityLow, quantityHigh)
+                    If valueSet.ProblemTemplate = String.Empty Then
+                        selectedItems = GetShoppingItems(itemsLow, itemsHigh, quantityLow, quantityHigh)
+                    Else
+                        ' A template takes one item for each of its <si> tags.
+                        Dim tags As Integer = System.Text.RegularExpressions.Regex.Matches(valueSet.ProblemTemplate, "<si>").Count
+                        selectedItems = GetShoppingItems(tags, tags, quantityLow, quantityHigh)
+                    End If
 
                     If selectedItems IsNot Nothing AndAlso selectedItems.Count <> 0 Then
-                        valueSet.AddItems(GetShoppingItems(itemsLow, itemsHigh, _
-                                            quantityLow, quantityHigh))
+                        valueSet.AddItems(selectedItems)
                     End If
 
                     valueSet.CalculateSolution()
@@ -676,12 +778,13 @@ Namespace Money
         End Function
 
         ''' <summary>
-        ''' Two sets match only when both the problem type and the solution are equal; different
-        ''' items or names with the same answer still count as a duplicate.
+        ''' Two sets match only when the problem type, the template and the solution are equal;
+        ''' different items or names with the same answer still count as a duplicate.
         ''' </summary>
         Private Function IsDuplicate(ByVal valueSet As ShoppingProblemsValueSet) As Boolean
             For i As Integer = 0 To ValueSets.Count - 1
                 If ValueSets(i).ProblemIndex = valueSet.ProblemIndex And _
+                   ValueSets(i).ProblemTemplate = valueSet.ProblemTemplate And _
                    ValueSets(i).ProblemSolution = valueSet.ProblemSolution Then
                     Return True
                 End If
@@ -1068,6 +1171,23 @@ Namespace Money
                 ' Keeps the answer bank entry at this exercise's index in step with the edited
                 ' solution.
                 AnswerBank.ChangeAnswerBank(problemExercise.ExerciseIndex, problemExercise.AcquireFormattedSolution)
+                Return True
+            End If
+
+        End Function
+
+        ''' <summary>
+        ''' The templates editor button; other ids go to the base set.
+        ''' </summary>
+        Public Overrides Function EditItem(ByVal propertyId As PropertyIdEnumeration) As Boolean
+
+            If propertyId <> ButtonEditTemplates Then Return MyBase.EditItem(propertyId)
+
+            ' The editor works on a copy, so Cancel leaves the templates untouched.
+            Dim editor As New ShoppingTemplateEditor(CType(ProblemTemplates.Clone, TCollection(Of ShoppingProblemTemplate)))
+            If editor.ShowDialog = DialogResult.OK Then
+                _problemTemplates = CType(editor.ProblemTemplates.Clone, TCollection(Of ShoppingProblemTemplate))
+                ExerciseSetGenerate()
                 Return True
             End If
 

@@ -1,4 +1,5 @@
 Imports System.Globalization
+Imports System.Text.RegularExpressions
 Imports System.Xml
 Imports System.Xml.XPath
 Imports ZallaLor.MathResourceStudio5.MyCollections
@@ -78,6 +79,33 @@ Public Class ShoppingProblemsValueSet
         Get
             Return _items
         End Get
+    End Property
+
+    Private _problemTemplate As String = String.Empty
+    ''' <summary>
+    ''' The text of a problem template from the templates editor, with its tags; empty for the
+    ''' problem kinds of ProblemIndex.
+    ''' </summary>
+    Public Property ProblemTemplate() As String
+        Get
+            Return _problemTemplate
+        End Get
+        Set(ByVal value As String)
+            _problemTemplate = value
+        End Set
+    End Property
+
+    Private _solveFor As Integer
+    ''' <summary>
+    ''' What the template asks for, a ShoppingProblemTemplate.SolveForType.
+    ''' </summary>
+    Public Property SolveFor() As Integer
+        Get
+            Return _solveFor
+        End Get
+        Set(ByVal value As Integer)
+            _solveFor = value
+        End Set
     End Property
 
     Private _amountPaid As Decimal
@@ -194,6 +222,19 @@ Public Class ShoppingProblemsValueSet
             Case Else
                 ProblemText = "What is the total cost of " & x & "?"
         End Select
+
+        If ProblemTemplate <> String.Empty Then
+            ' Each <si> tag takes the next item, and the name tags the shopper.
+            ProblemText = ProblemTemplate
+            For Each item As ShoppingItem In Items
+                ProblemText = New Regex("<si>").Replace(ProblemText, item.ItemString, 1)
+            Next
+            ProblemText = StringUtilities.CapitalizeText(Regex.Replace(ProblemText, "<n[mf]?>", n))
+            Select Case SolveFor
+                Case ShoppingProblemTemplate.SolveForType.TotalCost
+                    answer = total
+            End Select
+        End If
 
         ProblemSolution = ShoppingUtilities.ToCurrencyString(answer)
     End Sub

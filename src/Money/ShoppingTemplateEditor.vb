@@ -24,7 +24,7 @@ Public Class ShoppingTemplateEditor
         ' When the stored path does not verify, m_filePath stays empty and the first Save turns
         ' into a Save As.
         If path <> String.Empty Then
-            MyBase.Text = "Wages Problem Templates:  " & path
+            MyBase.Text = "Shopping Problem Templates:  " & path
             m_filePath = path
         End If
 
@@ -322,7 +322,7 @@ Public Class ShoppingTemplateEditor
 
         'update the windows title bar
         m_filePath = String.Empty
-        MyBase.Text = "Wages Problem Templates"
+        MyBase.Text = "Shopping Problem Templates"
 
         m_blockGridEvents = False
         MyBase.Cursor = Cursors.Default
@@ -338,7 +338,7 @@ Public Class ShoppingTemplateEditor
         Dim fd As New OpenFileDialog
         fd.ValidateNames = True
         fd.InitialDirectory = FileUtilities.AcquireDataDirectory
-        fd.Filter = "Wages Template Collection (*.xml)|*.xml"
+        fd.Filter = "Shopping Template Collection (*.xml)|*.xml"
 
         'show the dialog
         Dim dr As DialogResult = fd.ShowDialog
@@ -368,7 +368,7 @@ Public Class ShoppingTemplateEditor
             'save path
             m_filePath = filePath
             'display the path on the windows title bar
-            MyBase.Text = "Wages Problem Templates: " & filePath
+            MyBase.Text = "Shopping Problem Templates: " & filePath
         End If
         m_blockGridEvents = False
         MyBase.Cursor = Cursors.Default
@@ -513,8 +513,8 @@ Public Class ShoppingTemplateEditor
         fd.ValidateNames = True
         fd.OverwritePrompt = True
         fd.DefaultExt = ".xml"
-        fd.FileName = "wages problem templates"
-        fd.Filter = "Wages Templates Collection (*.xml)|*.xml"
+        fd.FileName = "shopping problem templates"
+        fd.Filter = "Shopping Templates Collection (*.xml)|*.xml"
         fd.InitialDirectory = FileUtilities.AcquireDataDirectory
 
         'show the save file dialog
@@ -536,7 +536,7 @@ Public Class ShoppingTemplateEditor
         'save the document
         If SaveCollection(m_filePath) = True Then
             'update the windows title bar
-            Me.Text = "Wages Problem Templates: " & m_filePath
+            Me.Text = "Shopping Problem Templates: " & m_filePath
 
             'set the default path for the next windows session
             FormWorkspace.AppSettings.TemplatesShoppingFilePath = m_filePath
