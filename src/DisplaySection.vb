@@ -90,12 +90,15 @@ Public Class DisplaySection
     End Sub
 
     ''' <summary>
-    ''' Reads OkToPrintForLimited from a new instance of the class, once per class.
+    ''' Reads OkToPrintForLimited from a new instance of the class, once per class. A constructor
+    ''' that takes arguments (such as the epigraph's template flag) gets their default values.
     ''' </summary>
     Private Shared Function ClassPrintsUnmarked(ByVal elementType As Type) As Boolean
         Dim flag As Boolean
         If Not ClassPrintFlags.TryGetValue(elementType, flag) Then
-            Using sample As DocData.Element = DirectCast(Activator.CreateInstance(elementType), DocData.Element)
+            Dim constructor As Reflection.ConstructorInfo = elementType.GetConstructors()(0)
+            Dim arguments() As Object = constructor.GetParameters().Select(Function(p) If(p.ParameterType.IsValueType, Activator.CreateInstance(p.ParameterType), Nothing)).ToArray()
+            Using sample As DocData.Element = DirectCast(constructor.Invoke(arguments), DocData.Element)
                 flag = sample.OkToPrintForLimited
             End Using
             ClassPrintFlags.Add(elementType, flag)

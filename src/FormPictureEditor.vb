@@ -65,7 +65,7 @@ Public Class FormPictureEditor
     End Sub
     Private Sub FormPictureEditor_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         ' Handle situation where user has copied an image to the Clipboard while the Picture Editor was not open.
-        Dim iData As IDataObject = Clipboard.GetDataObject()
+        Dim iData As IDataObject = If(Clipboard.GetDataObject(), New DataObject()) ' Nothing when the clipboard is empty under Mono
         ' Paste is enabled here for a copied image file as well as for a metafile or bitmap on the
         ' clipboard.
         If iData.GetDataPresent(DataFormats.FileDrop) Then
@@ -818,7 +818,7 @@ Public Class FormPictureEditor
                 ButtonItemIncreaseSize.Enabled = False
             End If
         End If
-        Dim iData As IDataObject = Clipboard.GetDataObject()
+        Dim iData As IDataObject = If(Clipboard.GetDataObject(), New DataObject()) ' Nothing when the clipboard is empty under Mono
         ' This check sees only a metafile or bitmap on the clipboard, not copied files.
         If iData.GetDataPresent(DataFormats.EnhancedMetafile) = True OrElse Clipboard.ContainsImage Then
             ButtonItemPaste.Enabled = True

@@ -104,7 +104,8 @@ Public Module Utilities
     ''' <summary>
     ''' A full copy made by serializing and deserializing, used for PrinterSettings and
     ''' PageSettings. Where the runtime cannot serialize the object (Mono's PrinterSettings), the
-    ''' object's own Clone is used instead.
+    ''' object's own Clone is used instead, and every public settable property is copied onto it,
+    ''' since Mono's Clone drops some of them (copies, page range).
     ''' </summary>
     Public Function DeepClone(ByVal obj As Object) As Object
         If obj Is Nothing Then Return Nothing
@@ -115,7 +116,13 @@ Public Module Utilities
             Catch ex As Runtime.Serialization.SerializationException
                 Dim cloneable As ICloneable = TryCast(obj, ICloneable)
                 If cloneable Is Nothing Then Throw
-                Return cloneable.Clone()
+                Dim copy As Object = cloneable.Clone()
+                For Each member As Reflection.PropertyInfo In obj.GetType().GetProperties()
+                    If member.CanRead AndAlso member.CanWrite AndAlso member.GetIndexParameters().Length = 0 Then
+                        member.SetValue(copy, member.GetValue(obj, Nothing), Nothing)
+                    End If
+                Next
+                Return copy
             End Try
             stream.Position = 0
             Return formatter.Deserialize(stream)

@@ -210,6 +210,8 @@ Namespace DevComponents.DotNetBar
         Private m_orientation As eOrientation
 
         Public Sub New()
+            ' The print dialog's designer gives its item panels a transparent background.
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             m_strip = New ItemStrip() With {.Dock = DockStyle.Fill, .LayoutStyle = ToolStripLayoutStyle.Flow}
             m_strip.BackgroundStyle = BackgroundStyle
             Controls.Add(m_strip)
