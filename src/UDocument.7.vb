@@ -425,9 +425,9 @@ Partial Public Class UDocument
                 'Set the PrintController property to StandardPrintController.
                 'This will turn off the print dialog box that is usually popped up by PrintDocument object has it is printing.
                 MyPrintDocument.PrintController = New StandardPrintController()
-                'Set the OriginAtMargins property to True
-                'If the property is set to true, measurements will be relative to the margins of the page instead of the absolute coordinates of the page.
-                MyPrintDocument.OriginAtMargins = True
+                'Set the OriginAtMargins property to False (Mono ignores it)
+                'Page coordinates include the margins, so they are drawn from the printable area's corner (see MyPrintDocumentPrintPage).
+                MyPrintDocument.OriginAtMargins = False
 
                 'here we set up the form so the user can see if the document will be more than one page
                 'or is multi page document so the user can select whether to print even pages, odd pages, or all pages

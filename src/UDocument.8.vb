@@ -38,8 +38,16 @@ Partial Public Class UDocument
     ''' </summary>
     Private Sub MyPrintDocumentPrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles MyPrintDocument.PrintPage
 
-        Dim l As Integer = e.PageSettings.Margins.Left
-        Dim t As Integer = e.PageSettings.Margins.Top
+        ' Page coordinates include the margins and the origin is the corner of the printable area,
+        ' so the offsets are the hard margins (0 under Mono, whose origin is the paper's corner).
+        Dim l As Integer = CInt(e.PageSettings.HardMarginX)
+        Dim t As Integer = CInt(e.PageSettings.HardMarginY)
+        ' Points scaled by 0.72 are the 1/100 inch of Display units; Mono then also draws text at
+        ' its true size, where in Display units it draws text 100/72 too large. Mono hands every
+        ' page the same Graphics, so the scale is set afresh rather than added.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ResetTransform()
+        e.Graphics.ScaleTransform(0.72F, 0.72F)
 
         Try
             DocumentPages.Pages(m_printPageCount).Draw(e.Graphics, l, t, 1, m_printKey, True)

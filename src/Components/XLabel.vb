@@ -353,6 +353,7 @@ Namespace Components
       Dim clonedStringFormat As StringFormat = CType(myStringFormat.Clone(), StringFormat)
       clonedStringFormat.Alignment = Alignment
       clonedStringFormat.LineAlignment = LineAlignment
+      KeepMeasuredLineWhole(clonedStringFormat)
       graphics.DrawString(Text, myFont, solidBrush, rectangle, clonedStringFormat)
 
       ' The answer mark fills the text rectangle, so it is an ellipse unless Width equals Height.
@@ -442,6 +443,7 @@ Namespace Components
         Dim clonedStringFormat As StringFormat = CType(myStringFormat.Clone(), StringFormat)
         clonedStringFormat.Alignment = Me.Alignment
         clonedStringFormat.LineAlignment = Me.LineAlignment
+        KeepMeasuredLineWhole(clonedStringFormat)
         graphics.DrawString(Text, myFont, solidBrush, rectangle, clonedStringFormat)
         myFont.Dispose()
       End If
@@ -487,6 +489,7 @@ Namespace Components
       Dim clonedStringFormat As StringFormat = CType(myStringFormat.Clone(), StringFormat)
       clonedStringFormat.Alignment = Alignment
       clonedStringFormat.LineAlignment = LineAlignment
+      KeepMeasuredLineWhole(clonedStringFormat)
       graphics.DrawString(Text, myFont, solidBrush, rectangle, clonedStringFormat)
 
       solidBrush.Dispose()
@@ -540,6 +543,7 @@ Namespace Components
       Dim clonedStringFormat As StringFormat = CType(myStringFormat.Clone(), StringFormat)
       clonedStringFormat.Alignment = Alignment
       clonedStringFormat.LineAlignment = LineAlignment
+      KeepMeasuredLineWhole(clonedStringFormat)
 
       ' On the student sheet the text is drawn with a transparent brush. It still takes its place,
       ' but it cannot be seen.
@@ -588,6 +592,18 @@ Namespace Components
 
       solidBrush.Dispose()
       myFont.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Text that was measured to fit Width on one line is drawn on one line. Drawn at a zoom, its
+    ''' glyph widths are rounded to whole pixels of the zoomed font and can come out a pixel wider
+    ''' than Width * zoom, which would wrap "of" to "o". Longer text still wraps at the width.
+    ''' </summary>
+    Private Sub KeepMeasuredLineWhole(ByVal format As StringFormat)
+      If Font Is Nothing OrElse String.IsNullOrEmpty(Text) Then Exit Sub
+      If Utilities.GetStringWidthNoBuffer(Text, Font) <= Width Then
+        format.FormatFlags = format.FormatFlags Or StringFormatFlags.NoWrap
+      End If
     End Sub
 #End Region
 
