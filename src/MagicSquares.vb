@@ -201,9 +201,11 @@ Public Class MagicSquares
     ''' </summary>
     ''' <remarks></remarks>
     Public Overrides Sub SetupAfterOpen(ByVal width As Integer)  ' Used for iFolder
-        ' No GenerateNewData here. The squares come from ReadElement and are kept, and only the
-        ' solutions, clues, exercises and layout are rebuilt from them.
-        SetSolutions()
+        ' No GenerateNewData here. The squares and their clues come from ReadElement and are kept,
+        ' and only the solutions, exercises and layout are rebuilt from them.
+        For Each valueSet As MagicSquaresValueSet In Me.ValueSets
+            valueSet.CalculateSolution()
+        Next
         CreateExercises()
         CreateStructure()
         RefreshStructure()

@@ -101,9 +101,10 @@ Public Class MagicSquaresValueSet
                 ' Write start number element
                 writer.WriteStartElement("number")
 
-                ' Invariant culture so the file reads back the same under any locale. Hint flags
-                ' and MagicNumber are not written.
+                ' Invariant culture so the file reads back the same under any locale. MagicNumber is
+                ' not written; the hint flag is, so a reopened square shows the same clues.
                 writer.WriteAttributeString("value", Numbers.Item(i).Value.ToString(System.Globalization.CultureInfo.InvariantCulture))
+                writer.WriteAttributeString("isHint", CStr(Numbers.Item(i).IsHint))
 
                 ' Write close number element
                 writer.WriteEndElement()
@@ -132,6 +133,7 @@ Public Class MagicSquaresValueSet
                 Dim number As MagicSquaresNumber = New MagicSquaresNumber
 
                 ' Get the number from the attribute 
+                number.IsHint = (iterator.Current.GetAttribute("isHint", String.Empty) = "True")
                 iterator.Current.MoveToFirstAttribute()
                 number.Value = MyMath.Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
                 ' Appended rather than replacing, so reading into a set that already has numbers

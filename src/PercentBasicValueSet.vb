@@ -179,7 +179,7 @@ Public Class PercentBasicValueSet
             Me.Percent = MyMath.Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
 
             iterator.Current.MoveToNextAttribute()
-            Me.Solution = MyMath.Utilities.IntegerStringToInvariantInteger(iterator.Current.Value)
+            Me.Solution = CDbl(MyMath.Utilities.DecimalStringToInvariantDecimal(iterator.Current.Value))
 
             iterator.Current.MoveToNextAttribute()
             Me.Currency = CBool(iterator.Current.Value)

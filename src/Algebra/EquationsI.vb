@@ -680,6 +680,8 @@ NextTry:
             Dim exerciseItem As EquationsIExercise
             For Each expression As EquationsExpression In Expressions
                 exerciseItem = New EquationsIExercise(expression)
+                ' The answer bank and EditItem find the exercise by this index.
+                exerciseItem.ExerciseIndex = Items.Count
                 Items.Add(exerciseItem)
             Next
         End Sub

@@ -345,9 +345,7 @@ Public Class NumberProblems
 
 #Region "Open or Read into"
 	Public Overrides Sub SetupAfterOpen(ByVal width As Integer)
-		' Solutions are recalculated from the loaded value sets before exercises are built from
-		' them.
-		SetSolutions()
+		' Text and solution come from the file: recalculating would draw new random wording.
 		CreateExercises()
 		CreateStructure()
 		RefreshStructure()

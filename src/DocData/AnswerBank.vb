@@ -564,7 +564,7 @@ Public Class AnswerBank
         End If
         Dim tempItem As Items.AnswerBankItem
         If writer IsNot Nothing Then
-            writer.WriteStartElement("AnswerBank")
+            writer.WriteStartElement("AnswerBank", "http://www.zallalor.com")
             writer = XmlUtilities.WriteProperties(writer, Me, "General")
             writer = Border.WriteProperties(writer)
             writer = Padding.WriteProperties(writer)

@@ -234,8 +234,9 @@ Public Class EquivalentFractionsValueSet
     End Sub
 
     ''' <summary>
-    ''' Reads the attributes by position in the order cardinal number, numerator, denominator,
-    ''' hidden numerator, hidden denominator. CBool needs the last two to be Boolean text.
+    ''' Reads the attributes by position in the order Fraction.WriteXml writes them: cardinal number,
+    ''' numerator, denominator, hidden denominator, hidden numerator. CBool needs the last two to be
+    ''' Boolean text.
     ''' </summary>
     Private Shared Function ReadFraction(ByVal iterator As XPathNodeIterator) As Fraction
         ' Load fraction from XML
@@ -246,9 +247,9 @@ Public Class EquivalentFractionsValueSet
         iterator.Current.MoveToNextAttribute()
         Dim denominator As Integer = IntegerStringToInvariantInteger(iterator.Current.Value)
         iterator.Current.MoveToNextAttribute()
-        Dim hiddenNumerator As Boolean = CBool(iterator.Current.Value)
-        iterator.Current.MoveToNextAttribute()
         Dim hiddenDenominator As Boolean = CBool(iterator.Current.Value)
+        iterator.Current.MoveToNextAttribute()
+        Dim hiddenNumerator As Boolean = CBool(iterator.Current.Value)
 
         ' Return the newly created fraction
         iterator.Current.MoveToParent()

@@ -404,8 +404,8 @@ Namespace Fractions
                 Fraction = New Fraction()            'this is the fraction tool fraction'
                 Fraction.ReadXml(iterator)
 
-                ReducedFraction = New Fraction()            'this is the reduced fraction (in lowest terms)'
-                ReducedFraction.ReadXml(iterator)
+                ' The reduced fraction is not stored; it is worked out again from Fraction.
+                CalculateSolution()
             End If
         End Sub
 

@@ -28,11 +28,13 @@ Public Class MixedToImproperValueSet
 
 
     ''' <summary>
-    ''' Only the mixed number is written; MixedToImproper is not saved.
+    ''' The mixed number is written with its direction as an attribute, so a reopened set asks
+    ''' the same way.
     ''' </summary>
     Public Function WriteXml(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
         If Not writer Is Nothing Then
             writer.WriteStartElement("valueSet")
+            writer.WriteAttributeString("mixedToImproper", CStr(Me.MixedToImproper))
             writer = Me.MixedNumber.WriteXml(writer)
             writer.WriteEndElement()
         End If
@@ -40,11 +42,12 @@ Public Class MixedToImproperValueSet
     End Function
 
     ''' <summary>
-    ''' Only the first child element is read, and MixedToImproper is not read here. A null iterator
-    ''' leaves the set unchanged.
+    ''' Only the first child element is read; MixedToImproper comes from the valueSet's attribute
+    ''' (False when absent). A null iterator leaves the set unchanged.
     ''' </summary>
     Public Sub ReadXml(ByVal iterator As XPathNodeIterator)
         If Not iterator Is Nothing Then
+            Me.MixedToImproper = (iterator.Current.GetAttribute("mixedToImproper", String.Empty) = "True")
             Dim childIterator As XPathNodeIterator = iterator.Current.SelectChildren(XPathNodeType.Element)
             childIterator.MoveNext()
             Me.MixedNumber = ReadFraction(childIterator)

@@ -311,6 +311,9 @@ Public Class PerimeterArea : Inherits DocData.ExerciseSet
         SetMeasurementUnits()
         CreateExercises()
         CreateStructure()
+        ' The answers carry the unit text only once the structure is refreshed; the answer bank
+        ' copies them.
+        RefreshStructure()
 
         MyBase.ExerciseSetGenerate()
 
@@ -347,6 +350,7 @@ Public Class PerimeterArea : Inherits DocData.ExerciseSet
 
         SetTask()
         SetMeasurementUnits()
+        RefreshStructure()
 
         MyBase.ExerciseSetUpdate()
 

@@ -119,9 +119,9 @@ Namespace Items
             If exercise Is Nothing Then
                 Throw New ArgumentNullException("exercise")
             Else
-                ' Copies the exercise's Index into ExerciseIndex.
+                ' Copies the exercise's ExerciseIndex, the key that Open and ChangeAnswerBank use.
                 ItemType = Enumerations.ItemTypeEnumeration.AnswerBank
-                Me.ExerciseIndex = exercise.Index
+                Me.ExerciseIndex = exercise.ExerciseIndex
                 Me.ItemNumber = itemNumber
                 ' The solutions are captured once. Later changes to the exercise show only after
                 ' Open or ChangeAnswer.

@@ -692,7 +692,7 @@ Namespace MakeABarGraph
                 Dim myCellHeight As Single = Me.Height * zoom
                 Dim myCellBox As New RectangleF(myCellLeft, myCellTop, myCellWidth, myCellHeight)
                 ' White is treated as no fill, so only non-white backgrounds are painted.
-                If Me.BackgroundColor <> Color.White Then
+                If Me.BackgroundColor.ToArgb() <> Color.White.ToArgb() Then
                     myBackgroundBrush = New System.Drawing.SolidBrush(Me.BackgroundColor)
                     graphics.FillRectangle(myBackgroundBrush, myCellBox)
                 End If

@@ -290,7 +290,7 @@ Namespace MakeALineGraph
                     Dim myRect As New RectangleF(CSng(Me.Left * zoom - offsetLeft), CSng(Me.Top * zoom - offsetTop), CSng(Me.Width * zoom), CSng(Me.Height * zoom))
                     ' Header cells get the header colour; cells left white are not filled, so
                     ' anything underneath shows through.
-                    If Me.BackgroundColor <> Color.White Then
+                    If Me.BackgroundColor.ToArgb() <> Color.White.ToArgb() Then
                         bgBrush = New SolidBrush(Me.BackgroundColor)
                         graphics.FillRectangle(bgBrush, myRect)
                     End If

@@ -672,7 +672,7 @@ Namespace Puzzles
 		''' </summary>
 		Public Sub Refresh(ByVal font As Font, ByVal color As Color, ByVal keyColor As Color, ByVal cellSize As Integer, ByVal valueSet As SecretTrailsValueSet)
 			MyColor = color
-			KeyColor = keyColor
+			Me.KeyColor = keyColor
 			For i As Integer = 0 To valueSet.Values.Count - 1
 				_cells(i).Text = MathResourceStudio5.MyMath.Utilities.NumberToCurrentCultureFormat(valueSet.Values(i))
 			Next

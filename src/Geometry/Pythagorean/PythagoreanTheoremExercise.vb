@@ -37,8 +37,8 @@ Public Class PythagoreanTheoremExercise
 #Region "Set Values"
 
     Private Sub UpdateValues()
-        ' Picks the orientation at random: 0 gives the plain triangle and 1 the mirrored one.
-        Dim int As Integer = MyMath.Utilities.GetRandomInteger(0, 2)
+        ' The value set holds the orientation: 0 gives the plain triangle and 1 the mirrored one.
+        Dim int As Integer = If(_valueSet.Flipped, 1, 0)
 
         Select Case int
             Case 0 : _shape = New ShapeTriangleRight

@@ -63,8 +63,15 @@ Namespace Geometry.Pythagorean
       End Set
     End Property
 
+    ''' <summary>
+    ''' True draws the mirrored triangle; kept here so the exercise is drawn the same way after
+    ''' reopening.
+    ''' </summary>
+    Public Property Flipped As Boolean
+
     Public Sub New()
       _measurementUnit = String.Empty
+      Flipped = (GetRandomInteger(0, 2) = 1)
       ' Each new value set picks its hidden side at random. SetValues reads 0, 1 and 2 as base,
       ' side and hypotenuse, and masks no side for any other value.
       _missingSide = GetRandomInteger(0, 3)
@@ -81,6 +88,7 @@ Namespace Geometry.Pythagorean
         writer.WriteAttributeString("shapeHeight", ShapeHeight.ToString(CultureInfo.InvariantCulture))
         writer.WriteAttributeString("valuesAdjustment", ValuesAdjustment.ToString(CultureInfo.InvariantCulture))
         writer.WriteAttributeString("missingSide", MissingSide.ToString(CultureInfo.InvariantCulture))
+        writer.WriteAttributeString("flipped", CStr(Flipped))
         writer.WriteEndElement()
       End If
       Return writer
@@ -89,7 +97,8 @@ Namespace Geometry.Pythagorean
     Public Sub ReadXml(ByVal iterator As XPathNodeIterator)
       If iterator Is Nothing = False Then
         ' Attributes are taken by position, not by name, in the order WriteXml writes them: width,
-        ' height, adjustment, missing side.
+        ' height, adjustment, missing side. Flipped is read by name (False when absent).
+        Flipped = (iterator.Current.GetAttribute("flipped", String.Empty) = "True")
         iterator.Current.MoveToFirstAttribute()
         ShapeWidth = IntegerStringToInvariantInteger(iterator.Current.Value)
         iterator.Current.MoveToNextAttribute()
