@@ -244,6 +244,15 @@ Namespace Keyoti.RapidSpell
             If Speller IsNot Nothing Then Recheck()
         End Sub
 
+        ''' <summary>
+        ''' Mono's TextBox keeps a built-in ContextMenu that shows in place of a ContextMenuStrip;
+        ''' a box given a strip drops it (its getter hides it, so it reads Nothing).
+        ''' </summary>
+        Protected Overrides Sub OnContextMenuStripChanged(ByVal e As EventArgs)
+            MyBase.OnContextMenuStripChanged(e)
+            If ContextMenuStrip IsNot Nothing AndAlso ContextMenu Is Nothing Then ContextMenu = Nothing
+        End Sub
+
         Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
             MyBase.OnGotFocus(e)
             If Speller IsNot Nothing Then Speller.Attach(Me)
