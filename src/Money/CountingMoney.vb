@@ -338,6 +338,8 @@ Namespace Money
             ' else propagates to the caller.
             Try
                 iFiles = iFolder.GetFiles("*.jpg")
+                ' Reverse pictures pair with obverse ones by order, so list them by name on every system.
+                Array.Sort(iFiles, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
             Catch ex As Security.SecurityException
                 Utilities.ShowWarningMessage("Money image could not be accessed. Details: " & ex.Message)
                 Return False
