@@ -1,6 +1,4 @@
 Imports VisualHint.SmartPropertyGrid
-Imports System.Xml
-Imports System.Xml.XPath
 
 ''' <summary>
 ''' Doubles: each exercise adds a number to itself (n + n), so both numbers of its group are equal.
@@ -78,69 +76,12 @@ Public Class BasicAdditionDoubles
         If DuplicateCount > 0 Then ShowDuplicates = True
     End Sub
 
-    ''' <summary>
-    ''' ExerciseIndex equals the group's position, which EditItem uses as the answer bank index.
-    ''' </summary>
     Public Overrides Sub CreateExercises()
-        Items.Clear()
-        For i As Integer = 0 To NumberSet.Groups.Count - 1
-            Dim exercise As New BasicAdditionDoublesExercise(NumberSet.Groups(i))
-            exercise.CalculateSolution()
-            exercise.ExerciseIndex = i
-            Items.Add(exercise)
-        Next
+        CreateExercises(Function(group) New BasicAdditionDoublesExercise(group))
     End Sub
 
-    Public Overrides Function WriteElement(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer.WriteStartElement(ElementName, "http://www.zallalor.com")
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Addend, "Addend")
-        XmlUtilities.WriteProperties(writer, LimitSums, "LimitSums")
-        writer = MyBase.WriteElement(writer)
-        writer = BasicOperationsSupport.WriteExercises(writer, Me)
-        writer.WriteEndElement()
-        Return writer
-    End Function
-
-    Public Overrides Function WriteOptions(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Addend, "Addend")
-        XmlUtilities.WriteProperties(writer, LimitSums, "LimitSums")
-        writer = MyBase.WriteOptions(writer)
-        Return writer
-    End Function
-
-    Public Overrides Sub ReadElement(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Addend, "Addend", "Addend1Properties")
-        XmlUtilities.ReadProperties(iterator, LimitSums, "LimitSums", "BasicAdditionDoublesLimitSums")
-        MyBase.ReadElement(iterator)
-        BasicOperationsSupport.ReadExercises(iterator, Me)
-    End Sub
-
-    Public Overrides Sub ReadOptions(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Addend, "Addend", "Addend1Properties")
-        XmlUtilities.ReadProperties(iterator, LimitSums, "LimitSums", "BasicAdditionDoublesLimitSums")
-        MyBase.ReadOptions(iterator)
-    End Sub
-
-    Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
-        If item Is Nothing OrElse item.ItemType <> Enumerations.ItemTypeEnumeration.Exercise Then Return False
-
-        Dim exercise As BasicAdditionDoublesExercise = TryCast(item, BasicAdditionDoublesExercise)
-        If exercise Is Nothing OrElse Not exercise.Edit() Then Return False
-
-        AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.AcquireFormattedSolution())
-        Return True
+    Protected Overrides Function AcquireSettings() As KeyValuePair(Of String, Object)()
+        Return {New KeyValuePair(Of String, Object)("Addend", Addend), New KeyValuePair(Of String, Object)("LimitSums", LimitSums)}
     End Function
 
     Public Overrides Function Clone() As Object

@@ -1,6 +1,4 @@
 Imports VisualHint.SmartPropertyGrid
-Imports System.Xml
-Imports System.Xml.XPath
 
 ''' <summary>
 ''' Addition with regrouping: addend 1 (index 0 of its number group) plus addend 2 (index 1), drawn
@@ -63,69 +61,12 @@ Public Class BasicAdditionRegrouping
         If DuplicateCount > 0 Then ShowDuplicates = True
     End Sub
 
-    ''' <summary>
-    ''' ExerciseIndex equals the group's position, which EditItem uses as the answer bank index.
-    ''' </summary>
     Public Overrides Sub CreateExercises()
-        Items.Clear()
-        For i As Integer = 0 To NumberSet.Groups.Count - 1
-            Dim exercise As New BasicAdditionExercise(NumberSet.Groups(i))
-            exercise.CalculateSolution()
-            exercise.ExerciseIndex = i
-            Items.Add(exercise)
-        Next
+        CreateExercises(Function(group) New BasicAdditionExercise(group))
     End Sub
 
-    Public Overrides Function WriteElement(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer.WriteStartElement(ElementName, "http://www.zallalor.com")
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Addend1, "Addend1")
-        XmlUtilities.WriteProperties(writer, Addend2, "Addend2")
-        writer = MyBase.WriteElement(writer)
-        writer = BasicOperationsSupport.WriteExercises(writer, Me)
-        writer.WriteEndElement()
-        Return writer
-    End Function
-
-    Public Overrides Function WriteOptions(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Addend1, "Addend1")
-        XmlUtilities.WriteProperties(writer, Addend2, "Addend2")
-        writer = MyBase.WriteOptions(writer)
-        Return writer
-    End Function
-
-    Public Overrides Sub ReadElement(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Addend1, "Addend1", "Addend1Properties")
-        XmlUtilities.ReadProperties(iterator, Addend2, "Addend2", "Addend2Properties")
-        MyBase.ReadElement(iterator)
-        BasicOperationsSupport.ReadExercises(iterator, Me)
-    End Sub
-
-    Public Overrides Sub ReadOptions(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Addend1, "Addend1", "Addend1Properties")
-        XmlUtilities.ReadProperties(iterator, Addend2, "Addend2", "Addend2Properties")
-        MyBase.ReadOptions(iterator)
-    End Sub
-
-    Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
-        If item Is Nothing OrElse item.ItemType <> Enumerations.ItemTypeEnumeration.Exercise Then Return False
-
-        Dim exercise As BasicAdditionExercise = TryCast(item, BasicAdditionExercise)
-        If exercise Is Nothing OrElse Not exercise.Edit() Then Return False
-
-        AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.AcquireFormattedSolution())
-        Return True
+    Protected Overrides Function AcquireSettings() As KeyValuePair(Of String, Object)()
+        Return {New KeyValuePair(Of String, Object)("Addend1", Addend1), New KeyValuePair(Of String, Object)("Addend2", Addend2)}
     End Function
 
     Public Overrides Function Clone() As Object

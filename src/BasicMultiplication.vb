@@ -1,6 +1,4 @@
 Imports VisualHint.SmartPropertyGrid
-Imports System.Xml
-Imports System.Xml.XPath
 
 ''' <summary>
 ''' Multiplication facts: each exercise multiplies the multiplicand (index 0 of its number group)
@@ -66,69 +64,12 @@ Public Class BasicMultiplication
         If DuplicateCount > 0 Then ShowDuplicates = True
     End Sub
 
-    ''' <summary>
-    ''' ExerciseIndex equals the group's position, which EditItem uses as the answer bank index.
-    ''' </summary>
     Public Overrides Sub CreateExercises()
-        Items.Clear()
-        For i As Integer = 0 To NumberSet.Groups.Count - 1
-            Dim exercise As New BasicMultiplicationExercise(NumberSet.Groups(i))
-            exercise.CalculateSolution()
-            exercise.ExerciseIndex = i
-            Items.Add(exercise)
-        Next
+        CreateExercises(Function(group) New BasicMultiplicationExercise(group))
     End Sub
 
-    Public Overrides Function WriteElement(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer.WriteStartElement(ElementName, "http://www.zallalor.com")
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Multiplicand, "Multiplicand")
-        XmlUtilities.WriteProperties(writer, Multiplier, "Multiplier")
-        writer = MyBase.WriteElement(writer)
-        writer = BasicOperationsSupport.WriteExercises(writer, Me)
-        writer.WriteEndElement()
-        Return writer
-    End Function
-
-    Public Overrides Function WriteOptions(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Multiplicand, "Multiplicand")
-        XmlUtilities.WriteProperties(writer, Multiplier, "Multiplier")
-        writer = MyBase.WriteOptions(writer)
-        Return writer
-    End Function
-
-    Public Overrides Sub ReadElement(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Multiplicand, "Multiplicand", "MyMultiplicandProperties")
-        XmlUtilities.ReadProperties(iterator, Multiplier, "Multiplier", "MyMultiplicandProperties")
-        MyBase.ReadElement(iterator)
-        BasicOperationsSupport.ReadExercises(iterator, Me)
-    End Sub
-
-    Public Overrides Sub ReadOptions(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Multiplicand, "Multiplicand", "MyMultiplicandProperties")
-        XmlUtilities.ReadProperties(iterator, Multiplier, "Multiplier", "MyMultiplicandProperties")
-        MyBase.ReadOptions(iterator)
-    End Sub
-
-    Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
-        If item Is Nothing OrElse item.ItemType <> Enumerations.ItemTypeEnumeration.Exercise Then Return False
-
-        Dim exercise As BasicMultiplicationExercise = TryCast(item, BasicMultiplicationExercise)
-        If exercise Is Nothing OrElse Not exercise.Edit() Then Return False
-
-        AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.AcquireFormattedSolution())
-        Return True
+    Protected Overrides Function AcquireSettings() As KeyValuePair(Of String, Object)()
+        Return {New KeyValuePair(Of String, Object)("Multiplicand", Multiplicand), New KeyValuePair(Of String, Object)("Multiplier", Multiplier)}
     End Function
 
     Public Overrides Function Clone() As Object

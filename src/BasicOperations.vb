@@ -377,4 +377,94 @@ Public MustInherit Class BasicOperations
 
     End Sub
 
+    ''' <summary>
+    ''' The two settings objects of the set (its operands, or BasicAdditionDoubles' addend and sum
+    ''' limits), each with the element name it is saved under after the General properties, in
+    ''' saved order.
+    ''' </summary>
+    Protected MustOverride Function AcquireSettings() As KeyValuePair(Of String, Object)()
+
+    ''' <summary>
+    ''' Fills Items with one exercise per number group, made by newExercise. ExerciseIndex equals
+    ''' the group's position, which EditItem uses as the answer bank index.
+    ''' </summary>
+    Protected Sub CreateExercises(ByVal newExercise As Func(Of NumberGroup, BasicOperationsExercise))
+        Items.Clear()
+        For i As Integer = 0 To NumberSet.Groups.Count - 1
+            Dim exercise As BasicOperationsExercise = newExercise(NumberSet.Groups(i))
+            exercise.CalculateSolution()
+            exercise.ExerciseIndex = i
+            Items.Add(exercise)
+        Next
+    End Sub
+
+    Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
+        If writer Is Nothing Then Throw New ArgumentNullException("writer")
+
+        writer.WriteStartElement(ElementName, "http://www.zallalor.com")
+        writer = WriteSettings(writer)
+        writer = MyBase.WriteElement(writer)
+        writer = BasicOperationsSupport.WriteExercises(writer, Me)
+        writer.WriteEndElement()
+        Return writer
+    End Function
+
+    Public Overrides Function WriteOptions(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
+        If writer Is Nothing Then Throw New ArgumentNullException("writer")
+
+        writer = WriteSettings(writer)
+        writer = MyBase.WriteOptions(writer)
+        Return writer
+    End Function
+
+    Public Overrides Sub ReadElement(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+        If iterator Is Nothing Then Exit Sub
+
+        ReadSettings(iterator)
+        MyBase.ReadElement(iterator)
+        BasicOperationsSupport.ReadExercises(iterator, Me)
+    End Sub
+
+    Public Overrides Sub ReadOptions(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+        If iterator Is Nothing Then Exit Sub
+
+        ReadSettings(iterator)
+        MyBase.ReadOptions(iterator)
+    End Sub
+
+    ''' <summary>
+    ''' Writes the General properties, then each settings object under its element name.
+    ''' </summary>
+    Private Function WriteSettings(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
+        writer = XmlUtilities.WriteProperties(writer, Me, "General")
+        For Each setting As KeyValuePair(Of String, Object) In AcquireSettings()
+            XmlUtilities.WriteProperties(writer, setting.Value, setting.Key)
+        Next
+        Return writer
+    End Function
+
+    ''' <summary>
+    ''' Reads what WriteSettings writes. Each settings object falls back to an element named after
+    ''' its class (for example Addend1Properties).
+    ''' </summary>
+    Private Sub ReadSettings(ByVal iterator As System.Xml.XPath.XPathNodeIterator)
+        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
+        For Each setting As KeyValuePair(Of String, Object) In AcquireSettings()
+            XmlUtilities.ReadProperties(iterator, setting.Value, setting.Key, setting.Value.GetType().Name)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Edits the numbers of one exercise and puts its new answer into the answer bank.
+    ''' </summary>
+    Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
+        If item Is Nothing OrElse item.ItemType <> Enumerations.ItemTypeEnumeration.Exercise Then Return False
+
+        Dim exercise As BasicOperationsExercise = TryCast(item, BasicOperationsExercise)
+        If exercise Is Nothing OrElse Not exercise.Edit() Then Return False
+
+        AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.AcquireFormattedSolution())
+        Return True
+    End Function
+
 End Class

@@ -1,6 +1,4 @@
 Imports VisualHint.SmartPropertyGrid
-Imports System.Xml
-Imports System.Xml.XPath
 
 ''' <summary>
 ''' Subtraction facts: each exercise takes the subtrahend (index 1 of its number group) from the
@@ -74,69 +72,12 @@ Public Class BasicSubtraction
         If DuplicateCount > 0 Then ShowDuplicates = True
     End Sub
 
-    ''' <summary>
-    ''' ExerciseIndex equals the group's position, which EditItem uses as the answer bank index.
-    ''' </summary>
     Public Overrides Sub CreateExercises()
-        Items.Clear()
-        For i As Integer = 0 To NumberSet.Groups.Count - 1
-            Dim exercise As New BasicSubtractionExercise(NumberSet.Groups(i))
-            exercise.CalculateSolution()
-            exercise.ExerciseIndex = i
-            Items.Add(exercise)
-        Next
+        CreateExercises(Function(group) New BasicSubtractionExercise(group))
     End Sub
 
-    Public Overrides Function WriteElement(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer.WriteStartElement(ElementName, "http://www.zallalor.com")
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Minuend, "Minuend")
-        XmlUtilities.WriteProperties(writer, Subtrahend, "Subtrahend")
-        writer = MyBase.WriteElement(writer)
-        writer = BasicOperationsSupport.WriteExercises(writer, Me)
-        writer.WriteEndElement()
-        Return writer
-    End Function
-
-    Public Overrides Function WriteOptions(ByVal writer As XmlTextWriter) As XmlTextWriter
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        XmlUtilities.WriteProperties(writer, Minuend, "Minuend")
-        XmlUtilities.WriteProperties(writer, Subtrahend, "Subtrahend")
-        writer = MyBase.WriteOptions(writer)
-        Return writer
-    End Function
-
-    Public Overrides Sub ReadElement(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Minuend, "Minuend", "MinuendProperties")
-        XmlUtilities.ReadProperties(iterator, Subtrahend, "Subtrahend", "SubtrahendProperties")
-        MyBase.ReadElement(iterator)
-        BasicOperationsSupport.ReadExercises(iterator, Me)
-    End Sub
-
-    Public Overrides Sub ReadOptions(ByVal iterator As XPathNodeIterator)
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General", "MyProperties")
-        XmlUtilities.ReadProperties(iterator, Minuend, "Minuend", "MinuendProperties")
-        XmlUtilities.ReadProperties(iterator, Subtrahend, "Subtrahend", "SubtrahendProperties")
-        MyBase.ReadOptions(iterator)
-    End Sub
-
-    Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
-        If item Is Nothing OrElse item.ItemType <> Enumerations.ItemTypeEnumeration.Exercise Then Return False
-
-        Dim exercise As BasicSubtractionExercise = TryCast(item, BasicSubtractionExercise)
-        If exercise Is Nothing OrElse Not exercise.Edit() Then Return False
-
-        AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.AcquireFormattedSolution())
-        Return True
+    Protected Overrides Function AcquireSettings() As KeyValuePair(Of String, Object)()
+        Return {New KeyValuePair(Of String, Object)("Minuend", Minuend), New KeyValuePair(Of String, Object)("Subtrahend", Subtrahend)}
     End Function
 
     Public Overrides Function Clone() As Object

@@ -1016,14 +1016,8 @@ Partial Public Class FormWorkspace
         End If
         Using dialog As New FormFontFormat
             If dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                Dim applyTo As New Structures.ApplyFormatChange
-                applyTo.Exercises = dialog.CheckBoxExercises.Checked
-                applyTo.Numbering = dialog.CheckBoxNumbering.Checked
-                applyTo.Instructions = dialog.CheckBoxInstructions.Checked
-                applyTo.AnswerBanks = dialog.CheckBoxAnswerBanks.Checked
-                applyTo.TextBlocks = dialog.CheckBoxTextBlocks.Checked
-                applyTo.Titles = dialog.CheckBoxTitles.Checked
-                applyTo.Quotes = dialog.CheckBoxQuotes.Checked
+                Dim applyTo As Structures.ApplyFormatChange = AcquireApplyTo(dialog.CheckBoxExercises, dialog.CheckBoxNumbering, _
+                    dialog.CheckBoxInstructions, dialog.CheckBoxAnswerBanks, dialog.CheckBoxTextBlocks, dialog.CheckBoxTitles, dialog.CheckBoxQuotes)
                 doc.ApplyFontChange(applyTo, dialog.LabelSampleText.Font)
                 UpdateAllButtons()
             End If
@@ -1037,19 +1031,30 @@ Partial Public Class FormWorkspace
         End If
         Using dialog As New FormFontColorFormat
             If dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                Dim applyTo As New Structures.ApplyFormatChange
-                applyTo.Exercises = dialog.CheckBoxExercises.Checked
-                applyTo.Numbering = dialog.CheckBoxNumbering.Checked
-                applyTo.Instructions = dialog.CheckBoxInstructions.Checked
-                applyTo.AnswerBanks = dialog.CheckBoxAnswerBanks.Checked
-                applyTo.TextBlocks = dialog.CheckBoxTextBlocks.Checked
-                applyTo.Titles = dialog.CheckBoxTitles.Checked
-                applyTo.Quotes = dialog.CheckBoxQuotes.Checked
+                Dim applyTo As Structures.ApplyFormatChange = AcquireApplyTo(dialog.CheckBoxExercises, dialog.CheckBoxNumbering, _
+                    dialog.CheckBoxInstructions, dialog.CheckBoxAnswerBanks, dialog.CheckBoxTextBlocks, dialog.CheckBoxTitles, dialog.CheckBoxQuotes)
                 doc.ApplyFontColorChange(applyTo, dialog.ColorPickerButton1.SelectedColor)
                 UpdateAllButtons()
             End If
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The parts of the document a font or font colour change applies to, as ticked in the
+    ''' dialog's Apply To boxes.
+    ''' </summary>
+    Private Shared Function AcquireApplyTo(ByVal exercises As CheckBox, ByVal numbering As CheckBox, ByVal instructions As CheckBox, _
+        ByVal answerBanks As CheckBox, ByVal textBlocks As CheckBox, ByVal titles As CheckBox, ByVal quotes As CheckBox) As Structures.ApplyFormatChange
+        Dim applyTo As New Structures.ApplyFormatChange
+        applyTo.Exercises = exercises.Checked
+        applyTo.Numbering = numbering.Checked
+        applyTo.Instructions = instructions.Checked
+        applyTo.AnswerBanks = answerBanks.Checked
+        applyTo.TextBlocks = textBlocks.Checked
+        applyTo.Titles = titles.Checked
+        applyTo.Quotes = quotes.Checked
+        Return applyTo
+    End Function
 
     ''' <summary>
     ''' The colour becomes the document's key colour and the default for new documents.

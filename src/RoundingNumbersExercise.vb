@@ -1,15 +1,11 @@
-Imports ZallaLor.MathResourceStudio5.Components
-Imports ZallaLor.MathResourceStudio5.MyMath
-Imports System.Drawing
 Imports System.Xml
-Imports System.Globalization
 
 ''' <summary>
 ''' One printed rounding exercise: the number with the digit of the round-to place underlined,
 ''' then the rounded answer on an answer line. Its text comes from the shared value set.
 ''' </summary>
 Public Class RoundingNumbersExercise
-    Inherits GeneralExercise
+    Inherits UnderlinedDigitExercise
 
 #Region " Constructors "
 
@@ -31,156 +27,38 @@ Public Class RoundingNumbersExercise
         End Set
     End Property
 
-    ''' <summary>
-    ''' Widths of the number text before the underlined digit and of the digit itself, without
-    ''' the padding GDI+ adds around a string. Each number label is placed this far right of the
-    ''' one before, so the three pieces read as one number.
-    ''' </summary>
-    Private _beforeWidth As Integer
-    Private _digitWidth As Integer
-    Private _numberWidth As Integer
-    Private _gap As Integer
-
 #End Region
 
 #Region " Overrides "
 
-    Public Overrides Sub CreateStructure()
+    Protected Overrides Function AcquireFormattedValue() As String
+        Return ValueSet.FormattedValue
+    End Function
 
-        Labels.Clear()
-        Lines.Clear()
+    Protected Overrides Function AcquireDigitizedNumber() As DigitizedNumber
+        Return ValueSet.DigitizedNumber
+    End Function
 
-        ' The number is split into the text before the underlined digit, the digit and the text
-        ' after it.
-        Dim label As New XLabel
-        label.Alignment = StringAlignment.Near
-        Labels.Add(label, "before")
-
-        label = New XLabel
-        label.Alignment = StringAlignment.Near
-        Labels.Add(label, "digit")
-
-        label = New XLabel
-        label.Alignment = StringAlignment.Near
-        Labels.Add(label, "after")
-
-        label = New XLabel
-        label.Alignment = StringAlignment.Near
-        Labels.Add(label, "answer")
-
-        Dim line As New XLine
-        Lines.Add(line, "answerLine")
-
-    End Sub
-
-    Public Overrides Sub RefreshStructureFormat(ByVal font As Font, ByVal color As Color, ByVal keyColor As Color)
-
-        If font Is Nothing Then font = FontUtilities.GetFullStyleSansSerifFont(12)
-
-        Dim before As String = String.Empty
-        Dim digit As String = String.Empty
-        Dim after As String = String.Empty
-        SplitNumber(before, digit, after)
-
-        For Each label As XLabel In Labels
-            label.Font = font
-            label.Color = color
-            Select Case label.Key
-                Case "before"
-                    label.Text = before
-                Case "digit"
-                    label.Text = digit
-                    If Not font.Underline Then label.ChangeFontToUnderlineStyle()
-                Case "after"
-                    label.Text = after
-                Case "answer"
-                    label.Text = ValueSet.Answer
-                    ' Only the answer uses the key colour.
-                    label.Color = keyColor
-            End Select
-            label.CalculateDimensions()
-        Next
-
-        _beforeWidth = Utilities.GetStringWidthExact(before, font)
-        _digitWidth = Utilities.GetStringWidthExact(digit, Labels("digit").Font)
-        ' The number ends where the last piece's measured box ends.
-        _numberWidth = Math.Max(Labels("before").Width, Math.Max(_beforeWidth + Labels("digit").Width, _beforeWidth + _digitWidth + Labels("after").Width))
-        ' The answer starts one character height after the number.
-        _gap = Labels("answer").Height
-
-        For Each line As XLine In Lines
-            line.Color = color
-        Next
-
-    End Sub
-
-    Public Overrides Sub CalculateDimensions()
-        InnerWidth = _numberWidth + _gap + Labels("answer").Width + 2
-        OuterWidth = InnerWidth + ExerciseNumberingAreaWidth
-        InnerHeight = Math.Max(Labels("answer").Height, Labels("before").Height)
-    End Sub
-
-    Public Overrides Sub SetLocationLeft(ByVal left As Integer, ByVal columnWidth As Integer)
-
-        MyBase.SetLocationLeft(left, columnWidth)
-
-        Dim numberLeft As Integer = left + ExerciseNumberingAreaWidth
-        Labels("before").Left = numberLeft
-        Labels("digit").Left = numberLeft + _beforeWidth
-        Labels("after").Left = numberLeft + _beforeWidth + _digitWidth
-        Labels("answer").Left = numberLeft + _numberWidth + _gap
-
-        'Answer line
-        Lines("answerLine").X1 = Labels("answer").Left
-        Lines("answerLine").X2 = left + columnWidth
-
-    End Sub
-
-    Public Overrides Sub SetLocationTop(ByVal top As Integer)
-
-        MyBase.SetLocationTop(top)
-
-        For Each label As XLabel In Labels
-            label.Top = Me.Top
-        Next
-
-        'Answer line
-        Lines("answerLine").Y1 = Labels("answer").Top + Labels("answer").Height
-        Lines("answerLine").Y2 = Labels("answer").Top + Labels("answer").Height
-
-    End Sub
-
-    Public Overrides Sub ApplyKeyColorChange(ByVal keyColor As Color)
-        Labels("answer").Color = keyColor
-    End Sub
+    Protected Overrides Function AcquireDecimalValue() As Decimal
+        Return ValueSet.DecimalValue
+    End Function
 
     ''' <summary>
-    ''' Replaces the number. The round-to place is kept; a place the new number does not have
-    ''' leaves no digit underlined and the number unrounded.
+    ''' The round-to place is kept; a place the new number does not have leaves no digit
+    ''' underlined and the number unrounded.
     ''' </summary>
-    Public Overrides Function Edit() As Boolean
-
-        Dim editor As New DecimalValueEditor
-        editor.GroupBox1.Text = ExerciseNumber.Text
-        editor.TextBox1.Text = ValueSet.DecimalValue.ToString(CultureInfo.CurrentCulture)
-
-        If editor.ShowDialog() = DialogResult.OK AndAlso editor.TextBox1.Text.Trim <> String.Empty Then
-            Dim value As Decimal = Decimal.Parse(editor.TextBox1.Text.Trim, CultureInfo.CurrentCulture)
-            ' Currency keeps its two places; otherwise the places are those typed.
-            If Not ValueSet.IsCurrency Then
-                ValueSet.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(value)
-            End If
-            value = Math.Round(value, ValueSet.DecimalPlaces, MidpointRounding.AwayFromZero)
-            ValueSet.DecimalValue = value
-            ValueSet.Number = CLng(value * CDec(10 ^ ValueSet.DecimalPlaces))
-            ValueSet.DigitizedNumber.NumberToDigits(ValueSet.FormattedValue, ValueSet.DecimalPlaces)
-            ValueSet.SetRoundToPoint(ValueSet.RoundTo)
-            ValueSet.RoundValue()
-            Return True
+    Protected Overrides Sub ChangeValue(ByVal value As Decimal)
+        ' Currency keeps its two places; otherwise the places are those typed.
+        If Not ValueSet.IsCurrency Then
+            ValueSet.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(value)
         End If
-        Return False
-
-    End Function
+        value = Math.Round(value, ValueSet.DecimalPlaces, MidpointRounding.AwayFromZero)
+        ValueSet.DecimalValue = value
+        ValueSet.Number = CLng(value * CDec(10 ^ ValueSet.DecimalPlaces))
+        ValueSet.DigitizedNumber.NumberToDigits(ValueSet.FormattedValue, ValueSet.DecimalPlaces)
+        ValueSet.SetRoundToPoint(ValueSet.RoundTo)
+        ValueSet.RoundValue()
+    End Sub
 
     Public Overrides Function AcquireFormattedSolution() As String
         Return ValueSet.Answer
@@ -202,40 +80,6 @@ Public Class RoundingNumbersExercise
         item.ValueSet = CType(ValueSet.Clone, RoundingNumbersValueSet)
         Return MyBase.Clone(item)
     End Function
-
-#End Region
-
-#Region " Methods - Private "
-
-    ''' <summary>
-    ''' Splits the digitized number at its selected digit. With no digit selected the whole
-    ''' number goes before and nothing is underlined.
-    ''' </summary>
-    Private Sub SplitNumber(ByRef before As String, ByRef digit As String, ByRef after As String)
-        Dim digits = ValueSet.DigitizedNumber.Digits
-        Dim selected As Integer = -1
-        For i As Integer = 0 To digits.Count - 1
-            If digits(i).Selected Then
-                selected = i
-                Exit For
-            End If
-        Next
-
-        If selected < 0 Then
-            before = ValueSet.FormattedValue
-            Exit Sub
-        End If
-
-        For i As Integer = 0 To digits.Count - 1
-            If i < selected Then
-                before &= digits(i).StringValue
-            ElseIf i = selected Then
-                digit = digits(i).StringValue
-            Else
-                after &= digits(i).StringValue
-            End If
-        Next
-    End Sub
 
 #End Region
 

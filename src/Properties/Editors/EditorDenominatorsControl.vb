@@ -23,21 +23,7 @@ Partial Public Class EditorDenominatorsControl
                                       CheckBox21, CheckBox22, CheckBox23, CheckBox24, CheckBox25}
 
         If Denominators Is Nothing Then Denominators = String.Empty
-        Dim values As String() = Denominators.Split("|"c)
-
-        For idx As Integer = 0 To arrChkBoxes.Length - 1
-            arrChkBoxes(idx).Checked = False
-        Next
-
-        ' Values that match no box label are ignored.
-        For Each value As String In values
-            For idx As Integer = 0 To arrChkBoxes.Length - 1
-                If arrChkBoxes(idx).Text = value.Trim Then
-                    arrChkBoxes(idx).Checked = True
-                    Exit For
-                End If
-            Next
-        Next
+        CheckBoxGridSupport.Tick(arrChkBoxes, Denominators)
     End Sub
 
     Private Sub ButtonOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
@@ -51,14 +37,8 @@ Partial Public Class EditorDenominatorsControl
     End Sub
 
     Private Sub Close()
-        Dim ticked As New List(Of String)
-        For i As Integer = 0 To arrChkBoxes.Length - 1
-            If arrChkBoxes(i).Checked Then ticked.Add(arrChkBoxes(i).Text)
-        Next
-
-        ' Nothing ticked falls back to the first box, so the setting is never left empty.
-        If ticked.Count = 0 Then ticked.Add(arrChkBoxes(0).Text)
-        Denominators = String.Join("|", ticked.ToArray())
+        ' Nothing ticked falls back to the first box.
+        Denominators = CheckBoxGridSupport.Ticked(arrChkBoxes, arrChkBoxes(0).Text)
 
         EditorService.CloseDropDown()
     End Sub

@@ -24,21 +24,7 @@ Partial Public Class EditorVariableLettersControl
                                       CheckBox26}
 
         If Letters Is Nothing Then Letters = String.Empty
-        Dim values As String() = Letters.Split("|"c)
-
-        For idx As Integer = 0 To arrChkBoxes.Length - 1
-            arrChkBoxes(idx).Checked = False
-        Next
-
-        ' Values that match no box label are ignored.
-        For Each value As String In values
-            For idx As Integer = 0 To arrChkBoxes.Length - 1
-                If arrChkBoxes(idx).Text = value.Trim Then
-                    arrChkBoxes(idx).Checked = True
-                    Exit For
-                End If
-            Next
-        Next
+        CheckBoxGridSupport.Tick(arrChkBoxes, Letters)
     End Sub
 
     Private Sub ButtonOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
@@ -52,14 +38,8 @@ Partial Public Class EditorVariableLettersControl
     End Sub
 
     Private Sub Close()
-        Dim ticked As New List(Of String)
-        For i As Integer = 0 To arrChkBoxes.Length - 1
-            If arrChkBoxes(i).Checked Then ticked.Add(arrChkBoxes(i).Text)
-        Next
-
-        ' Nothing ticked falls back to "y", so the setting is never left empty.
-        If ticked.Count = 0 Then ticked.Add("y")
-        Letters = String.Join("|", ticked.ToArray())
+        ' Nothing ticked falls back to "y".
+        Letters = CheckBoxGridSupport.Ticked(arrChkBoxes, "y")
 
         EditorService.CloseDropDown()
     End Sub
