@@ -83,7 +83,7 @@ Namespace Properties.Editors
             Me.TableLayoutPanel.Controls.Add(Me.chk9, 8, 0)
             Me.TableLayoutPanel.Controls.Add(Me.chk8, 7, 0)
             Me.TableLayoutPanel.Controls.Add(Me.chk7, 6, 0)
-            Me.TableLayoutPanel.Controls.Add(Me.chk2N, 0, 1)
+            Me.TableLayoutPanel.Controls.Add(Me.chk2N, 1, 1)
             Me.TableLayoutPanel.Controls.Add(Me.chk1N, 0, 1)
             Me.TableLayoutPanel.Controls.Add(Me.chk3N, 2, 1)
             Me.TableLayoutPanel.Controls.Add(Me.chk5N, 4, 1)
