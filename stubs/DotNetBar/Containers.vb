@@ -138,7 +138,8 @@ Namespace DevComponents.DotNetBar
     End Class
 
     ''' <summary>
-    ''' A ribbon group: its items in a row with the title (Text) underneath.
+    ''' A ribbon group: its items in a row with the title (Text) underneath. Docked left or right,
+    ''' it widens to show all its items while its parent has room (see FitBars).
     ''' </summary>
     Public Class RibbonBar
         Inherits Control
@@ -147,6 +148,9 @@ Namespace DevComponents.DotNetBar
         Private ReadOnly m_strip As ItemStrip
         Private ReadOnly m_title As Label
         Private ReadOnly m_items As SubItemsCollection
+        Private m_baseWidth As Integer
+        Private m_fitting As Boolean
+        Private m_sizingParent As Control
 
         Public Sub New()
             m_strip = New ItemStrip() With {.Dock = DockStyle.Fill}
@@ -160,6 +164,7 @@ Namespace DevComponents.DotNetBar
 
         Private Sub ShowItems() Implements IItemsHost.ShowItems
             ItemLayout.Show(m_strip, m_items)
+            If Parent IsNot Nothing Then FitBars(Parent)
         End Sub
 
         Public ReadOnly Property Items As SubItemsCollection
@@ -167,6 +172,95 @@ Namespace DevComponents.DotNetBar
                 Return m_items
             End Get
         End Property
+
+        ''' <summary>
+        ''' The width given to the bar (by its designer) is the least it keeps.
+        ''' </summary>
+        Protected Overrides Sub SetBoundsCore(x As Integer, y As Integer, width As Integer, height As Integer, specified As BoundsSpecified)
+            If Not m_fitting AndAlso width <> Me.Width Then m_baseWidth = width
+            MyBase.SetBoundsCore(x, y, width, height, specified)
+        End Sub
+
+        ''' <summary>
+        ''' Auto-scaling scales the width given, not the width fitted to the items.
+        ''' </summary>
+        Protected Overrides Sub ScaleControl(factor As SizeF, specified As BoundsSpecified)
+            Dim baseWidth As Integer = m_baseWidth
+            m_fitting = True
+            Try
+                MyBase.ScaleControl(factor, specified)
+            Finally
+                m_fitting = False
+            End Try
+            If (specified And BoundsSpecified.Width) <> 0 Then m_baseWidth = CInt(Math.Round(baseWidth * factor.Width))
+            If Parent IsNot Nothing Then FitBars(Parent)
+        End Sub
+
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            If m_sizingParent IsNot Nothing Then RemoveHandler m_sizingParent.Resize, AddressOf ParentResize
+            m_sizingParent = Parent
+            If m_sizingParent IsNot Nothing Then
+                AddHandler m_sizingParent.Resize, AddressOf ParentResize
+                FitBars(m_sizingParent)
+            End If
+        End Sub
+
+        Private Sub ParentResize(sender As Object, e As EventArgs)
+            FitBars(DirectCast(sender, Control))
+        End Sub
+
+        Protected Overrides Sub OnDockChanged(e As EventArgs)
+            MyBase.OnDockChanged(e)
+            If Parent IsNot Nothing Then FitBars(Parent)
+        End Sub
+
+        ''' <summary>
+        ''' Least width of a bar made narrower than it was given: room for its overflow button.
+        ''' </summary>
+        Private Const MinimumFittedWidth As Integer = 32
+
+        ''' <summary>
+        ''' Gives the ribbon bars docked left or right in the parent the width their items need, in
+        ''' docking order, as far as the room left beside their own widths and those of the other
+        ''' docked controls allows; where even their own widths do not fit, the bars docked last
+        ''' give way. Items that do not fit go to the bar's overflow drop-down.
+        ''' </summary>
+        Private Shared Sub FitBars(parent As Control)
+            Dim bars As New List(Of RibbonBar)
+            Dim room As Integer = parent.DisplayRectangle.Width
+            For Each c As Control In parent.Controls
+                If c.Dock <> DockStyle.Left AndAlso c.Dock <> DockStyle.Right Then Continue For
+                Dim bar = TryCast(c, RibbonBar)
+                If bar Is Nothing Then
+                    room -= c.Width
+                Else
+                    room -= bar.m_baseWidth
+                    bars.Add(bar)
+                End If
+            Next
+            ' The last control added is docked first.
+            Dim widths(bars.Count - 1) As Integer
+            For i As Integer = bars.Count - 1 To 0 Step -1
+                Dim extra As Integer = Math.Max(0, Math.Min(bars(i).m_strip.GetPreferredSize(Size.Empty).Width - bars(i).m_baseWidth, room))
+                room -= extra
+                widths(i) = bars(i).m_baseWidth + extra
+            Next
+            For i As Integer = 0 To bars.Count - 1
+                If room >= 0 Then Exit For
+                Dim cut As Integer = Math.Min(-room, Math.Max(0, widths(i) - MinimumFittedWidth))
+                widths(i) -= cut
+                room += cut
+            Next
+            For i As Integer = 0 To bars.Count - 1
+                bars(i).m_fitting = True
+                Try
+                    bars(i).Width = widths(i)
+                Finally
+                    bars(i).m_fitting = False
+                End Try
+            Next
+        End Sub
 
         Public Property TitleVisible As Boolean
             Get
@@ -181,13 +275,24 @@ Namespace DevComponents.DotNetBar
         Public ReadOnly Property BackgroundMouseOverStyle As New ElementStyle()
         Public ReadOnly Property TitleStyle As New ElementStyle()
         Public ReadOnly Property TitleStyleMouseOver As New ElementStyle()
-        Public Property AutoOverflowEnabled As Boolean
         Public Property ContainerControlProcessDialogKey As Boolean
         Public Property HorizontalItemAlignment As eHorizontalItemsAlignment
         Public Property LicenseKey As String = ""
         Public Property Style As eDotNetBarStyle
         Public Property ItemSpacing As Integer
         Public Property AlwaysDisplayKeyAccelerators As Boolean
+
+        ''' <summary>
+        ''' Whether the items that do not fit go to a drop-down opened from the end of the bar.
+        ''' </summary>
+        Public Property AutoOverflowEnabled As Boolean
+            Get
+                Return m_strip.CanOverflow
+            End Get
+            Set(value As Boolean)
+                m_strip.CanOverflow = value
+            End Set
+        End Property
 
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)

@@ -50,7 +50,12 @@ Namespace DevComponents.DotNetBar
             m_view = view
             m_view.Name = m_name
             m_view.Text = m_text
-            AddHandler m_view.Click, Sub(sender, e) OnClick(e)
+            AddHandler m_view.Click, Sub(sender, e)
+                                         ' Clicked in its strip's overflow drop-down: the drop-down
+                                         ' closes before the command runs (it may open a dialog).
+                                         If m_view.IsOnOverflow AndAlso m_view.Owner IsNot Nothing Then m_view.Owner.OverflowButton.HideDropDown()
+                                         OnClick(e)
+                                     End Sub
         End Sub
 
         Public Property Name As String
@@ -562,10 +567,14 @@ Namespace DevComponents.DotNetBar
     End Class
 
     ''' <summary>
-    ''' Groups items inside a container; the container shows them in the container's own row or flow.
+    ''' Groups items inside a container; the container shows them in the container's own row or flow
+    ''' or, with LayoutOrientation Vertical, in a column of their own.
     ''' </summary>
     Public Class ItemContainer
         Inherits BaseItem
+
+        Private m_column As ItemStrip
+        Private m_columnView As ColumnHost
 
         Public ReadOnly Property BackgroundStyle As New ElementStyle()
         Public ReadOnly Property TitleStyle As New ElementStyle()
@@ -577,6 +586,58 @@ Namespace DevComponents.DotNetBar
         Public Property VerticalItemAlignment As eVerticalItemsAlignment
         Public Property ResizeItemsToFit As Boolean
         Public Property ItemSpacing As Integer
+
+        ''' <summary>
+        ''' The strip item showing the sub-items stacked in a column (for LayoutOrientation Vertical).
+        ''' </summary>
+        Friend Function ShowColumn() As ToolStripItem
+            If m_column Is Nothing Then
+                ' Dock first: setting it afterwards would turn the strip back to horizontal.
+                m_column = New ItemStrip() With {
+                    .Dock = DockStyle.None,
+                    .AutoSize = False,
+                    .LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow,
+                    .BackgroundStyle = BackgroundStyle}
+                m_columnView = New ColumnHost(m_column)
+            End If
+            ItemLayout.Show(m_column, SubItems)
+            Return m_columnView
+        End Function
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing AndAlso m_columnView IsNot Nothing Then m_columnView.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' Holds the column strip of a vertical ItemContainer on its container's strip: it asks for the
+    ''' column's full size and gives the column all of its own bounds.
+    ''' </summary>
+    Friend Class ColumnHost
+        Inherits ToolStripControlHost
+
+        Public Sub New(column As ItemStrip)
+            MyBase.New(column)
+        End Sub
+
+        Public Overrides Function GetPreferredSize(constrainingSize As Size) As Size
+            Return Control.GetPreferredSize(Size.Empty)
+        End Function
+
+        Protected Overrides Sub OnBoundsChanged()
+            MyBase.OnBoundsChanged()
+            Control.Bounds = Bounds
+        End Sub
+
+        ''' <summary>
+        ''' Only an explicit Dispose disposes the column: run by the finalizer at exit, Mono's
+        ''' disposing of the strip's items would call into a display connection already closed.
+        ''' </summary>
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then MyBase.Dispose(disposing)
+        End Sub
 
     End Class
 
@@ -629,7 +690,7 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>
         ''' Puts the views of the items on the strip in order, the items of an ItemContainer in its
-        ''' place.
+        ''' place (those of a vertical one in a column).
         ''' </summary>
         Friend Sub Show(strip As ToolStrip, items As IEnumerable(Of BaseItem))
             strip.SuspendLayout()
@@ -643,7 +704,10 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Private Sub AddViews(item As BaseItem, views As List(Of ToolStripItem))
-            If TypeOf item Is ItemContainer Then
+            Dim container = TryCast(item, ItemContainer)
+            If container IsNot Nothing AndAlso container.LayoutOrientation = eOrientation.Vertical Then
+                views.Add(container.ShowColumn())
+            ElseIf container IsNot Nothing Then
                 For Each subItem As BaseItem In item.SubItems
                     AddViews(subItem, views)
                 Next
@@ -655,8 +719,8 @@ Namespace DevComponents.DotNetBar
     End Module
 
     ''' <summary>
-    ''' The ToolStrip that containers use to show their items: no grip, no overflow button, a flat
-    ''' background.
+    ''' The ToolStrip that containers use to show their items: no grip, no overflow button unless the
+    ''' container turns it on (RibbonBar.AutoOverflowEnabled), a flat background.
     ''' </summary>
     Friend Class ItemStrip
         Inherits ToolStrip

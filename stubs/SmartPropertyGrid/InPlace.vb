@@ -192,8 +192,8 @@ Namespace VisualHint.SmartPropertyGrid
     End Module
 
     ''' <summary>
-    ''' The check boxes of the selected row. With RealtimeChange each click is written at once;
-    ''' otherwise the value is written when the control is left or hidden.
+    ''' The check boxes of the selected row. With RealtimeChange (the default) each click is
+    ''' written at once; with it turned off the value is written when the control is left or hidden.
     ''' </summary>
     Public Class PropInPlaceCheckbox
         Inherits Control
@@ -203,7 +203,7 @@ Namespace VisualHint.SmartPropertyGrid
         Friend Pending As Object
         Friend HasPending As Boolean
 
-        Public Property RealtimeChange As Boolean
+        Public Property RealtimeChange As Boolean = True
 
         Friend Sub New()
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint, True)
@@ -242,8 +242,8 @@ Namespace VisualHint.SmartPropertyGrid
     End Class
 
     ''' <summary>
-    ''' The radio buttons of the selected row. With RealtimeChange each click is written at once;
-    ''' otherwise the value is written when the control is left or hidden.
+    ''' The radio buttons of the selected row. With RealtimeChange (the default) each click is
+    ''' written at once; with it turned off the value is written when the control is left or hidden.
     ''' </summary>
     Public Class PropInPlaceRadioButton
         Inherits Control
@@ -253,7 +253,7 @@ Namespace VisualHint.SmartPropertyGrid
         Friend Pending As Object
         Friend HasPending As Boolean
 
-        Public Property RealtimeChange As Boolean
+        Public Property RealtimeChange As Boolean = True
 
         Friend Sub New()
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint, True)
