@@ -61,6 +61,7 @@ Public Class CustomTextSelector
 
         Dim newEditor As New FormEditCustomText
         newEditor.ShowDialog()
+        newEditor.Dispose()
 
         ' The list is reloaded after the editor closes so that edits to the current file appear.
         ShowList(m_collectionFilePath)

@@ -352,6 +352,8 @@ Namespace DocData
             Dim r As DialogResult
 
             pe = New FormPictureEditor()
+            ' Disposed on leaving: Mono fails at exit on an undisposed form with a tool-strip progress bar.
+            Using pe
 
             ' The editor receives a copy, so cancelling leaves CurrentImage untouched.
             pe.OriginalImage = ImageUtilities.GetClonedImage(Me.CurrentImage)
@@ -371,6 +373,7 @@ Namespace DocData
             End If
 
             Return False
+            End Using
 
         End Function
 
@@ -389,6 +392,7 @@ Namespace DocData
             If item Is Nothing Then Return False
 
             pe = New FormPictureEditor()
+            Using pe
 
             pe.OriginalImage = ImageUtilities.GetClonedImage(Me.CurrentImage)
             r = pe.ShowDialog()
@@ -403,6 +407,7 @@ Namespace DocData
             End If
 
             Return False
+            End Using
 
         End Function
 
@@ -412,6 +417,7 @@ Namespace DocData
             Dim r As DialogResult
 
             pe = New FormPictureEditor()
+            Using pe
 
             pe.OriginalImage = ImageUtilities.GetClonedImage(Me.CurrentImage)
             r = pe.ShowDialog()
@@ -429,6 +435,7 @@ Namespace DocData
                 Return MyBase.EditElement1()
 
             End If
+            End Using
 
         End Function
 
