@@ -11,6 +11,7 @@ Imports ZallaLor.MathResourceStudio5.MyMath
 ''' The MyMath.Utilities rules the worksheets draw their numbers from (issue 4).
 ''' </summary>
 Public Class CoreRulesUtilitiesTests
+    Inherits ProgramTest
 
     <Fact>
     Public Sub RandomPickers_KeepTheirBounds()
@@ -131,6 +132,7 @@ End Class
 ''' expression replacements through the program's own code (issue 7).
 ''' </summary>
 Public Class CoreRulesProgramTests
+    Inherits ProgramTest
 
     Private Const Ns As String = "http://www.zallalor.com"
 

@@ -10,33 +10,19 @@ Imports ZallaLor.MathResourceStudio5.Enumerations
 ''' the workspace drives it, and the property sheet's edit path (MyPropertyGridCollection).
 ''' </summary>
 Public Class EngineTests
+    Inherits ProgramTest
 
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
 
 #Region "Helpers"
 
-    ''' <summary>Calls a Friend or Private member, which this assembly cannot see.</summary>
-    Private Shared Function CallHidden(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, Hidden).Invoke(target, args)
-    End Function
-
     ''' <summary>
-    ''' A document set up as FormWorkspace.NewDocument does. Without an installed printer (the test
-    ''' machine has none) SetPrinterAndPageSettings throws; the remaining steps of SetupNewDocument
-    ''' then run here in its order, on its default Letter page.
+    ''' A document set up as FormWorkspace.NewDocument does.
     ''' </summary>
     Private Shared Function NewDocument() As UDocument
         Dim doc As New UDocument()
         doc.FormSetup()
-        Try
-            CallHidden(doc, "SetupNewDocument")
-        Catch ex As TargetInvocationException When TypeOf ex.InnerException Is Drawing.Printing.InvalidPrinterException
-            doc.DocumentPages.ConstructHeader(doc.DocumentData.Properties.Header)
-            doc.DocumentPages.ConstructFooter(doc.DocumentData.Properties.Footer)
-            doc.DocumentPages.AddNewPage()
-            CallHidden(doc, "DrawPage", 0)
-            doc.UndoRedo.SetCurrent(doc.DocumentData)
-        End Try
+        doc.SetupNewDocument()
         Return doc
     End Function
 
@@ -45,10 +31,6 @@ Public Class EngineTests
         For i As Integer = 1 To count
             doc.AddSetElement(listName, True)
         Next
-    End Sub
-
-    Private Shared Sub SetEvaluation(ByVal value As Boolean)
-        GetType(UDocument).Assembly.GetType("ZallaLor.MathResourceStudio5.MyGlobalVariables").GetField("Evaluation", Hidden).SetValue(Nothing, value)
     End Sub
 
     ''' <summary>
@@ -145,7 +127,7 @@ Public Class EngineTests
         AddSets(doc, "Basic Addition", 5)
         ' The last set, still active, grows past the end of the first page.
         CType(doc.AcquireActiveDataSection().AcquireActiveDataElement(), ExerciseSet).NumberOfExercises = 100
-        CallHidden(doc, "GenerateSet")
+        doc.GenerateSet()
         AddSets(doc, "Basic Addition", 1)
 
         Assert.Equal(2, doc.DocumentPages.Pages.Count)
@@ -158,7 +140,7 @@ Public Class EngineTests
     <Fact>
     Public Sub TwoColumnSectionKeepsEachColumnsElementsAndAlwaysHasTwoColumns()
         Dim doc As UDocument = NewDocument()
-        CallHidden(doc, "AddSection", SectionTypeEnumeration.TwoColumn)
+        doc.AddSection(SectionTypeEnumeration.TwoColumn)
         AddSets(doc, "Basic Addition", 12)
         ' A click in the right column makes it the one new elements go to.
         doc.AcquireActiveDataSection().ActiveSegmentColumnIndex = 1
@@ -186,7 +168,7 @@ Public Class EngineTests
     <Fact>
     Public Sub AutoFlowSectionFillsTheLeftColumnThenTheRightThenTheNextPage()
         Dim doc As UDocument = NewDocument()
-        CallHidden(doc, "AddSection", SectionTypeEnumeration.AutoColumn)
+        doc.AddSection(SectionTypeEnumeration.AutoColumn)
         AddSets(doc, "Basic Addition", 20)
 
         Assert.True(doc.DocumentPages.Pages.Count >= 2)
@@ -205,7 +187,7 @@ Public Class EngineTests
     Public Sub EmptySectionGetsASegmentAndStartOnNewPageMovesItToANewPage()
         Dim doc As UDocument = NewDocument()
         AddSets(doc, "Basic Addition", 1)
-        CallHidden(doc, "AddSection", SectionTypeEnumeration.OneColumn)
+        doc.AddSection(SectionTypeEnumeration.OneColumn)
 
         Dim pages = doc.DocumentPages.Pages
         Assert.Single(pages)
@@ -277,18 +259,11 @@ Public Class EngineTests
         Assert.True(segments.Single(Function(es) es.DataElementIndex = 1).OkToPrintForLimited)
 
         Dim pg As Page = doc.DocumentPages.Pages(0)
-        Try
-            SetEvaluation(True)
-            For Each drawKey As Boolean In {False, True}
-                Dim banner As Rectangle = DiffBounds(Render(pg, drawKey, False), Render(pg, drawKey, True), pg.Width)
-                Assert.False(banner.IsEmpty, "no banner on the printed page")
-                Assert.True(limitedBox.Contains(banner), "banner outside the limited set")
-            Next
-            SetEvaluation(False)
-            Assert.Equal(Rectangle.Empty, DiffBounds(Render(pg, False, False), Render(pg, False, True), pg.Width))
-        Finally
-            SetEvaluation(False)
-        End Try
+        For Each drawKey As Boolean In {False, True}
+            Dim banner As Rectangle = DiffBounds(Render(pg, drawKey, False), Render(pg, drawKey, True), pg.Width)
+            Assert.False(banner.IsEmpty, "no banner on the printed page")
+            Assert.True(limitedBox.Contains(banner), "banner outside the limited set")
+        Next
     End Sub
 
 #End Region

@@ -9,6 +9,7 @@ Imports ZallaLor.MathResourceStudio5.MyMath
 ''' runs a document through the commands a user clicks.
 ''' </summary>
 Public Class FormsTests
+    Inherits ProgramTest
 
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 

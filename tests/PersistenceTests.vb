@@ -13,6 +13,7 @@ Imports ZallaLor.MathResourceStudio5.WordProblems
 ''' its worksheet.
 ''' </summary>
 Public Class PersistenceTests
+    Inherits ProgramTest
 
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
 

@@ -7,6 +7,7 @@ Imports ZallaLor.MathResourceStudio5.MyCollections
 ''' Issue 14, item 6: the shopping set uses the templates its editor saves.
 ''' </summary>
 Public Class ShoppingTemplatesTests
+    Inherits ProgramTest
 
     <Fact>
     Public Sub TemplatesSavedByTheEditor_AreUsedByANewShoppingSet()

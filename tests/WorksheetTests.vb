@@ -11,6 +11,7 @@ Imports ExerciseItem = ZallaLor.MathResourceStudio5.Items.Exercise
 ''' generated as UDocument.AddSetElement does, checked against the rule the type states.
 ''' </summary>
 Public Class WorksheetTests
+    Inherits ProgramTest
 
 #Region "Helpers"
 
