@@ -56,15 +56,6 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Property SelectedTabIndex As Integer
-            Get
-                Return m_tabs.IndexOf(m_selectedTab)
-            End Get
-            Set(value As Integer)
-                SelectedTab = If(value >= 0 AndAlso value < m_tabs.Count, m_tabs(value), Nothing)
-            End Set
-        End Property
-
         Protected Overridable Sub OnSelectedTabChanged(e As EventArgs)
             RaiseEvent SelectedTabChanged(Me, e)
         End Sub
