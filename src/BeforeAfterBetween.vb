@@ -13,7 +13,7 @@ Imports System.Globalization
 ''' activity types.
 ''' </summary>
 Public Class BeforeAfterBetween
-    Inherits GeneralOperations
+    Inherits ValueSetOperations(Of BeforeAfterBetweenValueSet)
 
 #Region " Constructor "
 
@@ -77,100 +77,15 @@ Public Class BeforeAfterBetween
             Items.Add(exercise)
         Next
     End Sub
-    Public Overrides Function WriteElement(ByVal writer As XmlTextWriter) As XmlTextWriter
-
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer.WriteStartElement(ElementName, "http://www.zallalor.com")
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        writer = MyBase.WriteElement(writer)
-
-        ' Each exercise writes an exercise element holding its valueSet; ReadElement reads them
-        ' back in order.
-        writer.WriteStartElement("Exercises", "http://www.zallalor.com")
-        For Each exercise As BeforeAfterBetweenExercise In Items
-            writer = exercise.WriteXml(writer)
-        Next
-        writer.WriteEndElement()
-
-        writer.WriteEndElement()
-
-        Return writer
-
-    End Function
-    Public Overrides Function WriteOptions(ByVal writer As XmlTextWriter) As XmlTextWriter
-
-        If writer Is Nothing Then Throw New ArgumentNullException("writer")
-
-        writer = XmlUtilities.WriteProperties(writer, Me, "General")
-        writer = MyBase.WriteOptions(writer)
-
-        Return writer
-
-    End Function
-    Public Overrides Sub ReadElement(ByVal iterator As XPathNodeIterator)
-
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General")
-        MyBase.ReadElement(iterator)
-
-        Dim exercisesIterator As XPathNodeIterator = iterator.Current.SelectDescendants("Exercises", "http://www.zallalor.com", True)
-        If exercisesIterator.MoveNext() Then
-            Dim exerciseIterator As XPathNodeIterator = exercisesIterator.Current.SelectChildren(XPathNodeType.Element)
-            Do While exerciseIterator.MoveNext()
-                Dim valueSetIterator As XPathNodeIterator = exerciseIterator.Current.SelectChildren(XPathNodeType.Element)
-                If valueSetIterator.MoveNext() Then
-                    Dim valueSet As New BeforeAfterBetweenValueSet
-                    valueSet.ReadXml(valueSetIterator)
-                    ValueSets.Add(valueSet)
-                End If
-            Loop
-        End If
-
-    End Sub
-    Public Overrides Sub ReadOptions(ByVal iterator As XPathNodeIterator)
-
-        If iterator Is Nothing Then Exit Sub
-
-        XmlUtilities.ReadProperties(iterator, Me, "General")
-        MyBase.ReadOptions(iterator)
-
-    End Sub
-
-    Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
-
-        Dim exercise As BeforeAfterBetweenExercise
-        Dim rtnValue As Boolean
-
-        If Not item Is Nothing AndAlso item.ItemType = ItemTypeEnumeration.Exercise Then
-            exercise = TryCast(item, BeforeAfterBetweenExercise)
-            If Not exercise Is Nothing AndAlso exercise.Edit Then
-                AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.AcquireFormattedSolution())
-                rtnValue = True
-            End If
-        End If
-
-        Return rtnValue
-
-    End Function
-    Public Overrides Function Clone() As Object
-        Dim op As BeforeAfterBetween = CType(MemberwiseClone(), BeforeAfterBetween)
-        op._valueSets = CType(ValueSets.Clone, TCollection(Of BeforeAfterBetweenValueSet))
-        op = MyBase.Clone(op)
-        Return op
+    Protected Overrides Function ReadValueSet(ByVal iterator As XPathNodeIterator) As BeforeAfterBetweenValueSet
+        Dim valueSet As New BeforeAfterBetweenValueSet
+        valueSet.ReadXml(iterator)
+        Return valueSet
     End Function
 
 #End Region
 
 #Region " Properties "
-
-    Private _valueSets As TCollection(Of BeforeAfterBetweenValueSet) = New TCollection(Of BeforeAfterBetweenValueSet)
-    Public ReadOnly Property ValueSets() As TCollection(Of BeforeAfterBetweenValueSet)
-        Get
-            Return _valueSets
-        End Get
-    End Property
 
     Private _before As Boolean = True
     <Browsable(True)> _

@@ -152,11 +152,16 @@ Public Class BeforeAfterBetweenExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Using editor As New BeforeAfterBetweenEditor
+        Dim value As Integer
+        Using editor As New DecimalValueEditor
             editor.GroupBox1.Text = ExerciseNumber.Text
             editor.TextBox1.Text = CStr(ValueSet.Value2)
+            editor.TextBox1.MaxLength = 9
+            editor.KeyAllowed = Function(c) Char.IsNumber(c) OrElse Char.IsControl(c)
+            ' OK is accepted only for a whole number from 1 up to one below the largest Integer, so
+            ' the number before it is never negative and the number after it still fits.
+            editor.IsValid = Function(text) Integer.TryParse(text, value) AndAlso value >= 1 AndAlso value < Integer.MaxValue
 
-            ' The editor accepts OK only for a whole number from 1 up to one below the largest Integer.
             If editor.ShowDialog() = DialogResult.OK AndAlso editor.TextBox1.Text <> String.Empty Then
                 ValueSet.Value2 = CInt(editor.TextBox1.Text)
                 ValueSet.Value1 = ValueSet.Value2 - 1

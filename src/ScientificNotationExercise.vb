@@ -193,13 +193,16 @@ Public Class ScientificNotationExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Using editor As New ScientificNotationEditor
+        Dim number As Decimal
+        Using editor As New DecimalValueEditor
             editor.GroupBox1.Text = ExerciseNumber.Text
             editor.TextBox1.Text = ValueSet.Number.ToString(Globalization.CultureInfo.CurrentCulture)
+            editor.TextBox1.MaxLength = 30
+            editor.KeyAllowed = Function(c) Char.IsNumber(c) OrElse Char.IsControl(c) OrElse Utilities.IsDecimalSeparator(c)
+            ' OK is accepted only for a number above zero that parses in the current culture.
+            editor.IsValid = Function(text) Decimal.TryParse(text, Globalization.NumberStyles.Number, Globalization.CultureInfo.CurrentCulture, number) AndAlso number > 0
 
             If editor.ShowDialog() = DialogResult.OK AndAlso editor.TextBox1.Text <> String.Empty Then
-                ' The editor accepts OK only for a number above zero that parses in the current
-                ' culture.
                 ValueSet.Number = Decimal.Parse(editor.TextBox1.Text, Globalization.CultureInfo.CurrentCulture)
                 ValueSet.CalculateSolution()
                 Return True
