@@ -312,4 +312,21 @@ Public Class EngineTests
 
 #End Region
 
+#Region "Issue 17: copied elements"
+
+    <Fact>
+    Public Sub DeletingAPastedCopyLeavesTheOriginalDrawable()
+        Dim doc As UDocument = NewDocument()
+        doc.AddDesignElement("Title")
+        Dim original As Element = doc.AcquireActiveDataSection().AcquireActiveDataElement()
+        doc.PasteObject(doc.CopyActiveObject(), PastePositionEnumeration.PasteBefore)
+        doc.DeleteObject()
+
+        Assert.Same(original, doc.DocumentData.Sections(0).DataElements.Cast(Of Element).Single())
+        doc.RefreshAllElementsAndBuild()
+        AssertLaidOut(doc)
+    End Sub
+
+#End Region
+
 End Class

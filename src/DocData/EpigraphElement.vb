@@ -295,7 +295,7 @@ Namespace DocData
         End Function
 
         Public Overrides Function EditElement1() As Boolean
-            EditText()
+            Return EditText()
         End Function
 
         ''' <summary>
@@ -331,6 +331,8 @@ Namespace DocData
 
         Public Overrides Function Clone() As Object
             Dim tmp As EpigraphElement = DirectCast(MemberwiseClone(), EpigraphElement)
+            ' The font is cloned so that disposing the copy leaves the original's font usable.
+            tmp.MyFont = DirectCast(MyFont.Clone, System.Drawing.Font)
             ' Border and Padding get their own copies, so editing the clone's margins or frame
             ' leaves the original unchanged.
             tmp.Border = DirectCast(Border.Clone(), BorderProperties)

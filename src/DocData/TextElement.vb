@@ -325,9 +325,10 @@ Public Class TextElement
     End Function
 
     Public Overrides Function Clone() As Object
-        ' MemberwiseClone copies references. Border and Padding are replaced with their own clones
-        ' so that editing the copy leaves the original's border and padding unchanged.
+        ' MemberwiseClone copies references. The font, Border and Padding are replaced with their
+        ' own clones, so disposing or editing the copy leaves the original's unchanged.
         Dim element As TextElement = DirectCast(MemberwiseClone(), TextElement)
+        element.MyFont = DirectCast(MyFont.Clone, Font)
         element.Border = DirectCast(Border.Clone, BorderProperties)
         element.Padding = DirectCast(Padding.Clone, PaddingProperties)
         element = MyBase.Clone(element)
@@ -651,9 +652,10 @@ Public Class TitleElement
     End Function
 
     Public Overrides Function Clone() As Object
-        ' Border and Padding get their own clones so that edits to the copy do not reach the
-        ' original.
+        ' The font, Border and Padding get their own clones so that disposing or editing the copy
+        ' does not reach the original.
         Dim element As TitleElement = DirectCast(MemberwiseClone(), TitleElement)
+        element.MyFont = DirectCast(MyFont.Clone, Font)
         element.Border = DirectCast(Border.Clone, BorderProperties)
         element.Padding = DirectCast(Padding.Clone, PaddingProperties)
         element = MyBase.Clone(element)
