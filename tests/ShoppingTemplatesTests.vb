@@ -5,6 +5,7 @@ Imports ZallaLor.MathResourceStudio5.MyCollections
 
 ''' <summary>
 ''' Issue 14, item 6: the shopping set uses the templates its editor saves.
+''' Issue 17, item 5: a template naming more items than are active names items only.
 ''' </summary>
 Public Class ShoppingTemplatesTests
     Inherits ProgramTest
@@ -44,6 +45,23 @@ Public Class ShoppingTemplatesTests
             FormWorkspace.AppSettings.TemplatesShoppingFilePath = saved
             IO.File.Delete(path)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheDefaultThreeItemTemplate_WithTwoActiveItems_NamesItemsOnly()
+        Dim setRef As SetReference = FormWorkspace.SetReferences.Items.Single(Function(r) r.ListName = "Shopping Problems")
+        Dim exerciseSet As ShoppingProblems = CType(MyMath.Utilities.CreateInstance("ZallaLor.MathResourceStudio5." & setRef.ClassName), ShoppingProblems)
+        For Each problem As ShoppingProblem In exerciseSet.Problems : problem.Active = False : Next
+        For Each item As ShoppingItem In exerciseSet.ShoppingItems : item.Active = exerciseSet.ShoppingItems.IndexOf(item) < 2 : Next
+        exerciseSet.BlockMessages = True
+        exerciseSet.ExerciseSetGenerate()
+
+        Assert.NotEmpty(exerciseSet.ValueSets)
+        For Each v As ShoppingProblemsValueSet In exerciseSet.ValueSets
+            Dim items = v.Items.Cast(Of ShoppingItem).ToList()
+            Assert.Equal("What is the total cost of " & items(0).ItemString & ", " & items(1).ItemString & ", and " & items(2).ItemString & "?", v.ProblemText)
+            Assert.Equal(items.Sum(Function(i) i.UnitPrice * i.Quantity).ToString("C", CultureInfo.CurrentCulture), v.ProblemSolution)
+        Next
     End Sub
 
 End Class

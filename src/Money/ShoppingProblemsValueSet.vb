@@ -164,6 +164,12 @@ Public Class ShoppingProblemsValueSet
     ''' tax gives $5.67.
     ''' </summary>
     Public Sub CalculateSolution()
+        ' A template names an item for each <si> tag; where fewer items were picked (fewer are
+        ' active), the picked items are named again in turn and counted again in the total.
+        Dim picked As Integer = Items.Count
+        For i As Integer = picked To Regex.Matches(ProblemTemplate, "<si>").Count - 1
+            If picked <> 0 Then Items.Add(Items(i Mod picked))
+        Next
         Dim total As Decimal = ShoppingUtilities.CalculateTotalItemsCost(Items)
         Dim answer As Decimal = total
 
