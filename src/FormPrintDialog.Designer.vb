@@ -336,7 +336,6 @@ Partial Class FormPrintDialog
         '
         Me.ButtonXPrint.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
         Me.ButtonXPrint.ColorTable = DevComponents.DotNetBar.eButtonColor.BlueOrb
-        Me.ButtonXPrint.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.ButtonXPrint.Image = CType(resources.GetObject("ButtonXPrint.Image"), System.Drawing.Image)
         Me.ButtonXPrint.ImagePosition = DevComponents.DotNetBar.eImagePosition.Top
         Me.ButtonXPrint.Location = New System.Drawing.Point(263, 23)

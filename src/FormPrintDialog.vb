@@ -125,8 +125,9 @@ Public Class FormPrintDialog
 #Region " Button events "
 
     ''' <summary>
-    ''' On any validation failure, DialogResult is reset to None so the OK button does not close the
-    ''' dialog.
+    ''' Mono closes a modal form as soon as its DialogResult is set, before a Click handler could
+    ''' reset it, so the Print button has no DialogResult of its own: OK is set here once the page
+    ''' choice passes; on any validation failure DialogResult stays None and the dialog stays open.
     ''' </summary>
     Private Sub ButtonXPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonXPrint.Click
         'check pages choice
@@ -185,6 +186,7 @@ Public Class FormPrintDialog
         'Set printersettings properties
         MyPrinterSettings.FromPage = fromPage
         MyPrinterSettings.ToPage = toPage
+        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
 

@@ -229,4 +229,33 @@ Public Class FormsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PrintDialogStaysOpenOnARefusedPageRangeAndPrintsTheCorrectedOne()
+        Dim shown As New List(Of String)
+        Dim watch As Timer = MessageWatch(shown)
+        Using dialog As New FormPrintDialog, secondPress As New Timer With {.Interval = 500}
+            dialog.MyPrinterSettings.MinimumPage = 1
+            dialog.MyPrinterSettings.MaximumPage = 1
+            dialog.ComboBoxItemPages.SelectedItem = dialog.ComboItemSpecificPages
+            dialog.TextBoxItemPagesFrom.Text = "1"
+            dialog.TextBoxItemPagesTo.Text = "5"
+            ' Print is the dialog's accept button; the corrected press comes from the dialog's message loop,
+            ' as a user's second click does.
+            AddHandler secondPress.Tick, Sub()
+                                             secondPress.Stop()
+                                             dialog.TextBoxItemPagesTo.Text = "1"
+                                             dialog.AcceptButton.PerformClick()
+                                         End Sub
+            AddHandler dialog.Shown, Sub()
+                                         dialog.AcceptButton.PerformClick()
+                                         secondPress.Start()
+                                     End Sub
+            Dim result As DialogResult = dialog.ShowDialog()
+            watch.Dispose()
+            Assert.Equal(1, shown.Count)
+            Assert.Equal(DialogResult.OK, result)
+            Assert.Equal(1, dialog.MyPrinterSettings.ToPage)
+        End Using
+    End Sub
+
 End Class
