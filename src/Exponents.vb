@@ -48,7 +48,7 @@ Public Class Exponents
     <Browsable(True), _
     TypeConverter(GetType(ZallaLor.MathResourceStudio5.Properties.TypeConverters.ConverterGeneric)), _
     Editor(GetType(ZallaLor.MathResourceStudio5.Properties.Editors.EditorExponents2), GetType(UITypeEditor))> _
-    Public Property m() As String
+    Public Property Exponents() As String
         Get
             Return Me._exponents
 
@@ -230,7 +230,7 @@ Public Class Exponents
         intRangeHigh = Me.RangeHigh
 
         ' Requests 100 exponents. The counter below wraps at 100 to cycle through them.
-        intExponentArray = MyMath.Utilities.GetExponents(Me.m, 100)
+        intExponentArray = MyMath.Utilities.GetExponents(Me.Exponents, 100)
         intLow = MyMath.Utilities.CheckMinValue(intLow, intRangeHigh)
 
         'Acquire a collection of balanced ranges

@@ -48,7 +48,7 @@ Public Class Roots
     ''' </summary>
     <PropertyValueDisplayedAs("2 - Square", "3 - Cube", "4", "5", "6")>
     <System.ComponentModel.Browsable(True)>
-    Public Property n() As RootTypeEnumerations
+    Public Property Roots() As RootTypeEnumerations
         Get
             Return _roots
         End Get
@@ -313,9 +313,9 @@ Public Class Roots
         Dim selectedValue As Integer
         Dim rootsArray As New ArrayList
 
-        ' Each bit of n selects one root. A value with none of the bits 1 to 16 set, such as 0
+        ' Each bit of Roots selects one root. A value with none of the bits 1 to 16 set, such as 0
         ' or 32, matches no case.
-        selectedValue = CInt(n)
+        selectedValue = CInt(Roots)
 
         Select Case selectedValue
             Case 1, 3, 5, 7, 9, 11, 13, 15, 17, 19, 21, 23, 25, 27, 29, 31

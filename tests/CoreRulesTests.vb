@@ -125,6 +125,28 @@ Public Class CoreRulesUtilitiesTests
         Assert.Equal({"A", "Z", "AA", "AZ", "BA", ""}, {1, 26, 27, 52, 53, 0}.Select(Function(n) Utilities.GetLetterForNumber(n)).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub NumberFormatting_GroupsThousandsOnlyWithDigitGrouping()
+        Dim previous As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim grouping As Boolean = FormWorkspace.AppSettings.DigitGrouping
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Try
+            ' As the sets format their numbers, unpadded and padded.
+            Dim format = Function(padding As Boolean) As String
+                             Dim value As New Number() With {.ModifiedValue = 79153, .DecimalPadding = padding}
+                             value.SetDecimalFormatting()
+                             Return value.FormattedValue
+                         End Function
+            FormWorkspace.AppSettings.DigitGrouping = False
+            Assert.Equal({"79153", "79153"}, {format(False), format(True)})
+            FormWorkspace.AppSettings.DigitGrouping = True
+            Assert.Equal({"79,153", "79,153"}, {format(False), format(True)})
+        Finally
+            FormWorkspace.AppSettings.DigitGrouping = grouping
+            Threading.Thread.CurrentThread.CurrentCulture = previous
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>

@@ -333,16 +333,16 @@ Public Module Utilities
     End Function
 
     ''' <summary>
-    ''' The value in the current culture with group separators, rounded to decimalPlaces. With
-    ''' padding the decimals are filled with zeros up to decimalPlaces (2.5 with 2 gives "2.50");
-    ''' without it trailing zeros are left off ("2.5").
+    ''' The value in the current culture, rounded to decimalPlaces, with group separators when the
+    ''' digit grouping option is on. With padding the decimals are filled with zeros up to
+    ''' decimalPlaces (2.5 with 2 gives "2.50"); without it trailing zeros are left off ("2.5").
     ''' </summary>
     Public Function FormatNumber(ByVal value As Decimal, ByVal decimalPlaces As Integer, ByVal padding As Boolean) As String
         If decimalPlaces < 0 Then decimalPlaces = 0
         If padding Then
-            Return value.ToString("N" & decimalPlaces.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
+            Return value.ToString(If(FormWorkspace.AppSettings.DigitGrouping, "N", "F") & decimalPlaces.ToString(CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
         End If
-        Dim pattern As String = "#,##0"
+        Dim pattern As String = If(FormWorkspace.AppSettings.DigitGrouping, "#,##0", "0")
         If decimalPlaces > 0 Then pattern &= "." & New String("#"c, decimalPlaces)
         Return value.ToString(pattern, CultureInfo.CurrentCulture)
     End Function

@@ -515,7 +515,7 @@ Namespace VisualHint.SmartPropertyGrid
         Implements IWindowsFormsEditorService
 
         Private ReadOnly _grid As PropertyGrid
-        Private _dropDown As ToolStripDropDown
+        Private _dropDown As DropDown
         ''' <summary>The control under which the drop-down opens.</summary>
         Friend Anchor As Control
 
@@ -527,7 +527,8 @@ Namespace VisualHint.SmartPropertyGrid
         Public Sub DropDownControl(ByVal control As Control) Implements IWindowsFormsEditorService.DropDownControl
             Dim anchor As Control = If(Me.Anchor, CType(_grid, Control))
             Dim host As New ToolStripControlHost(control) With {.Margin = Padding.Empty, .Padding = Padding.Empty, .AutoSize = False, .Size = control.Size}
-            _dropDown = New ToolStripDropDown With {.Padding = Padding.Empty, .AutoClose = True}
+            ' The editor keeps its own font; the drop-down's larger menu font would scale it past its size.
+            _dropDown = New DropDown With {.Padding = Padding.Empty, .AutoClose = True, .Font = control.Font}
             _dropDown.Items.Add(host)
             _dropDown.Show(anchor, New Point(0, anchor.Height))
             control.Focus()
@@ -542,8 +543,19 @@ Namespace VisualHint.SmartPropertyGrid
         End Sub
 
         Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
-            If _dropDown IsNot Nothing Then _dropDown.Close()
+            If _dropDown IsNot Nothing Then _dropDown.Dismiss()
         End Sub
+
+        ''' <summary>
+        ''' Closes as Escape closes it, which under Mono also ends its hold on the keyboard; a plain
+        ''' Close leaves Mono routing the next click to the disposed drop-down.
+        ''' </summary>
+        Private Class DropDown
+            Inherits ToolStripDropDown
+            Friend Sub Dismiss()
+                ProcessDialogKey(Keys.Escape)
+            End Sub
+        End Class
 
         Public Function ShowDialog(ByVal dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
             Return dialog.ShowDialog(_grid.FindForm())
