@@ -297,6 +297,20 @@ Namespace DevComponents.DotNetBar.Controls
             EndUpdate()
         End Sub
 
+        ''' <summary>
+        ''' Owner-drawn as the forms set it, the box draws each item's text itself, as the real control
+        ''' does, and then raises DrawItem for a form that draws over it.
+        ''' </summary>
+        Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
+            e.DrawBackground()
+            If e.Index >= 0 Then
+                TextRenderer.DrawText(e.Graphics, GetItemText(Items(e.Index)), e.Font, e.Bounds, e.ForeColor,
+                                      TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix)
+            End If
+            e.DrawFocusRectangle()
+            MyBase.OnDrawItem(e)
+        End Sub
+
     End Class
 
     Public Class TextBoxX

@@ -373,7 +373,8 @@ Namespace DevComponents.DotNetBar
         End Property
 
         ''' <summary>
-        ''' A check box that asks the strip for room for its whole text in its current font.
+        ''' A check box that asks the strip for room for its whole text in its current font and takes
+        ''' that size itself (the strip's host sizes only itself, not the box it holds).
         ''' </summary>
         Private Class ItemCheckBox
             Inherits CheckBox
@@ -382,6 +383,16 @@ Namespace DevComponents.DotNetBar
                 Dim textSize = TextRenderer.MeasureText(Text, Font)
                 Return New Size(textSize.Width + 24, Math.Max(textSize.Height, 16) + 4)
             End Function
+
+            Protected Overrides Sub OnTextChanged(e As EventArgs)
+                MyBase.OnTextChanged(e)
+                Size = GetPreferredSize(Size.Empty)
+            End Sub
+
+            Protected Overrides Sub OnFontChanged(e As EventArgs)
+                MyBase.OnFontChanged(e)
+                Size = GetPreferredSize(Size.Empty)
+            End Sub
 
         End Class
 
@@ -556,7 +567,7 @@ Namespace DevComponents.DotNetBar
                 Return m_progress.Value
             End Get
             Set(value As Integer)
-                m_progress.Value = value
+                m_progress.Value = Math.Max(m_progress.Minimum, Math.Min(m_progress.Maximum, value))
             End Set
         End Property
 
