@@ -716,10 +716,11 @@ Public Class FormEditCustomText
     End Sub
 
     Private Sub DeleteSelectedRows()
-        ' Rows are removed from the back because each removal shrinks SelectedRows. The new-row
-        ' placeholder cannot be removed and is skipped.
-        For r As Integer = DataGridView1.SelectedRows.Count - 1 To 0 Step -1
-            Dim row As DataGridViewRow = DataGridView1.SelectedRows(r)
+        ' The selected rows are taken first because each removal can clear the selection. The
+        ' new-row placeholder cannot be removed and is skipped.
+        Dim selectedRows As DataGridViewRow() = DataGridView1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+        For r As Integer = selectedRows.Length - 1 To 0 Step -1
+            Dim row As DataGridViewRow = selectedRows(r)
             If Not row.IsNewRow Then
                 DataGridView1.Rows.Remove(row)
             End If

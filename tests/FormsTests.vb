@@ -150,6 +150,24 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub DeleteRowsRemovesExactlyTheSelectedRows()
+        Using editor As New MakeABarGraph.DataItemsEditor(MakeABarGraph.MakeBarGraphUtilities.GetDefaultItems())
+            editor.Show()
+            Pump()
+            Dim grid As DataGridView = editor.DataGridViewX1
+            Dim names As Func(Of List(Of Object)) = Function() grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value).ToList()
+            Dim expected As List(Of Object) = names()
+            grid.ClearSelection()
+            For Each i As Integer In {0, 2, 3}
+                grid.Rows(i).Selected = True
+                expected.Remove(grid.Rows(i).Cells(0).Value)
+            Next
+            ClickItem(editor.ButtonItemDeleteRow)
+            Assert.Equal(expected, names())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MainWindowRunsADocumentThroughItsCommands()
         FormWorkspace.BlockSaveAppSettings = True
         ' Application.StartupPath is the test host's folder, which has no Dictionaries folder: with

@@ -263,9 +263,10 @@ Public Class CompoundInterestTemplateEditor
 
         'Remove each row
         Dim row As DataGridViewRow
-        ' Runs backwards because each Remove also drops the row from SelectedRows.
-        For i As Integer = (Me.DataGridViewX1.SelectedRows.Count - 1) To 0 Step -1
-            row = Me.DataGridViewX1.SelectedRows(i)
+        ' The selected rows are taken first because removing a row can clear the selection.
+        Dim selectedRows As DataGridViewRow() = Me.DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+        For i As Integer = (selectedRows.Length - 1) To 0 Step -1
+            row = selectedRows(i)
             Me.DataGridViewX1.Rows.Remove(row)
         Next i
 

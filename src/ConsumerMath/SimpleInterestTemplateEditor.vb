@@ -295,9 +295,10 @@ Public Class SimpleInterestTemplateEditor
         Result = Utilities.ShowQuestionMessageYesNo(Me, "Are you sure you want to delete the selected rows?")
         If Result = Windows.Forms.DialogResult.Yes Then
             Dim row As DataGridViewRow
-            ' Removing a row also drops it from SelectedRows, hence the backward loop.
-            For i As Integer = DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-                row = DataGridViewX1.SelectedRows(i)
+            ' The selected rows are taken first because removing a row can clear the selection.
+            Dim selectedRows As DataGridViewRow() = DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+            For i As Integer = selectedRows.Length - 1 To 0 Step -1
+                row = selectedRows(i)
                 DataGridViewX1.Rows.Remove(row)
             Next
         End If

@@ -199,10 +199,11 @@ Public Class WagesTemplateEditor
         Dim result As DialogResult = Utilities.ShowQuestionMessageYesNo(Me, "Are you sure you want to delete the selected rows?")
         If (result = DialogResult.Yes) Then
             Dim row As DataGridViewRow
-            ' Backwards for the same reason: each removal shrinks SelectedRows. Each removal
-            ' raises RowsRemoved, which marks the document changed.
-            For i As Integer = DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-                row = DataGridViewX1.SelectedRows(i)
+            ' The selected rows are taken first because removing a row can clear the selection.
+            ' Each removal raises RowsRemoved, which marks the document changed.
+            Dim selectedRows As DataGridViewRow() = DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+            For i As Integer = selectedRows.Length - 1 To 0 Step -1
+                row = selectedRows(i)
                 DataGridViewX1.Rows.Remove(row)
             Next
         End If

@@ -363,10 +363,10 @@ Public Class DataItemsEditor
     End Function
 
     Private Sub DeleteSelectedRows()
-        ' Walks backwards because removing a row shrinks SelectedRows and would shift the indexes
-        ' still to be visited.
-        For i As Integer = DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-            Dim dr As DataGridViewRow = DataGridViewX1.SelectedRows(i)
+        ' The selected rows are taken first because removing a row can clear the selection.
+        Dim selectedRows As DataGridViewRow() = DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+        For i As Integer = selectedRows.Length - 1 To 0 Step -1
+            Dim dr As DataGridViewRow = selectedRows(i)
             ' The new-entry row cannot be removed from the grid, so it is skipped even when it is
             ' selected.
             If Not dr.IsNewRow Then

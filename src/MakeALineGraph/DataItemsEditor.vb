@@ -406,10 +406,11 @@ Public Class DataItemsEditor
 
     Private Sub DeleteSelectedRows()
         Dim nextRow As DataGridViewRow
-        ' This walks backwards because each Remove shrinks SelectedRows. The placeholder row
-        ' cannot be removed.
-        For i As Integer = DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-            nextRow = Me.DataGridViewX1.SelectedRows(i)
+        ' The selected rows are taken first because each Remove can clear the selection. The
+        ' placeholder row cannot be removed.
+        Dim selectedRows As DataGridViewRow() = DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+        For i As Integer = selectedRows.Length - 1 To 0 Step -1
+            nextRow = selectedRows(i)
             If Not nextRow.IsNewRow Then
                 DataGridViewX1.Rows.Remove(nextRow)
             End If

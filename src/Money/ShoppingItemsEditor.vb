@@ -440,10 +440,10 @@ Public Class ShoppingItemsEditor
 
     Private Sub DeleteSelectedRows()
         Dim row As DataGridViewRow
-        ' Removing a row shrinks SelectedRows, so the loop walks from the end to keep the
-        ' remaining indexes valid.
-        For count As Int32 = Me.DataGridView.SelectedRows.Count - 1 To 0 Step -1
-            row = DataGridView.SelectedRows(count)
+        ' The selected rows are taken first because removing a row can clear the selection.
+        Dim selectedRows As DataGridViewRow() = Me.DataGridView.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+        For count As Int32 = selectedRows.Length - 1 To 0 Step -1
+            row = selectedRows(count)
             DataGridView.Rows.Remove(row)
         Next
     End Sub

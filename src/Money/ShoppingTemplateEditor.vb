@@ -295,10 +295,11 @@ Public Class ShoppingTemplateEditor
         Dim dr As DialogResult = Utilities.ShowQuestionMessageYesNo(Me, "Are you sure you want to delete the selected rows?")
         If dr <> Windows.Forms.DialogResult.Yes Then Return
 
-        ' Run backwards, because removing a row also removes it from SelectedRows. Each removal
-        ' raises RowsRemoved, which marks the document changed.
-        For i As Integer = DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-            Dim row As DataGridViewRow = DataGridViewX1.SelectedRows.Item(i)
+        ' The selected rows are taken first, because removing a row can clear the selection. Each
+        ' removal raises RowsRemoved, which marks the document changed.
+        Dim selectedRows As DataGridViewRow() = DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+        For i As Integer = selectedRows.Length - 1 To 0 Step -1
+            Dim row As DataGridViewRow = selectedRows(i)
             DataGridViewX1.Rows.Remove(row)
         Next
     End Sub

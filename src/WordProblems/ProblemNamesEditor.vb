@@ -242,9 +242,10 @@ Public Class ProblemNamesEditor
         If delete = Windows.Forms.DialogResult.Yes Then
             Dim rowx As DataGridViewRow
             Dim i As Integer
-            ' Runs backwards because removing a row also drops it from SelectedRows.
-            For i = DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-                rowx = DataGridViewX1.SelectedRows(i)
+            ' The selected rows are taken first because removing a row can clear the selection.
+            Dim selectedRows As DataGridViewRow() = DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+            For i = selectedRows.Length - 1 To 0 Step -1
+                rowx = selectedRows(i)
                 DataGridViewX1.Rows.Remove(rowx)
             Next
         End If

@@ -132,10 +132,10 @@ Public Class ProblemObjectsEditor
         If dialogResult = Windows.Forms.DialogResult.Yes Then
             Dim row As DataGridViewRow
             Dim i As Integer
-            ' Runs backwards because removing a row also removes it from SelectedRows, which would
-            ' shift the indexes still to be visited.
-            For i = Me.DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-                row = Me.DataGridViewX1.SelectedRows(i)
+            ' The selected rows are taken first because removing a row can clear the selection.
+            Dim selectedRows As DataGridViewRow() = Me.DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+            For i = selectedRows.Length - 1 To 0 Step -1
+                row = selectedRows(i)
                 Me.DataGridViewX1.Rows.Remove(row)
             Next
         End If

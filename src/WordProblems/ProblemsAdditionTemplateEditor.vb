@@ -219,10 +219,11 @@ Public Class ProblemsAdditionTemplateEditor
 
         If result = Windows.Forms.DialogResult.Yes Then
             Dim gr As DataGridViewRow
-            ' Runs backwards because each removed row leaves SelectedRows. Each removal raises
-            ' RowsRemoved and marks the document changed.
-            For i As Integer = Me.DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
-                gr = Me.DataGridViewX1.SelectedRows(i)
+            ' The selected rows are taken first because removing a row can clear the selection.
+            ' Each removal raises RowsRemoved and marks the document changed.
+            Dim selectedRows As DataGridViewRow() = Me.DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+            For i As Integer = selectedRows.Length - 1 To 0 Step -1
+                gr = selectedRows(i)
                 Me.DataGridViewX1.Rows.Remove(gr)
             Next
         End If

@@ -272,10 +272,11 @@ Public Class ProblemsSubtractionTemplateEditor
 
             Dim SelectedRow As DataGridViewRow
 
-            ' Removing a row also removes it from SelectedRows, hence the backward loop.
-            For index As Integer = Me.DataGridViewX1.SelectedRows.Count - 1 To 0 Step -1
+            ' The selected rows are taken first because removing a row can clear the selection.
+            Dim selectedRows As DataGridViewRow() = Me.DataGridViewX1.SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+            For index As Integer = selectedRows.Length - 1 To 0 Step -1
 
-                SelectedRow = Me.DataGridViewX1.SelectedRows(index)
+                SelectedRow = selectedRows(index)
                 Me.DataGridViewX1.Rows.Remove(SelectedRow)
 
             Next
