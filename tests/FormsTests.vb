@@ -168,6 +168,27 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub ShoppingItemsAddWithTwoRowsSelectedSelectsOnlyTheNewRow()
+        Using editor As New Money.ShoppingItemsEditor(Money.ShoppingUtilities.GetDefaultShoppingItems())
+            editor.Show()
+            Pump()
+            Dim grid As DataGridView = editor.DataGridView
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            grid.Rows(2).Selected = True
+            editor.TextBoxSingular.Text = "kiwi"
+            editor.TextBoxPlural.Text = "kiwis"
+            editor.TextBoxLowPrice.Text = "1"
+            editor.TextBoxHighPrice.Text = "2"
+            editor.btnAdd.PerformClick()
+            Pump()
+            Assert.Equal("kiwi", grid.Rows(grid.RowCount - 1).Cells(1).Value)
+            Assert.Equal({grid.RowCount - 1}, grid.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(r) r.Index).ToArray())
+            Assert.Equal(String.Empty, editor.TextBoxSingular.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MainWindowRunsADocumentThroughItsCommands()
         FormWorkspace.BlockSaveAppSettings = True
         ' Application.StartupPath is the test host's folder, which has no Dictionaries folder: with

@@ -612,7 +612,7 @@ Public Class ShoppingItemsEditor
         DataGridView.Rows(DataGridView.RowCount - 1).Cells(4).Value = highPriceText
         ' Clears the other selections so only the new row is selected, then scrolls to it.
         If DataGridView.SelectedRows.Count > 0 Then
-            For count As Int32 = 0 To DataGridView.SelectedRows.Count - 1
+            For count As Int32 = DataGridView.SelectedRows.Count - 1 To 0 Step -1
                 DataGridView.SelectedRows(count).Selected = False
             Next
         End If
