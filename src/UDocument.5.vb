@@ -296,7 +296,8 @@ Partial Public Class UDocument
         IncrementProgressBar(2)
         For Each section As DocData.Section In DocumentData.Sections
             For Each element As DocData.Element In section.DataElements
-                element.ApplyFontChange(applyChangeTo, newFont)
+                ' Each element gets its own copy, since an element disposes its font when deleted.
+                element.ApplyFontChange(applyChangeTo, DirectCast(newFont.Clone, Font))
             Next
         Next
         ' Every element is refreshed before the rebuild. The colour changes below rebuild without

@@ -327,6 +327,19 @@ Public Class EngineTests
         AssertLaidOut(doc)
     End Sub
 
+    <Fact>
+    Public Sub DeletingATextBlockAfterAFontChangeLeavesTheOtherDrawable()
+        Dim doc As UDocument = NewDocument()
+        doc.AddDesignElement("Text Block")
+        doc.AddDesignElement("Text Block")
+        Dim applyTo As New Structures.ApplyFormatChange With {.TextBlocks = True}
+        doc.ApplyFontChange(applyTo, FontUtilities.GetInitialDefaultFont(16))
+        doc.DeleteObject()
+
+        doc.RefreshAllElementsAndBuild()
+        AssertLaidOut(doc)
+    End Sub
+
 #End Region
 
 End Class
