@@ -532,10 +532,12 @@ Namespace VisualHint.SmartPropertyGrid
             _dropDown.Items.Add(host)
             _dropDown.Show(anchor, New Point(0, anchor.Height))
             control.Focus()
+            Application.AddMessageFilter(_dropDown)
             While _dropDown.Visible
                 Application.DoEvents()
                 Threading.Thread.Sleep(10)
             End While
+            Application.RemoveMessageFilter(_dropDown)
             _dropDown.Items.Remove(host)
             host.Control.Parent = Nothing
             _dropDown.Dispose()
@@ -552,9 +554,28 @@ Namespace VisualHint.SmartPropertyGrid
         ''' </summary>
         Private Class DropDown
             Inherits ToolStripDropDown
+            Implements IMessageFilter
+            Private Const WM_KEYDOWN As Integer = &H100
+            Private Const WM_LBUTTONDOWN As Integer = &H201
+            Private Const WM_RBUTTONDOWN As Integer = &H204
+            Private Const WM_MBUTTONDOWN As Integer = &H207
+
             Friend Sub Dismiss()
                 ProcessDialogKey(Keys.Escape)
             End Sub
+
+            ''' <summary>
+            ''' Application.DoEvents, which the wait runs, leaves out what Mono's message loop does
+            ''' for an open drop-down: dialog keys never reach it from the focused picker and a press
+            ''' elsewhere does not close it. So Escape, or a press outside it, dismisses it here; the
+            ''' press goes no further, as it would otherwise reach the sheet while its editor still waits.
+            ''' </summary>
+            Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                Dim escape As Boolean = m.Msg = WM_KEYDOWN AndAlso CType(m.WParam.ToInt32(), Keys) = Keys.Escape
+                Dim pressOutside As Boolean = (m.Msg = WM_LBUTTONDOWN OrElse m.Msg = WM_RBUTTONDOWN OrElse m.Msg = WM_MBUTTONDOWN) AndAlso Not Bounds.Contains(MousePosition)
+                If escape OrElse pressOutside Then Dismiss()
+                Return escape OrElse pressOutside
+            End Function
         End Class
 
         Public Function ShowDialog(ByVal dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
