@@ -225,8 +225,8 @@ Namespace Properties.Editors
     End Class
 
     ''' <summary>
-    ''' Second exponents editor that uses a different picker control at its own width, so its OK
-    ''' button shows. It shares the fallback "2" with EditorExponents.
+    ''' Second exponents editor that uses a different picker control at width 280. It shares the
+    ''' fallback "2" with EditorExponents.
     ''' </summary>
     Friend Class EditorExponents2
         Inherits UITypeEditor
@@ -247,6 +247,7 @@ Namespace Properties.Editors
             ' The incoming value is handed over before Setup is called.
             editor.Exponents = value
             editor.Setup()
+            editor.Width = 280
             editor.BackColor = SystemColors.Control
             ' Returns only after the drop-down closes.
             iwfes.DropDownControl(editor)

@@ -51,12 +51,12 @@ Partial Class EditorDecimalsControl
         'TableLayoutPanel
         '
         resources.ApplyResources(Me.TableLayoutPanel, "TableLayoutPanel")
-        Me.TableLayoutPanel.Controls.Add(Me.chk3, 0, 0)
-        Me.TableLayoutPanel.Controls.Add(Me.chk4, 0, 0)
-        Me.TableLayoutPanel.Controls.Add(Me.chk5, 0, 0)
         Me.TableLayoutPanel.Controls.Add(Me.chk0, 0, 0)
         Me.TableLayoutPanel.Controls.Add(Me.chk1, 0, 0)
         Me.TableLayoutPanel.Controls.Add(Me.chk2, 0, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk3, 0, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk4, 0, 0)
+        Me.TableLayoutPanel.Controls.Add(Me.chk5, 0, 0)
         Me.TableLayoutPanel.Name = "TableLayoutPanel"
         '
         'chk3

@@ -52,6 +52,7 @@ Partial Class EditorDenominatorsControl
         '
         'TableLayoutPanel1
         '
+        Me.TableLayoutPanel1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.TableLayoutPanel1.ColumnCount = 5
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 34.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 34.0!))
@@ -97,6 +98,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox1
         '
         Me.CheckBox1.AutoSize = True
+        Me.CheckBox1.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox1.Name = "CheckBox1"
         Me.CheckBox1.TabIndex = 0
         Me.CheckBox1.Text = "3"
@@ -105,6 +107,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox2
         '
         Me.CheckBox2.AutoSize = True
+        Me.CheckBox2.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox2.Name = "CheckBox2"
         Me.CheckBox2.TabIndex = 1
         Me.CheckBox2.Text = "4"
@@ -113,6 +116,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox3
         '
         Me.CheckBox3.AutoSize = True
+        Me.CheckBox3.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox3.Name = "CheckBox3"
         Me.CheckBox3.TabIndex = 2
         Me.CheckBox3.Text = "5"
@@ -121,6 +125,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox4
         '
         Me.CheckBox4.AutoSize = True
+        Me.CheckBox4.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox4.Name = "CheckBox4"
         Me.CheckBox4.TabIndex = 3
         Me.CheckBox4.Text = "6"
@@ -129,6 +134,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox5
         '
         Me.CheckBox5.AutoSize = True
+        Me.CheckBox5.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox5.Name = "CheckBox5"
         Me.CheckBox5.TabIndex = 4
         Me.CheckBox5.Text = "7"
@@ -137,6 +143,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox6
         '
         Me.CheckBox6.AutoSize = True
+        Me.CheckBox6.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox6.Name = "CheckBox6"
         Me.CheckBox6.TabIndex = 5
         Me.CheckBox6.Text = "8"
@@ -145,6 +152,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox7
         '
         Me.CheckBox7.AutoSize = True
+        Me.CheckBox7.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox7.Name = "CheckBox7"
         Me.CheckBox7.TabIndex = 6
         Me.CheckBox7.Text = "9"
@@ -153,6 +161,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox8
         '
         Me.CheckBox8.AutoSize = True
+        Me.CheckBox8.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox8.Name = "CheckBox8"
         Me.CheckBox8.TabIndex = 7
         Me.CheckBox8.Text = "10"
@@ -161,6 +170,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox9
         '
         Me.CheckBox9.AutoSize = True
+        Me.CheckBox9.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox9.Name = "CheckBox9"
         Me.CheckBox9.TabIndex = 8
         Me.CheckBox9.Text = "11"
@@ -169,6 +179,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox10
         '
         Me.CheckBox10.AutoSize = True
+        Me.CheckBox10.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox10.Name = "CheckBox10"
         Me.CheckBox10.TabIndex = 9
         Me.CheckBox10.Text = "12"
@@ -177,6 +188,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox11
         '
         Me.CheckBox11.AutoSize = True
+        Me.CheckBox11.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox11.Name = "CheckBox11"
         Me.CheckBox11.TabIndex = 10
         Me.CheckBox11.Text = "13"
@@ -185,6 +197,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox12
         '
         Me.CheckBox12.AutoSize = True
+        Me.CheckBox12.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox12.Name = "CheckBox12"
         Me.CheckBox12.TabIndex = 11
         Me.CheckBox12.Text = "14"
@@ -193,6 +206,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox13
         '
         Me.CheckBox13.AutoSize = True
+        Me.CheckBox13.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox13.Name = "CheckBox13"
         Me.CheckBox13.TabIndex = 12
         Me.CheckBox13.Text = "15"
@@ -201,6 +215,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox14
         '
         Me.CheckBox14.AutoSize = True
+        Me.CheckBox14.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox14.Name = "CheckBox14"
         Me.CheckBox14.TabIndex = 13
         Me.CheckBox14.Text = "16"
@@ -209,6 +224,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox15
         '
         Me.CheckBox15.AutoSize = True
+        Me.CheckBox15.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox15.Name = "CheckBox15"
         Me.CheckBox15.TabIndex = 14
         Me.CheckBox15.Text = "17"
@@ -217,6 +233,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox16
         '
         Me.CheckBox16.AutoSize = True
+        Me.CheckBox16.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox16.Name = "CheckBox16"
         Me.CheckBox16.TabIndex = 15
         Me.CheckBox16.Text = "18"
@@ -225,6 +242,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox17
         '
         Me.CheckBox17.AutoSize = True
+        Me.CheckBox17.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox17.Name = "CheckBox17"
         Me.CheckBox17.TabIndex = 16
         Me.CheckBox17.Text = "19"
@@ -233,6 +251,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox18
         '
         Me.CheckBox18.AutoSize = True
+        Me.CheckBox18.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox18.Name = "CheckBox18"
         Me.CheckBox18.TabIndex = 17
         Me.CheckBox18.Text = "20"
@@ -241,6 +260,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox19
         '
         Me.CheckBox19.AutoSize = True
+        Me.CheckBox19.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox19.Name = "CheckBox19"
         Me.CheckBox19.TabIndex = 18
         Me.CheckBox19.Text = "21"
@@ -249,6 +269,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox20
         '
         Me.CheckBox20.AutoSize = True
+        Me.CheckBox20.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox20.Name = "CheckBox20"
         Me.CheckBox20.TabIndex = 19
         Me.CheckBox20.Text = "22"
@@ -257,6 +278,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox21
         '
         Me.CheckBox21.AutoSize = True
+        Me.CheckBox21.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox21.Name = "CheckBox21"
         Me.CheckBox21.TabIndex = 20
         Me.CheckBox21.Text = "23"
@@ -265,6 +287,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox22
         '
         Me.CheckBox22.AutoSize = True
+        Me.CheckBox22.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox22.Name = "CheckBox22"
         Me.CheckBox22.TabIndex = 21
         Me.CheckBox22.Text = "24"
@@ -273,6 +296,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox23
         '
         Me.CheckBox23.AutoSize = True
+        Me.CheckBox23.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox23.Name = "CheckBox23"
         Me.CheckBox23.TabIndex = 22
         Me.CheckBox23.Text = "25"
@@ -281,6 +305,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox24
         '
         Me.CheckBox24.AutoSize = True
+        Me.CheckBox24.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox24.Name = "CheckBox24"
         Me.CheckBox24.TabIndex = 23
         Me.CheckBox24.Text = "26"
@@ -289,6 +314,7 @@ Partial Class EditorDenominatorsControl
         'CheckBox25
         '
         Me.CheckBox25.AutoSize = True
+        Me.CheckBox25.Margin = New System.Windows.Forms.Padding(1, 3, 1, 3)
         Me.CheckBox25.Name = "CheckBox25"
         Me.CheckBox25.TabIndex = 24
         Me.CheckBox25.Text = "27"
@@ -296,6 +322,7 @@ Partial Class EditorDenominatorsControl
         '
         'ButtonOk
         '
+        Me.ButtonOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.ButtonOk.Location = New System.Drawing.Point(97, 120)
         Me.ButtonOk.Name = "ButtonOk"
         Me.ButtonOk.Size = New System.Drawing.Size(75, 23)
