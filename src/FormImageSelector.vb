@@ -569,7 +569,7 @@ Public Class FormImageSelector
                 Catch ex As Exception
                     ' A file that fails to load is reported and skipped. Its key and position are
                     ' not consumed, because the increments below were never reached.
-                    MessageBox.Show("Cannot display the image: " & fn.Substring(fn.LastIndexOf("\"c)) & _
+                    MessageBox.Show("Cannot display the image: " & IO.Path.GetFileName(fn) & _
                      ". You may not have permission to read the file, or " & _
                      "it may be corrupt." & _
                      ControlChars.Lf & ControlChars.Lf & "Reported error: " & ex.Message)
