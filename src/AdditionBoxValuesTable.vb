@@ -160,21 +160,31 @@ Public Class AdditionBoxValuesTable
         ' MemberwiseClone would leave the copy sharing every collection and answer object, so each
         ' one is replaced with a clone.
         Dim newObject As AdditionBoxValuesTable = CType(MemberwiseClone(), AdditionBoxValuesTable)
-        Dim newColumns As New MyCollections.TCollection(Of AdditionBoxValuesTable.Column)
-        For Each column As AdditionBoxValuesTable.Column In Me.Columns
-            newColumns.Add(CType(column.Clone(), AdditionBoxValuesTable.Column))
-        Next
-        newObject.Columns = newColumns
-        Dim newRows As New MyCollections.TCollection(Of AdditionBoxValuesTable.Row)
-        For Each row As AdditionBoxValuesTable.Row In Me.Rows
-            newRows.Add(CType(row.Clone(), AdditionBoxValuesTable.Row))
-        Next
-        newObject.Rows = newRows
         Dim newCells As New MyCollections.TCollection(Of AdditionBoxValuesTable.Cell)
         For Each cell As AdditionBoxValuesTable.Cell In Me.Cells
             newCells.Add(CType(cell.Clone(), AdditionBoxValuesTable.Cell))
         Next
         newObject.Cells = newCells
+        Dim newColumns As New MyCollections.TCollection(Of AdditionBoxValuesTable.Column)
+        For Each column As AdditionBoxValuesTable.Column In Me.Columns
+            Dim newColumn As AdditionBoxValuesTable.Column = CType(column.Clone(), AdditionBoxValuesTable.Column)
+            newColumn.Cells = New MyCollections.TCollection(Of AdditionBoxValuesTable.Cell)
+            For Each cell As AdditionBoxValuesTable.Cell In column.Cells
+                newColumn.Cells.Add(newCells(cell.Index))
+            Next
+            newColumns.Add(newColumn)
+        Next
+        newObject.Columns = newColumns
+        Dim newRows As New MyCollections.TCollection(Of AdditionBoxValuesTable.Row)
+        For Each row As AdditionBoxValuesTable.Row In Me.Rows
+            Dim newRow As AdditionBoxValuesTable.Row = CType(row.Clone(), AdditionBoxValuesTable.Row)
+            newRow.Cells = New MyCollections.TCollection(Of AdditionBoxValuesTable.Cell)
+            For Each cell As AdditionBoxValuesTable.Cell In row.Cells
+                newRow.Cells.Add(newCells(cell.Index))
+            Next
+            newRows.Add(newRow)
+        Next
+        newObject.Rows = newRows
         newObject.AnswerColumn = CType(Me.AnswerColumn.Clone(), AdditionBoxValuesTable.Column)
         newObject.AnswerRow = CType(Me.AnswerRow.Clone(), AdditionBoxValuesTable.Row)
         newObject.AnswerDiagonalDown = CType(Me.AnswerDiagonalDown.Clone(), AdditionBoxValuesTable.Cell)
