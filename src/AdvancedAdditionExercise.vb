@@ -612,6 +612,10 @@ Public Class AdvancedAdditionExercise
                     ' Stores the decimal value in the number.
                     singleNumber.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(decTempNumber)
                     If singleNumber.Currency = True Then
+                        If singleNumber.DecimalPlaces > 2 Then
+                            decTempNumber = Math.Round(decTempNumber, 2)
+                            singleNumber.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(decTempNumber)
+                        End If
                         If singleNumber.DecimalPlaces = 1 Then
                             decTempNumber = decTempNumber * 100
                         End If
@@ -636,6 +640,8 @@ Public Class AdvancedAdditionExercise
 
             boolResult = True
         End If
+
+        objEditor.Dispose()
 
         Return boolResult
     End Function
