@@ -212,9 +212,9 @@ Public Class AdvancedDivision
 
         For i = 0 To Me.NumberSet.Groups.Count - 1
             exercise = New AdvancedDivisionExercise(Me.NumberSet.Groups.Item(i))
-            ' Currency answers always use RoundTo3, whatever RoundAnswers says.
+            ' Currency answers always use RoundTo2, whatever RoundAnswers says.
             If Me.Currency Then
-                exercise.RoundAnswer = Enumerations.DecimalRoundingEnumeration.RoundTo3
+                exercise.RoundAnswer = Enumerations.DecimalRoundingEnumeration.RoundTo2
             Else
                 exercise.RoundAnswer = Me.RoundAnswers
             End If
