@@ -523,7 +523,7 @@ Public Class AdvancedDivisionExercise
         'declarations
         Dim i As Integer
 
-        Dim editor As New AdvancedDivisionEditor()
+        Using editor As New AdvancedDivisionEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
         'set values
@@ -547,6 +547,10 @@ Public Class AdvancedDivisionExercise
                     ' Currency is fixed at 2 decimal places. Input with 1 or 0 places is first
                     ' scaled by 10 or 100, so 7 becomes 700 and 3.5 becomes 350 before RemoveDecimals.
                     If (num.Currency = True) Then
+                        If (num.DecimalPlaces > 2) Then
+                            temp = Math.Round(temp, 2)
+                            num.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(temp)
+                        End If
                         If (num.DecimalPlaces = 1) Then
                             temp *= 100
                         End If
@@ -571,6 +575,8 @@ Public Class AdvancedDivisionExercise
             Me.CalculateSolution()
             Return True
         End If
+
+        End Using
 
         Return False
     End Function
