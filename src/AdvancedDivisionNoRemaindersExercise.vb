@@ -460,9 +460,11 @@ Public Class AdvancedDivisionNoRemaindersExercise
             Next
             ' Recomputes so the edited dividend is again trimmed to a multiple of the divisor.
             ' Returns True only when the dialog closes with OK.
+            defEditor.Dispose()
             Me.CalculateSolution()
             Return True
         Else
+            defEditor.Dispose()
             Return False
         End If
     End Function
