@@ -330,6 +330,10 @@ Public Class AdvancedMultiplicationExercise
                     ' Currency numbers are kept with two decimal places. Example: "3.5" has
                     ' one place and becomes 350, "3" has none and becomes 300.
                     If Num.Currency = True Then 'need to multiply the value
+                        If Num.DecimalPlaces > 2 Then
+                            decValue = Math.Round(decValue, 2)
+                            Num.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(decValue)
+                        End If
                         If Num.DecimalPlaces = 1 Then
                             decValue = decValue * 100D
                         End If
@@ -351,6 +355,8 @@ Public Class AdvancedMultiplicationExercise
 
             OK = True
         End If
+
+        Editor.Dispose()
 
         ' Cancel leaves the numbers untouched and returns False.
         Return OK
