@@ -380,7 +380,7 @@ Public Class AdvancedMultiplicationPowersExercise
     End Function
 
     Public Overrides Function Edit() As Boolean
-        Dim dialog As New AdvancedMultiplicationEditor
+        Using dialog As New AdvancedMultiplicationEditor
         dialog.GroupBox1.Text = ExerciseNumber.Text
         Dim index As Integer
 
@@ -413,6 +413,10 @@ Public Class AdvancedMultiplicationPowersExercise
                     ' multiplied by 100, and so are one-place amounts, so 3 becomes 300 and 3.5
                     ' becomes 350.0 before RemoveDecimals.
                     If item.Currency Then
+                        If item.DecimalPlaces > 2 Then
+                            value = Math.Round(value, 2)
+                            item.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(value)
+                        End If
                         If item.DecimalPlaces = 1 Then value = Decimal.Multiply(value, 100)
                         If item.DecimalPlaces = 0 Then value = Decimal.Multiply(value, 100)
                         item.DecimalPlaces = 2
@@ -435,6 +439,7 @@ Public Class AdvancedMultiplicationPowersExercise
         End If
 
         Return False
+        End Using
     End Function
 #End Region
 
