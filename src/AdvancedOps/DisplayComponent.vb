@@ -183,6 +183,7 @@ Namespace AdvancedOps
       graphics.DrawString(Me.Value, myScaledFont, myBrush, scaledLeft, scaledTop, drawFormat)
       myBrush.Dispose()
       myScaledFont.Dispose()
+      drawFormat.Dispose()
     End Sub
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
