@@ -682,7 +682,7 @@ Namespace AdvancedOps
     Public Overrides Function EditElement1() As Boolean
       Dim changed As Boolean
 
-      Dim editor As New PatternsEditor(Me.Patterns)
+      Using editor As New PatternsEditor(Me.Patterns)
       Dim result As DialogResult
       result = editor.ShowDialog()
 
@@ -693,6 +693,7 @@ Namespace AdvancedOps
         Me.ExerciseSetGenerate()
         changed = True
       End If
+      End Using
 
       Return changed
     End Function
