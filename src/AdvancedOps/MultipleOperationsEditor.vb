@@ -154,7 +154,7 @@ Public Class MultipleOperationsEditor
                         'need to insert a * in front (i.e. 2(a+4)
                         evaluatedComponents += "*"
                         evaluatedComponents += cmp.Value
-                        foundNumAlready = False
+                        foundNumAlready = True
                     Else
                         evaluatedComponents += cmp.Value
                         foundNumAlready = True
@@ -246,6 +246,10 @@ Public Class MultipleOperationsEditor
                 Select Case currChar
                     Case "^"
                         foundExponent = True
+                        If j = tempString.Length - 1 Then
+                            cmp = New ParseComponent(AdvancedOpsComponentTypeEnumeration.Exponent, String.Empty)
+                            newColl.Add(cmp)
+                        End If
                     Case "("
                         cmp = New ParseComponent(AdvancedOpsComponentTypeEnumeration.LeftParenthesis, currChar)
                         newColl.Add(cmp)
