@@ -327,6 +327,8 @@ Namespace AdvancedOps
 				answer = True
 			End If
 
+			newForm.Dispose()
+
 			' Stays False when the dialog is closed any way other than OK.
 			Return answer
 		End Function
