@@ -183,7 +183,7 @@ Namespace AdvancedOps
 							Else
 								ParseValue += CStr(oneParseComponent.Value)
 							End If
-							isNumber = False
+							isNumber = True
 						Else
 							decimalNumber = CDec(oneParseComponent.Value)
 							If decimalNumber < 0D Then
@@ -322,7 +322,11 @@ Namespace AdvancedOps
 				If Not oneDisplayComponent.Symbol Then
 					' Symbols get an extra 10 pixels, matching the 5 pixels placed on each side of
 					' them in SetLocationLeft.
-					width += oneDisplayComponent.Width
+					If oneDisplayComponent.DisplayType = AdvancedOpsComponentTypeEnumeration.Exponent Then
+						width += oneDisplayComponent.Width + 2
+					Else
+						width += oneDisplayComponent.Width
+					End If
 				Else
 					If oneDisplayComponent.DisplayType = AdvancedOpsComponentTypeEnumeration.Exponent Then
 						width += oneDisplayComponent.Width + 2
