@@ -175,7 +175,7 @@ Public Class AdvancedSubtraction
 						If highestMinuendValue - numberTwo.GeneratedValue >= 0 Then Exit For
 						' On the last try the subtrahend is set to the minuend, so the difference
 						' is zero.
-						If tries = 100 Then numberTwo.GeneratedValue = numberOne.GeneratedValue 'default to the lowest possible value
+						If tries = 100 Then numberTwo.GeneratedValue = highestMinuendValue 'default to the lowest possible value
 					Next tries
 				Else
 					numberOne.GeneratedValue = MyMath.Utilities.GetRandomLong(minuend, highestMinuend, minuendDistribution, minuendRanges)
