@@ -395,6 +395,10 @@ Public Class AdvancedSubtractionExercise
                     ' Currency values keep two places. One place or none multiplies by 100,
                     ' so 4.5 becomes 450.0 and 4 becomes 400 before RemoveDecimals.
                     If n.Currency = True Then
+                        If n.DecimalPlaces > 2 Then
+                            tempValue = Math.Round(tempValue, 2)
+                            n.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(tempValue)
+                        End If
                         If n.DecimalPlaces = 1 Then
                             tempValue = tempValue * 100
                         End If
@@ -415,8 +419,10 @@ Public Class AdvancedSubtractionExercise
             Next
             ' The solution is recomputed from the edited numbers before reporting success.
             CalculateSolution()
+            editor.Dispose()
             Return True
         End If
+        editor.Dispose()
     End Function
 
     Public Overrides Function Clone() As Object
