@@ -294,7 +294,7 @@ Friend Module EquationsIUtilities
         'TRUE for all pages
         iterator = navigator.SelectDescendants("Info", "http://www.zallalor.com", True)
 
-        iterator.MoveNext()
+        If Not iterator.MoveNext() Then Return False
 
         iterator = iterator.Current.SelectChildren(XPathNodeType.Element)
         Dim activity As String = String.Empty
@@ -830,6 +830,7 @@ Public Class DisplayComponent
         graphics.DrawString(Me.Value, myFont, myBrush, x, y, copyformat)
         myBrush.Dispose()
         myFont.Dispose()
+        copyformat.Dispose()
 
     End Sub
 
