@@ -421,7 +421,7 @@ Namespace Algebra
                                 ' Example: 3.25 - 3 = 0.25 > 0, so the try is rejected.
                                 Dim tempNumber As Decimal = Decimal.Truncate(ex.SolutionValue)
                                 Dim tempDecimal As Decimal = ex.SolutionValue - tempNumber
-                                If tempDecimal > 0 Then
+                                If tempDecimal <> 0 Then
                                     Continue For
                                 End If
                             End If
@@ -674,7 +674,7 @@ Namespace Algebra
         End Function
 
         Public Overrides Function EditElement1() As Boolean
-            Dim propertiesEditor As New EquationsDefinedVariablePatternsEditor(Patterns)
+            Using propertiesEditor As New EquationsDefinedVariablePatternsEditor(Patterns)
             Dim result = propertiesEditor.ShowDialog()
 
             ' On OK the editor's patterns replace the current ones and the whole set is
@@ -684,6 +684,7 @@ Namespace Algebra
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
             Return False
         End Function
 
