@@ -49,6 +49,10 @@ Public Class EquationsExpression
     Private _variableValue As Decimal
     Private _dotForMultiplication As Boolean = True
     Private _preventConsecutiveSymbols As Boolean
+    ''' <summary>
+    ''' First part index not yet placed in a group while fraction groups are built.
+    ''' </summary>
+    Private _fractionScanStart As Integer
 
 #End Region
 
@@ -541,6 +545,7 @@ Public Class EquationsExpression
 
         ' Clearing first lets this run again after the parts change without doubling the groups.
         DisplayGroups.Clear()
+        _fractionScanStart = 0
 
         Dim fractional As Boolean
         Dim i As Integer = 0
@@ -609,7 +614,7 @@ Public Class EquationsExpression
 
         ' The numerator starts after the last "{" that is not followed by another "{" and ends
         ' before the first single "}". With doubled braces, only the inner pair counts.
-        For i As Integer = 0 To divisionIndex - 1
+        For i As Integer = _fractionScanStart To divisionIndex - 1
             Select Case ParseComponents(i).ParseType
                 Case AlgebraComponentTypeEnumeration.LeftCurlyBrace
 
@@ -651,8 +656,8 @@ Public Class EquationsExpression
         ' The braces themselves are never displayed. For 2, +, {, x, }, /, {, 4, }, the "before"
         ' group is "2 +", the fraction is x over 4, and no "after" group is made because index 7
         ' is not below 7.
-        If numeratorStartIndex >= 2 Then
-            beforeStartIndex = 0
+        If numeratorStartIndex >= _fractionScanStart + 2 Then
+            beforeStartIndex = _fractionScanStart
             beforeEndIndex = numeratorStartIndex - 2
 
             displayGroup = New ComponentGroup()
@@ -669,7 +674,15 @@ Public Class EquationsExpression
             DisplayGroups.Add(displayGroup)
         End If
 
-        If denominatorEndIndex < ParseComponents.Count - 2 Then
+        _fractionScanStart = denominatorEndIndex + 2
+        Dim lastFraction As Boolean = True
+        For i As Integer = denominatorEndIndex + 2 To ParseComponents.Count - 1
+            If ParseComponents(i).ParseType = AlgebraComponentTypeEnumeration.SymbolDivision AndAlso ParseComponents(i - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then
+                lastFraction = False
+            End If
+        Next i
+
+        If lastFraction AndAlso denominatorEndIndex < ParseComponents.Count - 2 Then
             afterStartIndex = denominatorEndIndex + 2
             afterEndIndex = ParseComponents.Count - 1
 
@@ -791,8 +804,14 @@ Public Class EquationsExpression
         Next component
 
         objHeight = _solutionGroup.CalculateHeight()
+        If objHeight > height Then
+            height = objHeight
+        End If
 
         objHeight = _answerGroup.CalculateHeight()
+        If objHeight > height Then
+            height = objHeight
+        End If
 
         Return height
     End Function
