@@ -589,7 +589,7 @@ Namespace Algebra
                                 ' fraction, so any remainder left over means the solution was not
                                 ' whole.
                                 Dim integralPart As Decimal = Decimal.Truncate(expression.SolutionValue)
-                                If expression.SolutionValue - integralPart > 0 Then
+                                If expression.SolutionValue - integralPart <> 0 Then
                                     GoTo NextTry
                                 End If
                             End If
@@ -925,15 +925,16 @@ NextTry:
         End Function
 
         Public Overrides Function EditElement1() As Boolean
-            Dim editor As New EquationsIPatternsEditor(Me.Patterns)
-            Dim d As Windows.Forms.DialogResult = editor.ShowDialog()
-            ' Patterns are replaced only on OK, and the set is then regenerated so they take
-            ' effect. Cancel leaves both patterns and exercises as they were.
-            If d = Windows.Forms.DialogResult.OK Then
-                _patterns = editor.Patterns
-                ExerciseSetGenerate()
-                Return True
-            End If
+            Using editor As New EquationsIPatternsEditor(Me.Patterns)
+                Dim d As Windows.Forms.DialogResult = editor.ShowDialog()
+                ' Patterns are replaced only on OK, and the set is then regenerated so they take
+                ' effect. Cancel leaves both patterns and exercises as they were.
+                If d = Windows.Forms.DialogResult.OK Then
+                    _patterns = editor.Patterns
+                    ExerciseSetGenerate()
+                    Return True
+                End If
+            End Using
             Return False
         End Function
 
