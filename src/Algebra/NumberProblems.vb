@@ -706,13 +706,14 @@ Public Class NumberProblems
 
 		' On OK, the problem list is replaced by the dialog's and the whole set is regenerated.
 		' Cancelling changes nothing.
-		Dim projectionsDialog As New ProblemSelector(Problems)
-		result = projectionsDialog.ShowDialog()
-		If result = System.Windows.Forms.DialogResult.OK Then
-			_problems = projectionsDialog.Problems
-			Me.ExerciseSetGenerate()
-			Return True
-		End If
+		Using projectionsDialog As New ProblemSelector(Problems)
+			result = projectionsDialog.ShowDialog()
+			If result = System.Windows.Forms.DialogResult.OK Then
+				_problems = projectionsDialog.Problems
+				Me.ExerciseSetGenerate()
+				Return True
+			End If
+		End Using
 		Return False
 	End Function
 
