@@ -139,7 +139,7 @@ Public Class NumberProblemsExercise
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
         Dim lbl As XLabel
         For Each lbl In m_labels
-            lbl.Color = newColor
+            If lbl.Key <> "solution" Then lbl.Color = newColor
         Next
         m_answerLine.Color = newColor
     End Sub
