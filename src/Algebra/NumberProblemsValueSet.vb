@@ -772,7 +772,7 @@ Namespace Algebra
 
             myMultiple = myRandom.Next(2, 9)
             myNum1 = myRandom.Next(2, 13)
-            myNumToSubtract = myRandom.Next((myNumToSubtract * myNum1)) + 1
+            myNumToSubtract = myRandom.Next((myMultiple * myNum1)) + 1
             myResult = (myMultiple * myNum1) - myNumToSubtract
 
             'Get the strings
