@@ -135,7 +135,7 @@ Public Class AnglesExercise
     Public Overrides Function Edit() As Boolean
         Dim exerciseModified As Boolean
         'make a new editor
-        Dim editor As AnglesEditor = New AnglesEditor()
+        Using editor As AnglesEditor = New AnglesEditor()
         'populate with current data
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = ValueSet.AngleSweep
@@ -152,6 +152,7 @@ Public Class AnglesExercise
             Angle.Update(ValueSet.AngleSweep)
             exerciseModified = True
         End If
+        End Using
         Return exerciseModified
     End Function
 
