@@ -196,7 +196,7 @@ Public Class BaseTenBlocksExercise
     ''' <returns>True if the user made a change to the exercise, False otherwise.</returns>
     ''' <remarks></remarks>
     Public Overrides Function Edit() As Boolean
-        Dim MyEditor As New BaseTenBlocksEditor
+        Using MyEditor As New BaseTenBlocksEditor
         MyEditor.GroupBox1.Text = Me.ExerciseNumber.Text
         MyEditor.TextBox1.Text = Me.ValueSet.NumericValue
 
@@ -209,6 +209,7 @@ Public Class BaseTenBlocksExercise
             Me.ValueSet.Answer = MyMath.Utilities.ConvertToRoman(Me.ValueSet.NumericValue)
             Return True
         End If
+        End Using
         Return False
     End Function
 
