@@ -753,6 +753,7 @@ Public Class FactFamiliesTable
                 ' Release resources
                 If Not brush Is Nothing Then brush.Dispose()
                 If Not zoomFont Is Nothing Then zoomFont.Dispose()
+                cellFormat.Dispose()
                 ' The border is drawn whether or not the key text was, so the empty box stays
                 ' visible on a sheet without answers.
                 If Me.HasBorder = True Then Me.DrawBorder(graphics, offsetLeft, offsetTop, zoom)
@@ -845,6 +846,7 @@ Public Class FactFamiliesTable
                 cellFormat.Alignment = System.Drawing.StringAlignment.Far
                 cellFormat.LineAlignment = System.Drawing.StringAlignment.Far
                 graphics.DrawString(Me.TriangleRight, zoomFont, brush, rect, cellFormat)
+                cellFormat.Dispose()
                 ' Release resources
                 If Not brush Is Nothing Then brush.Dispose()
                 If Not zoomFont Is Nothing Then zoomFont.Dispose()
