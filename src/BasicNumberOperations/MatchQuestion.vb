@@ -197,6 +197,7 @@ Public Class MatchQuestion
     Next
   End Sub
   Public Sub ApplyFontColorChange(ByVal newColor As Color)
+    _color = newColor
     For Each item As XLabel In _labels
       item.Color = newColor
     Next
