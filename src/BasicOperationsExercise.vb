@@ -378,14 +378,14 @@ Public MustInherit Class BasicOperationsExercise
         Dim totalWidth2 As Integer
         ' Each label adds its width plus a 2-pixel gap, the same 2-pixel step that
         ' SetLocationLeftHorizontal uses between labels.
-        For count = width To Labels.Count - 1
+        For count = width To Labels.Count - 2
             labelWidth = Labels(count).Width
             totalWidth2 += labelWidth
             totalWidth2 += 2
         Next
         InnerWidthSansAnswer = totalWidth2
         InnerWidth = totalWidth2 + 2 + Labels("answer").Width
-        OuterWidth = totalWidth2 + ExerciseNumberingAreaWidth
+        OuterWidth = InnerWidth + ExerciseNumberingAreaWidth
     End Sub
 
     ''' <summary>
