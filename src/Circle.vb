@@ -184,7 +184,7 @@ Public Class Circle
         Dim labelRect As Rectangle
 
         labelHeight = CType(Utilities.GetStringHeight(Me.Value, Me.Font, width) * zoom, Integer)
-        labelLeft = left
+        labelLeft = ((lineX1 + lineX2) \ 2) - (labelMaxWidth \ 2)
         ' The label box's bottom edge touches the line, so the text sits directly above it.
         labelTop = lineY1 - labelHeight
 
@@ -198,6 +198,7 @@ Public Class Circle
         graphics.DrawString(Me.Value, font, br, labelRect, drawFormat)
 
         br.Dispose()
+        drawFormat.Dispose()
 
         pen.Dispose()
         font.Dispose()
@@ -210,9 +211,10 @@ Public Class Circle
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
-        ' The clone shares the same _font object. Disposing either circle disposes the font the
-        ' other one still uses.
+        ' The clone gets its own copy of _font, so disposing either circle leaves the other's font
+        ' usable.
         Dim myClone As Circle = CType(Me.MemberwiseClone, Circle)
+        If Me._font IsNot Nothing Then myClone._font = CType(Me._font.Clone(), System.Drawing.Font)
 
         Return myClone
 
