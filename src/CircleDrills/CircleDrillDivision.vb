@@ -248,14 +248,14 @@ Public Class CircleDrillDivision
         Dim Duplicates As Boolean
         Dim aCircleDrillValueSet As CircleDrillValueSet
         Dim newValue As Decimal
-        ' Declared outside the set loop and never reset, so the first value of each later set is
-        ' checked against the previous set's values. ReDim Preserve to h then trims the array back
-        ' to this set's length.
+        ' Declared outside the set loop and reset at the start of each set, so each value is
+        ' checked only against the values of its own set.
         Dim currentValues() As Decimal = Nothing
 
         For z = 0 To Me.NumberOfExercises - 1   'number of sets
             aCircleDrillValueSet = New CircleDrillValueSet()
             aCircleDrillValueSet.Target = Me.Target
+            currentValues = Nothing
 
             For h As Integer = 0 To 9           'number of values
 
@@ -374,6 +374,10 @@ Public Class CircleDrillDivision
         For Each exercise As Exercise In tempExerciseCollection
             Me.Items.Add(CType(exercise.Clone(), Exercise))
         Next
+        ' Rebuild the exercises on the reordered value sets so indexes and references match.
+        CreateExercises()
+        CreateStructure()
+        RefreshStructure()
     End Sub
 #End Region
 
