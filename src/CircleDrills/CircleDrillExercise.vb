@@ -265,7 +265,7 @@ Public Class CircleDrillExercise
     Public Overrides Function Edit() As Boolean
         Dim valueChanged As Boolean
         'Load dialog
-        Dim editor As New CircleDrillEditor()
+        Using editor As New CircleDrillEditor()
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.TextBox1.Text = m_valueSet.Target
         'Display dialog
@@ -278,6 +278,7 @@ Public Class CircleDrillExercise
                 valueChanged = True
             End If
         End If
+        End Using
         Return (valueChanged)
     End Function
 
