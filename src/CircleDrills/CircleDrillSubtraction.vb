@@ -242,6 +242,7 @@ Public Property CircleDrillDisplaySize() As Integer
 
             valSet.Target = Target
             valSet.SubractionDirection = SubtractionDirection
+            values = Nothing
             ' Ten values per circle.
             For f = 0 To 9
                 isOpen = True
@@ -362,6 +363,11 @@ Public Property CircleDrillDisplaySize() As Integer
         For Each exercise As Exercise In newStructure
             Items.Add(CType(exercise.Clone, Exercise))
         Next exercise
+
+        ' Rebuild the exercises on the reordered value sets so indexes and references match.
+        CreateExercises()
+        CreateStructure()
+        RefreshStructure()
 
     End Sub
 
