@@ -263,6 +263,8 @@ Public Class CircleNumbersExercise : Inherits Items.Exercise
 
         End If
 
+        form.Dispose()
+
         Return haveChanges
 
     End Function 'Edit
