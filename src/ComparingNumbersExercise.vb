@@ -191,7 +191,7 @@ Public Class ComparingNumbersExercise
 	''' </summary>
 	Public Overrides Function Edit() As Boolean
 
-		Dim editor As ComparingNumbersEditor = New ComparingNumbersEditor()
+		Using editor As ComparingNumbersEditor = New ComparingNumbersEditor()
 
 		editor.GroupBox1.Text = ExerciseNumber.Text
 		editor.TextBox1.Text = Me.ValueSet.DValue1
@@ -209,6 +209,7 @@ Public Class ComparingNumbersExercise
 		Else
 			Return False 'no changes were made
 		End If
+		End Using
 
 	End Function
 
