@@ -413,6 +413,17 @@ Public Class FlexTable
         Newtable._columns = DirectCast(Columns.Clone(), MyCollections.TCollection(Of FlexColumn))
         Newtable._rows = DirectCast(Rows.Clone(), MyCollections.TCollection(Of FlexRow))
         Newtable._cells = DirectCast(Cells.Clone(), MyCollections.TCollection(Of FlexCell))
+        ' Rows and columns of the copy must hold the same cell objects as its flat list.
+        For Each Row As FlexRow In Newtable._rows
+            Row.Cells.Clear()
+        Next
+        For Each Column As FlexColumn In Newtable._columns
+            Column.Cells.Clear()
+        Next
+        For Each Cell As FlexCell In Newtable._cells
+            Newtable._rows(Cell.RowIndex).Cells.Add(Cell)
+            Newtable._columns(Cell.ColumnIndex).Cells.Add(Cell)
+        Next
         Newtable._labelInstructions = DirectCast(_labelInstructions.Clone(), XLabel)
         Return Newtable
     End Function
@@ -884,6 +895,7 @@ Public Class FlexCell
         B.Dispose()
         key.Dispose()
         fontVar.Dispose()
+        sf.Dispose()
     End Sub
 
 
