@@ -867,7 +867,7 @@ Namespace ConsumerMath
 
         Public Overrides Function EditElement1() As Boolean
             ' The editor works on a clone, so cancelling leaves ProblemTemplates unchanged.
-            Dim F As New CompoundInterestTemplateEditor(CType(ProblemTemplates.Clone(), TCollection(Of CompoundInterestProblemTemplate)))
+            Using F As New CompoundInterestTemplateEditor(CType(ProblemTemplates.Clone(), TCollection(Of CompoundInterestProblemTemplate)))
             Dim Answer As DialogResult = F.ShowDialog()
             If Answer = DialogResult.OK Then
                 ' On OK the templates are replaced and the whole set is regenerated, which
@@ -876,6 +876,7 @@ Namespace ConsumerMath
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
         End Function
 
 #End Region
