@@ -287,6 +287,7 @@ Public Class CompoundInterestTemplateEditor
         'Create new collection
         Me.DataGridViewX1.Rows.Clear()
         Me.ButtonItemSave.Enabled = False
+        m_documentChanged = False
 
         'Set file path
         m_filePath = String.Empty
@@ -311,8 +312,9 @@ Public Class CompoundInterestTemplateEditor
         If od.ShowDialog() = DialogResult.OK Then
             path = od.FileName
             ' Only a non-Nothing path chosen with OK goes on to be opened.
-            If path Is Nothing Then Exit Sub
+            If path Is Nothing Then od.Dispose() : Exit Sub
         Else
+            od.Dispose()
             Exit Sub
         End If
         od.Dispose()
@@ -446,7 +448,6 @@ Public Class CompoundInterestTemplateEditor
 
         'See if this is a new collection
         If m_filePath = String.Empty Then
-            ' SaveAs does not reset m_documentChanged itself, so it is reset here.
             If (SaveAs() = True) Then
                 m_documentChanged = False
                 Return True
@@ -476,9 +477,10 @@ Public Class CompoundInterestTemplateEditor
         sd.Filter = "Compound Interest Templates Collection (*.xml)|*.xml"
         sd.InitialDirectory = FileUtilities.AcquireDataDirectory()
         If sd.ShowDialog = DialogResult.OK Then
-            If sd.FileName Is Nothing Then Return False
+            If sd.FileName Is Nothing Then sd.Dispose() : Return False
             m_filePath = sd.FileName
         Else
+            sd.Dispose()
             Return False
         End If
         sd.Dispose()
@@ -491,6 +493,7 @@ Public Class CompoundInterestTemplateEditor
             Text = "Compound Interest Problem Templates: " + m_filePath
             ' The path is stored only after a successful write. ButtonOk_Click stores it too.
             My.Forms.FormWorkspace.AppSettings.TemplatesCompoundInterestFilePath = m_filePath
+            m_documentChanged = False
             Return True
         End If
 
@@ -550,6 +553,9 @@ Public Class CompoundInterestTemplateEditor
             xmlw.WriteEndDocument()
             xmlw.Flush()
 
+            'Show Saved File
+            ButtonItemSave.Enabled = False
+
             'Return value
             Return True
 
@@ -571,9 +577,6 @@ Public Class CompoundInterestTemplateEditor
                 fs.Close()
                 fs.Dispose()
             End If
-
-            'Show Saved File
-            ButtonItemSave.Enabled = False
         End Try
 
     End Function
@@ -585,7 +588,7 @@ Public Class CompoundInterestTemplateEditor
         'at least one row has data
         Dim hasData As Boolean
         For Each row As DataGridViewRow In Me.DataGridViewX1.Rows
-            If row.Cells(2).ToString <> String.Empty Then hasData = True : Exit For
+            If CStr(row.Cells(2).Value) <> String.Empty OrElse CStr(row.Cells(3).Value) <> String.Empty Then hasData = True : Exit For
         Next
 
         'Return result
@@ -610,7 +613,7 @@ Public Class CompoundInterestTemplateEditor
         ' together.
         description = CompoundInterestUtilities.GetProblemText("$225", "9%", "six years", "$121.50", "$346.50", "annually", template)
         solution = "Solution:  " + GetSolutionString(solveFor)
-        Utilities.ShowInfoMessage(Me, description)
+        Utilities.ShowInfoMessage(Me, description + vbCrLf + vbCrLf + solution)
 
     End Sub
 
