@@ -318,6 +318,7 @@ Public Class SimpleInterestTemplateEditor
 
         DataGridViewX1.Rows.Clear()
         ButtonItemSave.Enabled = False
+        m_documentChanged = False
 
         m_filePath = String.Empty
         Me.Text = "Simple Interest Problem Templates"
@@ -346,10 +347,12 @@ Public Class SimpleInterestTemplateEditor
         If openDialog.ShowDialog() = DialogResult.OK Then
             filePath = openDialog.FileName
             If filePath Is Nothing Then
+                openDialog.Dispose()
                 Exit Sub
             End If
 
         Else
+            openDialog.Dispose()
             Exit Sub
         End If
         openDialog.Dispose()
@@ -575,12 +578,14 @@ Public Class SimpleInterestTemplateEditor
         saveDialog.InitialDirectory = FileUtilities.AcquireDataDirectory()
         If saveDialog.ShowDialog() = DialogResult.OK Then
             If saveDialog.FileName Is Nothing Then
+                saveDialog.Dispose()
                 Return False
             Else
                 m_filePath = saveDialog.FileName
             End If
 
         Else
+            saveDialog.Dispose()
             Return False
         End If
 
@@ -592,6 +597,7 @@ Public Class SimpleInterestTemplateEditor
         If SaveCollection(m_filePath) = True Then
             Me.Text = "Simple Interest Problem Templates: " & m_filePath
             FormWorkspace.AppSettings.TemplatesSimpleInterestFilePath = m_filePath
+            m_documentChanged = False
             Return True
         End If
 
@@ -652,6 +658,7 @@ Public Class SimpleInterestTemplateEditor
                 .Flush()
             End With
 
+            ButtonItemSave.Enabled = False
             Return True
 
         Catch ex As IO.IOException
@@ -669,7 +676,6 @@ Public Class SimpleInterestTemplateEditor
                 fs.Close()
                 fs.Dispose()
             End If
-            ButtonItemSave.Enabled = False
         End Try
     End Function
 
@@ -683,7 +689,7 @@ Public Class SimpleInterestTemplateEditor
 
         Dim data As Boolean
         For Each row As DataGridViewRow In DataGridViewX1.Rows
-            If row.Cells(2).ToString <> String.Empty Then
+            If CStr(row.Cells(2).Value) <> String.Empty Then
                 data = True
                 Exit For
             End If
