@@ -824,7 +824,7 @@ Namespace ConsumerMath
 
         Public Overrides Function EditElement1() As Boolean
             ' The editor works on a clone, so Cancel leaves the templates untouched.
-            Dim templateEditorForm As New WagesTemplateEditor(CType(ProblemTemplates.Clone, TCollection(Of WagesProblemTemplate)))
+            Using templateEditorForm As New WagesTemplateEditor(CType(ProblemTemplates.Clone, TCollection(Of WagesProblemTemplate)))
             Dim dr As DialogResult = templateEditorForm.ShowDialog
             If dr = Windows.Forms.DialogResult.OK Then
                 _problemTemplates = CType(templateEditorForm.ProblemTemplates.Clone, TCollection(Of WagesProblemTemplate))
@@ -833,17 +833,19 @@ Namespace ConsumerMath
                 Me.ExerciseSetGenerate()
                 Return True
             End If
+            End Using
             Return False
         End Function
 
         Public Overrides Function EditElement2() As Boolean
-            Dim namesEditorForm As New ProblemNamesEditor(CType(ProblemNames.Clone, TCollection(Of ProblemName)))
+            Using namesEditorForm As New ProblemNamesEditor(CType(ProblemNames.Clone, TCollection(Of ProblemName)))
             Dim dr As DialogResult = namesEditorForm.ShowDialog
             If dr = Windows.Forms.DialogResult.OK Then
                 _problemNames = CType(namesEditorForm.ProblemNames.Clone, TCollection(Of ProblemName))
                 Me.ExerciseSetGenerate()
                 Return True
             End If
+            End Using
             Return False
         End Function
 
