@@ -214,6 +214,7 @@ Public Class WagesTemplateEditor
         m_blockGridEvents = True
         DataGridViewX1.Rows.Clear()
         ButtonItemSave.Enabled = False
+        m_documentChanged = False
         m_filePath = String.Empty
         Me.Text = "Wages Problem Templates"
         m_blockGridEvents = False
@@ -230,6 +231,7 @@ Public Class WagesTemplateEditor
             filePath = fileDialog.FileName
             If filePath Is Nothing Then Return
         Else
+            fileDialog.Dispose()
             Return
         End If
         fileDialog.Dispose()
@@ -355,6 +357,7 @@ Public Class WagesTemplateEditor
         If fileDialog.ShowDialog = DialogResult.OK Then
             If fileDialog.FileName Is Nothing Then Return False Else m_filePath = fileDialog.FileName
         Else
+            fileDialog.Dispose()
             Return False
         End If
         fileDialog.Dispose()
@@ -362,6 +365,7 @@ Public Class WagesTemplateEditor
         If SaveCollection(m_filePath) Then
             Me.Text = "Wages Problem Templates: " & m_filePath
             FormWorkspace.AppSettings.TemplatesWagesFilePath = m_filePath
+            m_documentChanged = False
             Return True
         End If
     End Function
@@ -404,6 +408,7 @@ Public Class WagesTemplateEditor
             writer.WriteEndElement()
             writer.WriteEndDocument()
             writer.Flush()
+            Me.ButtonItemSave.Enabled = False
             Return True
         Catch ex As System.IO.IOException
             Utilities.ShowWarningMessage("File could not be saved. " & "Reason: " & ex.Message)
@@ -418,7 +423,6 @@ Public Class WagesTemplateEditor
                 fileStream.Close()
                 fileStream.Dispose()
             End If
-            Me.ButtonItemSave.Enabled = False
         End Try
     End Function
     ''' <summary>
@@ -431,7 +435,7 @@ Public Class WagesTemplateEditor
         End If
         Dim status As Boolean
         For Each row As DataGridViewRow In Me.DataGridViewX1.Rows
-            If Not row.Cells(2).ToString = String.Empty Then
+            If Not String.IsNullOrEmpty(CStr(row.Cells(2).Value)) Then
                 status = True : Exit For
             End If
         Next
