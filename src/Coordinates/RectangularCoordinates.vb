@@ -509,7 +509,7 @@ Namespace Coordinates
     End Function
 
     Public Overrides Function EditElement1() As Boolean
-      Dim formGridFont As New FormFontDialog
+      Using formGridFont As New FormFontDialog
       formGridFont.HideColorOption = True
       formGridFont.MyFont = Me.GridFont
       ' The font changes only on OK. Going through GridFont keeps EditGridFont in step.
@@ -517,6 +517,7 @@ Namespace Coordinates
         Me.GridFont = formGridFont.MyFont
         Return True
       End If
+      End Using
       Return False
     End Function
 
@@ -524,6 +525,7 @@ Namespace Coordinates
     Public Overrides Function Clone() As Object
       ' The memberwise copy is passed to the base Clone, which returns the object handed back.
       Dim clonedSet As RectangularCoordinates = Me.MemberwiseClone
+      clonedSet.m_valueSets = DirectCast(Me.m_valueSets.Clone(), TCollection(Of RectangularCoordinatesValueSet))
       clonedSet = DirectCast(MyBase.Clone(clonedSet), RectangularCoordinates)
       Return clonedSet
     End Function
