@@ -89,6 +89,8 @@ Public Class RectangularCoordinatesGrid
 
                 myPen.CustomStartCap = arrow
                 myPen.CustomEndCap = arrow
+                arrow.Dispose()
+                myPath.Dispose()
             End If
 
             Dim x1, x2, y1, y2 As Single
@@ -186,6 +188,8 @@ Public Class RectangularCoordinatesGrid
 
                 myPen.CustomStartCap = arrow
                 myPen.CustomEndCap = arrow
+                arrow.Dispose()
+                myPath.Dispose()
             End If
 
             Dim x1, x2, y1, y2 As Single
@@ -453,6 +457,7 @@ Public Class RectangularCoordinatesGrid
             myBrush.Dispose()
             myKeyBrush.Dispose()
             myFont.Dispose()
+            myStringFormat2.Dispose()
         End Sub
 
         ''' <summary>
@@ -995,10 +1000,12 @@ Public Class RectangularCoordinatesGrid
             If (coordinate.Task = 0) Then
                 myBrush = New SolidBrush(Me.Color)
                 graphics.FillEllipse(myBrush, rect)
+                myBrush.Dispose()
             Else
                 If (drawKey) Then
                     myBrush = New SolidBrush(Me.KeyColor)
                     graphics.FillEllipse(myBrush, rect)
+                    myBrush.Dispose()
                 End If
             End If
         Next
@@ -1031,10 +1038,12 @@ Public Class RectangularCoordinatesGrid
             If (coordinate.Task = 0) Then
                 myBrush = New SolidBrush(Me.Color)
                 graphics.DrawString(coordinate.Label, myFont, myBrush, left, top, myStringFormat2)
+                myBrush.Dispose()
             Else
                 If (drawKey) Then
                     myBrush = New SolidBrush(Me.KeyColor)
                     graphics.DrawString(coordinate.Label, myFont, myBrush, left, top, myStringFormat2)
+                    myBrush.Dispose()
                 End If
             End If
         Next
@@ -1042,6 +1051,8 @@ Public Class RectangularCoordinatesGrid
         If (myBrush IsNot Nothing) Then
             myBrush.Dispose()
         End If
+        myFont.Dispose()
+        myStringFormat2.Dispose()
     End Sub
 
     ''' <summary>
