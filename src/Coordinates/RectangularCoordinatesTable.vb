@@ -250,6 +250,7 @@ Namespace Coordinates
                 brushKey.Dispose()
                 scaledFont.Dispose()
                 answerLinePen.Dispose()
+                format.Dispose()
             End Sub
 
             Public Function Clone() As Object Implements ICloneable.Clone
@@ -286,7 +287,7 @@ Namespace Coordinates
             ' Every coordinate gets room for a wide sample answer plus a margin of twice the font
             ' size.
             Dim cellWidth As Integer = CInt(StringUtilities.GetBufferedStringWidth("A = (-10,-10)", font) + font.Size * 2)
-            Dim numberColumns As Integer = Width \ cellWidth 'equals number of cells per row
+            Dim numberColumns As Integer = Math.Max(1, Width \ cellWidth) 'equals number of cells per row
             ' This half width becomes each cell's width, so a label cell and its answer cell
             ' together fill one cellWidth.
             middleIndex = cellWidth \ 2 'used for drawing the vertical line between factor and product columns
