@@ -601,14 +601,15 @@ Namespace Coordinates
         ''' GridFont changed.
         ''' </summary>
         Public Overrides Function EditElement1() As Boolean
-            Dim newFontDialog As New FormFontDialog
-            newFontDialog.HideColorOption = True
-            newFontDialog.MyFont = Me.GridFont
+            Using newFontDialog As New FormFontDialog
+                newFontDialog.HideColorOption = True
+                newFontDialog.MyFont = Me.GridFont
 
-            If newFontDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                Me.GridFont = newFontDialog.MyFont
-                Return True
-            End If
+                If newFontDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                    Me.GridFont = newFontDialog.MyFont
+                    Return True
+                End If
+            End Using
         End Function
 
 #End Region
