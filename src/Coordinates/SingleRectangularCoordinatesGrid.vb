@@ -395,6 +395,7 @@ Namespace Coordinates
         height = 8 * zoom
         rectF = New RectangleF(x, y, width, height)
 
+        If Not brush Is Nothing Then brush.Dispose()
         ' Task 0 points are always drawn in Color. Any other task is drawn in KeyColor only when
         ' drawKey is True.
         If coordinate.Task = 0 Then
@@ -433,6 +434,7 @@ Namespace Coordinates
         x = coordinate.Left * zoom + fontHeight * 3 - offsetLeft
         y = coordinate.Top * zoom + fontHeight * 1 - offsetTop
 
+        If Not brush Is Nothing Then brush.Dispose()
         ' The same task rule as for the dots decides whether the label is drawn.
         If coordinate.Task = 0 Then
           brush = New SolidBrush(Color)
@@ -446,6 +448,8 @@ Namespace Coordinates
       Next
 
       If Not brush Is Nothing Then brush.Dispose()
+      font.Dispose()
+      csf.Dispose()
     End Sub
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
@@ -507,6 +511,8 @@ Namespace Coordinates
           Dim cap As New System.Drawing.Drawing2D.CustomLineCap(Nothing, gp)
           ' The start point is the top end, so the y-axis arrow points up.
           pen.CustomStartCap = cap
+          cap.Dispose()
+          gp.Dispose()
         End If
 
         Dim x1 As Single = Me.Left * zoom - offsetLeft
@@ -563,6 +569,8 @@ Namespace Coordinates
           Dim cap As New System.Drawing.Drawing2D.CustomLineCap(Nothing, gp)
           ' The end point is the right end, so the x-axis arrow points right.
           pen.CustomEndCap = cap
+          cap.Dispose()
+          gp.Dispose()
         End If
 
         Dim x1 As Single = Me.Left * zoom - offsetLeft
@@ -681,6 +689,7 @@ Namespace Coordinates
         brush.Dispose()
         keyBrush.Dispose()
         font.Dispose()
+        csf.Dispose()
       End Sub
 
       Public Function Clone() As Object Implements System.ICloneable.Clone
