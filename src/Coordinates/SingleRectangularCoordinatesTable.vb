@@ -45,7 +45,7 @@ Public Class SingleRectangularCoordinatesTable
         ' Each cell is sized from a sample "A = (9,9)" string plus a font-size margin on each
         ' side.
         Dim cellWidth As Integer = CInt(StringUtilities.GetBufferedStringWidth("A = (9,9)", font) + (font.Size * 2))
-        Dim cellsPerRow As Integer = CInt(Width \ cellWidth)
+        Dim cellsPerRow As Integer = Math.Max(1, CInt(Width \ cellWidth))
         ' Each coordinate is split into two equal columns, label and answer. For example, a
         ' cellWidth of 80 gives 40 per column, and a Width of 300 fits 300 \ 80 = 3 coordinates
         ' per row.
@@ -418,6 +418,7 @@ Public Class SingleRectangularCoordinatesTable
             keyBrush.Dispose()
             myFont.Dispose()
             myPen.Dispose()
+            newstringformat.Dispose()
 
         End Sub
         Public Function Clone() As Object Implements System.ICloneable.Clone
