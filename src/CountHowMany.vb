@@ -509,14 +509,15 @@ Public Class CountHowMany
 
 	Public Overrides Function EditElement1() As Boolean
 		' The selector works on a clone, so Cancel leaves ImageItems untouched.
-		Dim frmImageSelector As FormImageSelector = New FormImageSelector(CType(Me.ImageItems.Clone(), TCollection(Of SmallImageItem)))
-		Dim result As DialogResult = frmImageSelector.ShowDialog()
-		If result = DialogResult.OK Then
-			_imageItems = CType(frmImageSelector.ImageItems.Clone, TCollection(Of SmallImageItem))
-			' OK replaces all existing counts with freshly generated data.
-			Me.ExerciseSetGenerate()
-			Return True
-		End If
+		Using frmImageSelector As FormImageSelector = New FormImageSelector(CType(Me.ImageItems.Clone(), TCollection(Of SmallImageItem)))
+			Dim result As DialogResult = frmImageSelector.ShowDialog()
+			If result = DialogResult.OK Then
+				_imageItems = CType(frmImageSelector.ImageItems.Clone, TCollection(Of SmallImageItem))
+				' OK replaces all existing counts with freshly generated data.
+				Me.ExerciseSetGenerate()
+				Return True
+			End If
+		End Using
 		Return False
 	End Function
 
