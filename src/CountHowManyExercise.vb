@@ -59,7 +59,7 @@ Public Class CountHowManyExercise
 
     Public Overrides Sub CalculateDimensions()
         Me.InnerHeight = Me.m_Table.Height
-        Me.InnerWidth = Me.m_Table.Width + Me.m_Labels("equals").Width + Me.m_box.Width - 4
+        Me.InnerWidth = Me.m_Table.Width + Me.m_Labels("equals").Width + Me.m_box.Width + 4
         Me.OuterWidth = Me.InnerWidth + Me.ExerciseNumberingAreaWidth
     End Sub
 
