@@ -82,7 +82,7 @@ Public Class CountingTableExercise
 
     Public Overrides Function Edit() As Boolean
 
-        Dim MyEditor As CountingTableEditor = New CountingTableEditor
+        Using MyEditor As CountingTableEditor = New CountingTableEditor
         MyEditor.GroupBox1.Text = ExerciseNumber.Text
         MyEditor.TextBox1.Text = CStr(MyValuesTable.CountFrom)
         MyEditor.TextBox2.Text = CStr(MyValuesTable.CountBy)
@@ -109,6 +109,8 @@ Public Class CountingTableExercise
         End If
 
         Return False
+
+        End Using
 
     End Function
 
