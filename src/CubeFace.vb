@@ -57,6 +57,7 @@ Public Class CubeFace
         Dim tWidth As Single = Me.Width * zoom
         Dim tHeight As Single = Me.Height * zoom
         myGraphics.FillRectangle(myBrush, X, Y, tWidth, tHeight)
+        myBrush.Dispose()
     End Sub
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
