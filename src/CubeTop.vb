@@ -73,7 +73,11 @@ Public Class CubeTop
 
         ' The 2-pixel pen width is not multiplied by zoom, so the outline stays the same thickness
         ' at every zoom.
-        myGraphics.DrawPath(New Pen(Color.FromArgb(255, 255, 0, 0), 2.0F), myGraphicsPath)
+        Using myPen As New Pen(Color.FromArgb(255, 255, 0, 0), 2.0F)
+            myGraphics.DrawPath(myPen, myGraphicsPath)
+        End Using
+        myGraphicsPath.Dispose()
+        myBrush.Dispose()
     End Sub
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
