@@ -64,7 +64,9 @@ Public Class CustomTextSelector
         newEditor.Dispose()
 
         ' The list is reloaded after the editor closes so that edits to the current file appear.
-        ShowList(m_collectionFilePath)
+        If m_collectionFilePath <> String.Empty Then
+            ShowList(m_collectionFilePath)
+        End If
 
     End Sub
 
@@ -151,6 +153,18 @@ Public Class CustomTextSelector
                     My.Resources.MessageTheCustomTextCollectionFile2)
                 Exit Sub
             Catch ex As XmlException
+                Utilities.ShowErrorMessage( _
+                    My.Resources.MessageTheCustomTextCollectionFile1 & _
+                    System.IO.Path.GetFileName(filePath) & _
+                    My.Resources.MessageTheCustomTextCollectionFile2)
+                Exit Sub
+            Catch ex As System.IO.IOException
+                Utilities.ShowErrorMessage( _
+                    My.Resources.MessageTheCustomTextCollectionFile1 & _
+                    System.IO.Path.GetFileName(filePath) & _
+                    My.Resources.MessageTheCustomTextCollectionFile2)
+                Exit Sub
+            Catch ex As UnauthorizedAccessException
                 Utilities.ShowErrorMessage( _
                     My.Resources.MessageTheCustomTextCollectionFile1 & _
                     System.IO.Path.GetFileName(filePath) & _
