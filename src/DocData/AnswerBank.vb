@@ -541,7 +541,7 @@ Public Class AnswerBank
                 tempRow.Height += answerHeight + RowSpacing
                 displayElement.Height += tempRow.Height
                 displayElement.Rows.Add(tempRow)
-                tempRow = New DisplayRow(displayElement.Width, leftMargin)
+                tempRow = New DisplayRow(pageWidth, leftMargin)
             End If
         Next
     End Sub
