@@ -73,14 +73,21 @@ Namespace DocData
         Public Overrides Function WriteOptions(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
             If writer Is Nothing Then Throw New ArgumentNullException("writer")
             writer.WriteStartElement(Me.SectionType.ToString, "http://www.zallalor.com")
-            ' The two flags are cleared on this section itself, not only in the output, so they
-            ' stay False after the options are written.
+            ' The two flags are written as False, and the section's own values are put back
+            ' once the options are written.
+            Dim savedRestartNumbering As Boolean = Me.RestartNumbering
+            Dim savedStartOnNewPage As Boolean = Me.StartOnNewPage
             Me.RestartNumbering = False
             Me.StartOnNewPage = False
-            ' Only the section's settings are written here, never its elements.
-            writer = ZallaLor.MathResourceStudio5.XmlUtilities.WriteProperties(writer, Me, "General")
-            writer = Me.Border.WriteProperties(writer)
-            writer = Me.Padding.WriteProperties(writer)
+            Try
+                ' Only the section's settings are written here, never its elements.
+                writer = ZallaLor.MathResourceStudio5.XmlUtilities.WriteProperties(writer, Me, "General")
+                writer = Me.Border.WriteProperties(writer)
+                writer = Me.Padding.WriteProperties(writer)
+            Finally
+                Me.RestartNumbering = savedRestartNumbering
+                Me.StartOnNewPage = savedStartOnNewPage
+            End Try
             writer.WriteEndElement()
             Return writer
         End Function
