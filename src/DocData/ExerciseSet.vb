@@ -381,44 +381,48 @@ Public MustInherit Class ExerciseSet
     End Function
 
     Private Function EditNumberingFont() As Boolean
-        Dim dlg As New FormFontDialog
-        dlg.HideColorOption = True
-        dlg.MyFont = Numbering.MyFont
-        ' A cancelled dialog leaves the font unchanged and returns False.
-        If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Numbering.MyFont = dlg.MyFont
-            Return True
-        End If
+        Using dlg As New FormFontDialog
+            dlg.HideColorOption = True
+            dlg.MyFont = Numbering.MyFont
+            ' A cancelled dialog leaves the font unchanged and returns False.
+            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Numbering.MyFont = dlg.MyFont
+                Return True
+            End If
+        End Using
     End Function
 
     Private Function EditInstructionsFont() As Boolean
-        Dim dlg As New FormFontDialog
-        dlg.HideColorOption = True
-        dlg.MyFont = Instructions.MyFont
-        If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Instructions.MyFont = dlg.MyFont
-            Return True
-        End If
+        Using dlg As New FormFontDialog
+            dlg.HideColorOption = True
+            dlg.MyFont = Instructions.MyFont
+            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Instructions.MyFont = dlg.MyFont
+                Return True
+            End If
+        End Using
     End Function
 
     Private Function EditAppearanceFont() As Boolean
-        Dim dlg As New FormFontDialog
-        dlg.HideColorOption = True
-        dlg.MyFont = Appearance.MyFont
-        If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Appearance.MyFont = dlg.MyFont
-            Return True
-        End If
+        Using dlg As New FormFontDialog
+            dlg.HideColorOption = True
+            dlg.MyFont = Appearance.MyFont
+            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Appearance.MyFont = dlg.MyFont
+                Return True
+            End If
+        End Using
     End Function
 
     Private Function EditAnswerBankFont() As Boolean
-        Dim dlg As New FormFontDialog
-        dlg.HideColorOption = True
-        dlg.MyFont = AnswerBank.MyFont
-        If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            AnswerBank.MyFont = dlg.MyFont
-            Return True
-        End If
+        Using dlg As New FormFontDialog
+            dlg.HideColorOption = True
+            dlg.MyFont = AnswerBank.MyFont
+            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                AnswerBank.MyFont = dlg.MyFont
+                Return True
+            End If
+        End Using
     End Function
 
 #End Region
@@ -496,13 +500,13 @@ Public MustInherit Class ExerciseSet
         totalRowHeight = currentDisplayRow.Height
         ' The first row's height starts from the instructions and reference list already placed on
         ' it. It then adds the tallest exercise among the first MyExercisesPerRow items.
-        totalRowHeight += AcquireRowHeight(0, Me.MyExercisesPerRow - 1)
+        totalRowHeight += AcquireRowHeight(0, Math.Max(Me.MyExercisesPerRow, 1) - 1)
         For Each exercise In Items
             ' At a row break itemIndex already points at the first item of the new row. So
             ' totalRowHeight is reset to that row's tallest exercise only, without the header
             ' height.
-            If rowItemCounter = Me.MyExercisesPerRow Then
-                totalRowHeight = AcquireRowHeight(itemIndex, itemIndex + Me.MyExercisesPerRow - 1)
+            If rowItemCounter = Math.Max(Me.MyExercisesPerRow, 1) Then
+                totalRowHeight = AcquireRowHeight(itemIndex, itemIndex + Math.Max(Me.MyExercisesPerRow, 1) - 1)
                 rowItemCounter = 0
             End If
 
@@ -636,6 +640,7 @@ Public MustInherit Class ExerciseSet
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function SetNumberingWidthDocument(ByVal decoration As String, ByVal currentNumberCount As Integer) As Integer
+        Dim startCount As Integer = currentNumberCount
         Dim areaExtra As Integer
         If decoration = String.Empty Then
             areaExtra = 10
@@ -659,7 +664,8 @@ Public MustInherit Class ExerciseSet
 
         If currentNumberCount > 99 AndAlso currentNumberCount < 1000 Then
             width = Utilities.GetStringWidth("888" & decoration, Numbering.MyFont)
-            For Each exercise As Exercise In Items
+            For i As Integer = currentNumberCount - startCount To Items.Count - 1
+                Dim exercise As Exercise = DirectCast(Items(i), Exercise)
                 If currentNumberCount > 999 Then Exit For
                 exercise.ExerciseNumberingWidth = width
                 exercise.ExerciseNumberingAreaWidth = width + areaExtra
@@ -670,7 +676,8 @@ Public MustInherit Class ExerciseSet
 
         If currentNumberCount > 999 Then
             width = Utilities.GetStringWidth("8888" & decoration, Numbering.MyFont)
-            For Each exercise As Exercise In Items
+            For i As Integer = currentNumberCount - startCount To Items.Count - 1
+                Dim exercise As Exercise = DirectCast(Items(i), Exercise)
                 exercise.ExerciseNumberingWidth = width
                 exercise.ExerciseNumberingAreaWidth = width + areaExtra
                 exercise.ExerciseNumber.Text = "8888" & decoration
