@@ -299,7 +299,7 @@ Namespace DocData
         End Function
 
         Private Function EditFont() As Boolean
-            Dim dialog As New FormFontDialog
+            Using dialog As New FormFontDialog
             dialog.HideColorOption = True
             ' The current font seeds the dialog. MyFont changes only when the dialog closes with
             ' OK.
@@ -308,6 +308,7 @@ Namespace DocData
                 MyFont = dialog.MyFont
                 Return True
             End If
+            End Using
         End Function
 
 #Region " IDisposable Support "
