@@ -26,7 +26,7 @@ Namespace DocData
       End Set
     End Property
 
-    Private _lineWidth As Integer
+    Private _lineWidth As Integer = 1
     ''' <summary>
     ''' The grid editor holds the width between 1 and 10.
     ''' </summary>
@@ -724,15 +724,16 @@ Namespace DocData
     ''' </summary>
     Private Function EditFont() As Boolean
 
-      Dim frmFont As New FormFontDialog()
-      frmFont.HideColorOption = True
-      ' The dialog opens on the current font.
-      frmFont.MyFont = MyFont
-      If frmFont.ShowDialog() = Windows.Forms.DialogResult.OK Then
-        ' Assigned through the property so the grid's font text is updated too.
-        MyFont = frmFont.MyFont
-        Return True
-      End If
+      Using frmFont As New FormFontDialog()
+        frmFont.HideColorOption = True
+        ' The dialog opens on the current font.
+        frmFont.MyFont = MyFont
+        If frmFont.ShowDialog() = Windows.Forms.DialogResult.OK Then
+          ' Assigned through the property so the grid's font text is updated too.
+          MyFont = frmFont.MyFont
+          Return True
+        End If
+      End Using
 
     End Function
 
