@@ -219,7 +219,7 @@ Public Module Exceptions
             errConnection &= String.Format(System.Globalization.CultureInfo.InvariantCulture, "INNER EXCEPTION {0}: {1}{2}", CStr(counter), innerException.GetType(), vbCrLf)
             errConnection &= String.Format(System.Globalization.CultureInfo.InvariantCulture, "INNER EXCEPTION MESSAGE: {0}{1}", innerException.Message, vbCrLf)
             errConnection &= String.Format(System.Globalization.CultureInfo.InvariantCulture, "INNER EXCEPTION SOURCE: {0}{1}", innerException.Source, vbCrLf)
-            errConnection &= String.Format(System.Globalization.CultureInfo.InvariantCulture, "INNER EXCEPTION STACK: {0}{1}{1}", strInnerStack, vbCrLf)
+            errConnection &= String.Format(System.Globalization.CultureInfo.InvariantCulture, "INNER EXCEPTION STACK: {0}{1}{1}", If(counter = 1, strInnerStack.ToString(), innerException.StackTrace), vbCrLf)
             innerException = innerException.InnerException
             ' The counter is incremented before this check, so at most 10 levels are listed.
             If counter = 10 Then Exit Do
