@@ -47,7 +47,7 @@ Public Class ExpandedNotationEditor
             Return False
         End If
 
-        Dim firstDigit As String = Me.TextBox1.Text.Substring(0, 1)
+        Dim firstDigit As String = Me.TextBox1.Text.Trim.Substring(0, 1)
 
         'Negative values are not allowed
         If (firstDigit = "-") Then
