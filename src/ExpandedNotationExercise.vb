@@ -197,7 +197,7 @@ Public Class ExpandedNotationExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New ExpandedNotationEditor()
+        Using editor As New ExpandedNotationEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = CStr(ValueSet.Number)
 
@@ -214,6 +214,7 @@ Public Class ExpandedNotationExercise
 
             End If
         End If
+        End Using
 
         Return False
     End Function
@@ -233,7 +234,8 @@ Public Class ExpandedNotationExercise
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)
         For Each aLabel As XLabel In m_labels
-            aLabel.Color = newColor
+            ' The answer label keeps the key colour.
+            If aLabel.Key <> If(ValueSet.SolutionIsNumber, "number", "expanded") Then aLabel.Color = newColor
         Next
         For Each aLine As XLine In m_lines
             aLine.Color = newColor
