@@ -227,7 +227,7 @@ Public Class ExponentsExercise
     '----------------------------------------------------------------------------
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New ZallaLor.MathResourceStudio5.ExponentsEditor
+        Using editor As New ZallaLor.MathResourceStudio5.ExponentsEditor
 
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = _valueSet.Base
@@ -252,6 +252,7 @@ Public Class ExponentsExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
 
