@@ -95,9 +95,9 @@ Public Class ExponentsValueSet
                     answer = (Math.Pow(Me.Base, Math.Abs(Me.Exponent)))
                 End If
 
-                ' This is an implicit Double to String conversion, with no group separators,
+                ' The denominator is written out in full digits, with no group separators,
                 ' unlike the whole number.
-                Me.Denominator = answer
+                Me.Denominator = PowerDigits(answer)
                 ' A denominator of 1, as from 1 with exponent -4, is shown as the whole number
                 ' 1 rather than 1/1.
                 If Me.Denominator = CStr(1) Then
@@ -117,12 +117,28 @@ Public Class ExponentsValueSet
 
                 ' For example, 2 with exponent 10 gives "1,024" in en-US. The number is
                 ' formatted in the current culture.
-                Me.WholeNumber = answer.ToString("n0", Globalization.CultureInfo.CurrentCulture)
+                Me.WholeNumber = CDec(PowerDigits(answer)).ToString("n0", Globalization.CultureInfo.CurrentCulture)
                 Me.Denominator = 0
                 Me.Numerator = 0
             End If
         End If
     End Sub
+
+    '----------------------------------------------------------------------------
+    '   PowerDigits
+    '----------------------------------------------------------------------------
+    Private Function PowerDigits(ByVal answer As Double) As String
+        If Math.Abs(answer) >= 1.0E+15 AndAlso Math.Abs(answer) < 1.0E+28 Then
+            Dim exact As Decimal = 1D
+            For i As Integer = 1 To Math.Abs(Me.Exponent)
+                exact *= Math.Abs(CDec(Me.Base))
+            Next
+            Return (Math.Sign(answer) * exact).ToString(Globalization.CultureInfo.InvariantCulture)
+        ElseIf Math.Abs(answer) >= 1.0E+28 Then
+            Return answer.ToString("F0", Globalization.CultureInfo.InvariantCulture)
+        End If
+        Return CStr(answer)
+    End Function
 
     '----------------------------------------------------------------------------
     '   WriteXml
