@@ -165,7 +165,7 @@ Public Class FactorsExercise
     Public Overrides Function Edit() As Boolean
 
 
-        Dim editor As New FactorsEditor
+        Using editor As New FactorsEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.TextBox1.Text = CStr(_valueSet.NumericValue)
         Dim result As DialogResult = editor.ShowDialog
@@ -180,6 +180,7 @@ Public Class FactorsExercise
 
             Return True
         End If
+        End Using
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
@@ -193,7 +194,9 @@ Public Class FactorsExercise
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
         For Each tempLabel As XLabel In _labels
-            tempLabel.Color = newColor
+            If tempLabel.Key <> "answer" Then
+                tempLabel.Color = newColor
+            End If
         Next
 
         For Each tempLine As XLine In _lines
