@@ -126,7 +126,11 @@ Module FileUtilities
   Public Function AcquireTemplatesFolder() As String
     Dim directoryPath As String = String.Empty
     If directoryPath = String.Empty Then
-      directoryPath = AcquireValriTecDocumentsPath() & "\" & "Quick Documents"
+      Dim docsPath As String = AcquireValriTecDocumentsPath()
+      If docsPath = String.Empty Then
+        Return String.Empty
+      End If
+      directoryPath = docsPath & "\" & "Quick Documents"
     End If
     Dim errorMessage As String = DirectoryExists(directoryPath)
     If errorMessage <> String.Empty Then
