@@ -149,6 +149,7 @@ Friend Module FontUtilities
         If regular And bold And italic And boldItalic Then
             full = True
         End If
+        tempFamily.Dispose()
         Return full
     End Function
     ''' <summary>
@@ -182,7 +183,7 @@ Friend Module FontUtilities
         parts = strFont.Split("|"c)
         strFontName = parts(0)
         If strFontName = String.Empty Then strFontName = System.Drawing.FontFamily.GenericSansSerif.Name
-        If Single.TryParse(parts(1), NumberStyles.Float, CultureInfo.InvariantCulture, intFontSize) = False Then
+        If parts.Length < 2 OrElse Single.TryParse(parts(1), NumberStyles.Float, CultureInfo.InvariantCulture, intFontSize) = False Then
             intFontSize = 12
         End If
         ' Sizes below 3 become 9, not 3, so "Arial|2" loads at 9 pt. Sizes above 145 are capped at
@@ -260,6 +261,7 @@ Friend Module FontUtilities
                 End If
             End If
         End If
+        family.Dispose()
         desiredFont = New Font(fontName, size, safeStyle)
         Return desiredFont
     End Function
