@@ -296,6 +296,7 @@ Public Class FormDocumentHeaderFooter
         If family.IsStyleAvailable(FontStyle.Italic) And family.IsStyleAvailable(FontStyle.Bold) Then
             ComboBoxExStyles.Items.Add(FontStyle.Bold.ToString + ", " + FontStyle.Italic.ToString)
         End If
+        family.Dispose()
 
         ' Try to re-select the current item
         For i = 0 To ComboBoxExStyles.Items.Count - 1
