@@ -228,7 +228,7 @@ Public Class FormEditCustomText
 
     Public Sub SelectText(text As String)
         For Each row As DataGridViewRow In DataGridView1.Rows
-            If row.Cells(0).Value.ToString = text Then
+            If row.Cells(0).Value IsNot Nothing AndAlso row.Cells(0).Value.ToString = text Then
                 DataGridView1.CurrentCell = DataGridView1.Rows(row.Index).Cells(0)
                 Exit For
             End If
@@ -594,7 +594,10 @@ Public Class FormEditCustomText
                     rowCount += 1
                 End If
             Catch e As IOException
+                Utilities.ShowWarningMessage("File cannot be accessed. Reason: " + e.Message)
+                TextLine = Nothing
             Catch e As OutOfMemoryException
+                TextLine = Nothing
             End Try
         Loop Until TextLine Is Nothing
         reader.Close()
@@ -635,6 +638,7 @@ Public Class FormEditCustomText
             Return
         End If
         DataGridView1.Rows.Clear()
+        m_documentChanged = False
         EnableSaveMenu(False)
         EnableGeneralMenu(False)
         m_collectionFilePath = String.Empty
@@ -864,10 +868,13 @@ Public Class FormEditCustomText
         ' The table starts 10 units left of the margin. The heading and footer use the same offset
         ' so they line up with it.
         Dim Left As Integer = e.MarginBounds.Left - 10
-        Dim ColWidth As Integer
+        Static ColWidth As Integer
         Dim gridCell As DataGridViewCell
 
         If m_PageNumber = 1 Then
+            ColumnLefts.Clear()
+            ColumnWidths.Clear()
+            ColumnTypes.Clear()
 
             For Each GridCol As DataGridViewColumn In DataGridView1.Columns
                 Try
@@ -919,16 +926,18 @@ Public Class FormEditCustomText
                         End If
 
 
-                        e.Graphics.DrawString(heading1, New Font(DataGridView1.Font, FontStyle.Bold), Brushes.Black,
-                            e.MarginBounds.Left - 10, e.MarginBounds.Top - e.Graphics.MeasureString(heading1,
-                            New Font(DataGridView1.Font, FontStyle.Bold), e.MarginBounds.Width).Height - 13)
+                        Using headingFont As New Font(DataGridView1.Font, FontStyle.Bold)
+                            e.Graphics.DrawString(heading1, headingFont, Brushes.Black,
+                                e.MarginBounds.Left - 10, e.MarginBounds.Top - e.Graphics.MeasureString(heading1,
+                                headingFont, e.MarginBounds.Width).Height - 13)
+                        End Using
 
                         Top = e.MarginBounds.Top
 
                         Dim gridColIndex As Integer = 0
                         For Each GridCol As DataGridViewColumn In DataGridView1.Columns
                             Try
-                                e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.LightGray),
+                                e.Graphics.FillRectangle(Brushes.LightGray,
                                     New Rectangle(ColumnLefts(gridColIndex), Top, ColumnWidths(gridColIndex), _
                                     RowHeight))
 
@@ -936,10 +945,12 @@ Public Class FormEditCustomText
                                     New Rectangle(ColumnLefts(gridColIndex), Top, ColumnWidths(gridColIndex), _
                                     RowHeight))
 
-                                e.Graphics.DrawString(GridCol.HeaderText, GridCol.InheritedStyle.Font,
-                                    New SolidBrush(GridCol.InheritedStyle.ForeColor),
-                                    New RectangleF(ColumnLefts(gridColIndex), Top, ColumnWidths(gridColIndex),
-                                     RowHeight), m_StringFormat)
+                                Using headerBrush As New SolidBrush(GridCol.InheritedStyle.ForeColor)
+                                    e.Graphics.DrawString(GridCol.HeaderText, GridCol.InheritedStyle.Font,
+                                        headerBrush,
+                                        New RectangleF(ColumnLefts(gridColIndex), Top, ColumnWidths(gridColIndex),
+                                         RowHeight), m_StringFormat)
+                                End Using
                                 gridColIndex += 1
                             Catch ex As NullReferenceException
 
@@ -954,10 +965,12 @@ Public Class FormEditCustomText
                     Dim gridCellIndex As Integer = 0
                     For Each gridCell In gridRow.Cells
                         Try
-                            e.Graphics.DrawString(gridCell.Value.ToString, gridCell.InheritedStyle.Font,
-                                New SolidBrush(gridCell.InheritedStyle.ForeColor),
-                                New RectangleF(ColumnLefts(gridCellIndex), Top, ColumnWidths(gridCellIndex),
-                                RowHeight), m_StringFormat)
+                            Using cellBrush As New SolidBrush(gridCell.InheritedStyle.ForeColor)
+                                e.Graphics.DrawString(gridCell.Value.ToString, gridCell.InheritedStyle.Font,
+                                    cellBrush,
+                                    New RectangleF(ColumnLefts(gridCellIndex), Top, ColumnWidths(gridCellIndex),
+                                    RowHeight), m_StringFormat)
+                            End Using
                             e.Graphics.DrawRectangle(Pens.Black, New Rectangle(ColumnLefts(gridCellIndex), Top, _
                                 ColumnWidths(gridCellIndex), RowHeight))
                             gridCellIndex += 1
@@ -1014,8 +1027,8 @@ Public Class FormEditCustomText
         Dim endRowIndex As Integer = DataGridView1.Rows.Count - 1
         result = CheckSpelling(startRowIndex, endRowIndex)
         If Not result.Canceled AndAlso startRowIndex <> 0 Then
-            startRowIndex = 0
             endRowIndex = startRowIndex - 1
+            startRowIndex = 0
             result = CheckSpelling(startRowIndex, endRowIndex)
         End If
         DataGridView1.CurrentCell = DataGridView1.Rows(rowIndex).Cells(columnIndex)
@@ -1029,8 +1042,8 @@ Public Class FormEditCustomText
         Dim gridCell As DataGridViewCell = Nothing
         Dim result As New SpellCheckResult
         Dim rowIndex As Integer
-        ' The upper bound Count - 2 leaves out the new-row placeholder.
-        For rowIndex = startRowIndex To DataGridView1.Rows.Count - 2
+        ' The upper bound is endRowIndex, capped at Count - 2 to leave out the new-row placeholder.
+        For rowIndex = startRowIndex To Math.Min(endRowIndex, DataGridView1.Rows.Count - 2)
             gridCell = DataGridView1.Rows(rowIndex).Cells(0)
             ' A cell being edited is checked through its editing text box, so text not yet
             ' committed to the cell is included.
