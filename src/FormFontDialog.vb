@@ -6,6 +6,7 @@ Public Class FormFontDialog
     ''' SelectedIndex do not rebuild styles or redraw the sample halfway through setup.
     ''' </summary>
     Private m_blockOnFormLoad As Boolean
+    Private m_sampleFont As Font
 
     Public Property MyFont() As Font
         Get
@@ -105,10 +106,14 @@ Public Class FormFontDialog
 
     Private Sub FormFontFormat_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If DialogResult = DialogResult.OK Then
-            ' FontSizeOk has already shown any warning; cancelling keeps the dialog open on an
-            ' invalid size.
+            ' FontSizeOk warns for an out-of-range size and non-numeric text is warned about here;
+            ' cancelling keeps the dialog open on an invalid size.
             If Not FontSizeOk() Then
                 'show a warning
+                If Not IsNumeric(ComboBoxExSizes.Text) Then
+                    Utilities.ShowWarningMessage("Font size must be between 4 and 144.")
+                    ComboBoxExSizes.Focus()
+                End If
                 e.Cancel = True
             End If
         End If
@@ -144,6 +149,8 @@ Public Class FormFontDialog
         If font.IsStyleAvailable(FontStyle.Italic) And font.IsStyleAvailable(FontStyle.Bold) Then
             ComboBoxExStyles.Items.Add(FontStyle.Bold.ToString & ", " & FontStyle.Italic.ToString)
         End If
+
+        font.Dispose()
 
         'keep the style names the same if possible.
         For i As Integer = 0 To ComboBoxExStyles.Items.Count - 1
@@ -211,17 +218,21 @@ Public Class FormFontDialog
             'than the context menu when selecting bold, particularly for
             'the Broadway font.
             'And if a different version of .Net is used (not 2.0) this may change.
+            Dim previousFont As Font = m_sampleFont
             Try
                 f = New Font(fontName, fSize, fStyle)
+                m_sampleFont = f
             Catch ex As ArgumentException
                 'just set to a default font of the same size.
                 f = FontUtilities.GetInitialDefaultFont(fSize)
+                m_sampleFont = Nothing
             End Try
 
             LabelSampleText.Font = f
             ' MyFont follows every valid preview, so it already holds the last sample font before
             ' OK or Cancel.
             Me.MyFont = f
+            If previousFont IsNot Nothing Then previousFont.Dispose()
             'set the color of the string
             LabelSampleText.ForeColor = Me.MyColor
         End If
