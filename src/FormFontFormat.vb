@@ -4,6 +4,7 @@ Public Class FormFontFormat
 
     Private m_blockEvents As Boolean
     Private m_arrayCheckBoxes() As CheckBox
+    Private m_sampleFont As Font
 
 #Region " Load "
 
@@ -104,6 +105,8 @@ Handles Me.Load
                                        FontStyle.Italic.ToString)
         End If
 
+        fontFamily.Dispose()
+
         'Now see if 'existingStyle' is in combo
         For styleCounter = 0 To ComboBoxExStyles.Items.Count - 1
             If ComboBoxExStyles.Items.Item(styleCounter).ToString = existingStyle Then
@@ -165,14 +168,18 @@ Handles Me.Load
 
             ' New Font throws ArgumentException when the family name is not installed, so the
             ' default font is used at the chosen size.
+            Dim previousFont As Font = m_sampleFont
             Try
                 font = New Font(fontName, fontSize, fontStyle)
+                m_sampleFont = font
             Catch ex As ArgumentException
                 'Invalid font name, use default instead
                 font = FontUtilities.GetInitialDefaultFont(fontSize)
+                m_sampleFont = Nothing
             End Try
 
             LabelSampleText.Font = font
+            If previousFont IsNot Nothing Then previousFont.Dispose()
 
         End If
 
@@ -304,10 +311,15 @@ Handles Me.Load
         Handles Me.FormClosing
 
         ' The size is checked again on OK, because it can be typed without leaving the box. An
-        ' invalid size keeps the dialog open.
+        ' invalid size keeps the dialog open; FontSizeOk warns for an out-of-range size and
+        ' non-numeric text is warned about here.
         If Me.DialogResult = Windows.Forms.DialogResult.OK Then
 
             If Not FontSizeOk() Then
+                If Not IsNumeric(ComboBoxExSizes.Text) Then
+                    Utilities.ShowWarningMessage("Font size must be between 4 and 144.")
+                    ComboBoxExSizes.Focus()
+                End If
                 'Don't close
                 e.Cancel = True
             End If
