@@ -186,6 +186,7 @@ Public Class FormImageSelector
             Me.ListView1.Clear()
         End If
 
+        Me.m_filePath = String.Empty
         Me.ChangeFilePath(String.Empty)
         Me.CollectionChanged(False)
 
@@ -462,6 +463,7 @@ Public Class FormImageSelector
             w.Flush()
 
             ' -- was processed with success
+            Me.CollectionChanged(False)
             Return True
 
         Catch ex As IOException
@@ -482,7 +484,6 @@ Public Class FormImageSelector
                 fs.Close()
                 fs.Dispose()
             End If
-            Me.CollectionChanged(False)
         End Try
 
     End Function
@@ -512,7 +513,7 @@ Public Class FormImageSelector
             item.Remove()
         Next
 
-        Me.m_collectionChanged = True
+        Me.CollectionChanged(True)
 
     End Sub
 
@@ -555,16 +556,19 @@ Public Class FormImageSelector
                     ' New images start checked, so they are active.
                     lvItem.Checked = True
                     lvItem.ImageKey = iIndexKey
-                    Dim img As Image = ImageUtilities.BitmapFromImage(Image.FromFile(fn), 64, 64)
+                    Dim img As Image
+                    Using src As Image = Image.FromFile(fn)
+                        img = ImageUtilities.BitmapFromImage(src, 64, 64)
+                    End Using
                     iList.Images.Add(img)
                     iList.Images.SetKeyName(iIndex, iIndexKey)
                     ListView1.Items.Add(lvItem)
                     iIndexKey += 1
                     iIndex += 1
                 Catch ex As System.Security.SecurityException
-                    MessageBox.Show("Security error. Please contact your administrator for details.\n\n" & _
-                    "Error message: " & ex.Message & "\n\n" & _
-                    "Details (send to Support):\n\n" & ex.StackTrace _
+                    MessageBox.Show("Security error. Please contact your administrator for details." & vbCrLf & vbCrLf & _
+                    "Error message: " & ex.Message & vbCrLf & vbCrLf & _
+                    "Details (send to Support):" & vbCrLf & vbCrLf & ex.StackTrace _
                     )
                 Catch ex As Exception
                     ' A file that fails to load is reported and skipped. Its key and position are
