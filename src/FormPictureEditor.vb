@@ -156,7 +156,6 @@ Public Class FormPictureEditor
         Dim prePictureCount As Integer = 0
         Dim wt As FormClipartWait
         Try
-            Clipboard.Clear()
             Dim clipartFolder As String = FileUtilities.AcquireClipartFolder
             ' If no folder is available, the method returns before the current list is cleared.
             If clipartFolder = String.Empty Then Exit Sub
@@ -284,6 +283,8 @@ Public Class FormPictureEditor
                             image.Dispose()
                         End If
                         thumbNailImage = GetThumbnailImage(cloneImage)
+                        cloneImage.Dispose()
+                        If thumbNailImage Is Nothing Then thumbNailImage = My.Resources.BadImage
                         If thumbNailImage IsNot Nothing Then
                             thumbnailImageList.Add(thumbNailImage)
                             Try
@@ -350,7 +351,7 @@ Public Class FormPictureEditor
 
     ''' <summary>
     ''' Returns a 64 x 64 thumbnail for the clip art list. It returns Nothing if GDI+ runs out of
-    ''' memory, and then the caller skips that file.
+    ''' memory, and then the caller uses a placeholder for that file.
     ''' </summary>
     Private Function GetThumbnailImage(ByVal originalImage As Image) As Image
         Dim thumbNailImage As Image = Nothing
@@ -392,7 +393,8 @@ Public Class FormPictureEditor
             m_myGraphics.DrawImage(thumbNailImage, xPos, yPos, thumbNailImage.Width, thumbNailImage.Height)
             Return newBitmap
         Finally
-
+            If m_myGraphics IsNot Nothing Then m_myGraphics.Dispose()
+            If thumbNailImage IsNot Nothing Then thumbNailImage.Dispose()
         End Try
     End Function
 
@@ -571,9 +573,9 @@ Public Class FormPictureEditor
                     NativeMethods.CloseClipboard()
                     ' Get the metafile image.
                     Try
-                        ' Passing True makes the Metafile own the clipboard handle, so disposing
-                        ' metaFile in the Finally block also releases that handle.
-                        metaFile = New System.Drawing.Imaging.Metafile(myUIntPtr, True)
+                        ' Passing False leaves the handle with the clipboard, so disposing
+                        ' metaFile in the Finally block does not delete that handle.
+                        metaFile = New System.Drawing.Imaging.Metafile(myUIntPtr, False)
                     Catch ex As ArgumentException
                         Utilities.ShowInfoMessage(Me, "Cannot convert the current clipboard data to an image.")
                         Return Nothing
@@ -593,6 +595,7 @@ Public Class FormPictureEditor
                     g.SmoothingMode = Drawing.Drawing2D.SmoothingMode.HighQuality
                     g.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
                     g.DrawImage(metaFile, targetCopyRect, metaFileCopyRect, Drawing.GraphicsUnit.Pixel)
+                    g.Dispose()
                     ' The bitmap is first drawn at the metafile's own bounds. After the white
                     ' border is cropped, the integer division by 6 below sets the final size. For
                     ' example, a cropped 900 x 600 picture becomes 150 x 100.
@@ -604,7 +607,7 @@ Public Class FormPictureEditor
             End If
             ' The clone is returned because every intermediate image, dummyImage included, is
             ' disposed in the Finally block before the function returns.
-            tempImage = dummyImage.Clone
+            If dummyImage IsNot Nothing Then tempImage = dummyImage.Clone
         Finally
             If metaFile IsNot Nothing Then metaFile.Dispose()
             If metaFileImage IsNot Nothing Then metaFileImage.Dispose()
@@ -653,6 +656,8 @@ Public Class FormPictureEditor
             Return My.Resources.BadImage
         Catch ex As OutOfMemoryException
             Return My.Resources.BadImage
+        Finally
+            originalImage.Dispose()
         End Try
         Return dummyImage
     End Function
@@ -729,6 +734,7 @@ Public Class FormPictureEditor
         Else
             Utilities.ShowInfoMessage(Me, "No image is available to edit.")
         End If
+        frmImageResize.Dispose()
     End Sub
 
     ''' <summary>
@@ -819,8 +825,12 @@ Public Class FormPictureEditor
             End If
         End If
         Dim iData As IDataObject = If(Clipboard.GetDataObject(), New DataObject()) ' Nothing when the clipboard is empty under Mono
-        ' This check sees only a metafile or bitmap on the clipboard, not copied files.
-        If iData.GetDataPresent(DataFormats.EnhancedMetafile) = True OrElse Clipboard.ContainsImage Then
+        ' This check sees a copied image file as well as a metafile or bitmap on the clipboard.
+        If iData.GetDataPresent(DataFormats.FileDrop) Then
+            Dim strClipFiles() As String = CType(iData.GetData(DataFormats.FileDrop), String())
+            ButtonItemPaste.Enabled = ImageUtilities.IsAnImageFile(strClipFiles(0))
+            ContextMenuItemPaste.Enabled = ButtonItemPaste.Enabled
+        ElseIf iData.GetDataPresent(DataFormats.EnhancedMetafile) = True OrElse Clipboard.ContainsImage Then
             ButtonItemPaste.Enabled = True
             ContextMenuItemPaste.Enabled = True
         Else
