@@ -55,10 +55,17 @@ Public Class FormPrintDialog
         ' If the printer is invalid, the page orientation, size and source are left as they were.
         Try
             'Set other printer settings
-            MyPrinterSettings.DefaultPageSettings.Landscape = printDocument.DefaultPageSettings.Landscape
-            MyPrinterSettings.DefaultPageSettings.PaperSize = printDocument.DefaultPageSettings.PaperSize
-            MyPrinterSettings.DefaultPageSettings.PaperSource = printDocument.DefaultPageSettings.PaperSource
+            Dim pageSettings As PageSettings = MyPrinterSettings.DefaultPageSettings
+            pageSettings.Landscape = printDocument.DefaultPageSettings.Landscape
+            pageSettings.PaperSize = printDocument.DefaultPageSettings.PaperSize
+            pageSettings.PaperSource = printDocument.DefaultPageSettings.PaperSource
+            Dim hdevmode As IntPtr = MyPrinterSettings.GetHdevmode(pageSettings)
+            MyPrinterSettings.SetHdevmode(hdevmode)
+            NativeMethods.GlobalFree(hdevmode)
         Catch exception As InvalidPrinterException
+        Catch exception As NotImplementedException
+            ' Mono has no DEVMODE; its DefaultPageSettings is one kept object, so the values set
+            ' above already hold.
         End Try
 
         'Initialize settings for previous copy settings
@@ -169,6 +176,12 @@ Public Class FormPrintDialog
 
                 If fromPage < minPage Or fromPage > maxPage Or toPage < minPage Or toPage > maxPage Then
                     Utilities.ShowWarningMessage("Custom page range is not within the existing page range. Please enter a value between " & minPage & " and " & maxPage & ".")
+                    Me.DialogResult = Windows.Forms.DialogResult.None
+                    Exit Sub
+                End If
+
+                If fromPage > toPage Then
+                    Utilities.ShowWarningMessage("Value for 'from page' is greater than value for 'to page'. Please enter a 'from page' that is not greater than the 'to page'.")
                     Me.DialogResult = Windows.Forms.DialogResult.None
                     Exit Sub
                 End If
