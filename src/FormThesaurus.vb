@@ -63,6 +63,8 @@ Public Class FormThesaurus
                 myMeaninglessText = myTerm.Value.IndexOf("]", StringComparison.OrdinalIgnoreCase) + 2
                 If myMeaninglessText < myTerm.Value.Length Then
                     myMeaning = myTerm.Value.Substring(myMeaninglessText) & " (" & myTerm.WordType.ToLower(CultureInfo.CurrentCulture) & ")"
+                Else
+                    myMeaning = "(" & myTerm.WordType.ToLower(CultureInfo.CurrentCulture) & ")"
                 End If
             Else
                 myMeaning = myTerm.Value & " (" & myTerm.WordType.ToLower(CultureInfo.CurrentCulture) & ")"
