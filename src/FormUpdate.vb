@@ -21,8 +21,8 @@ Public Class FormUpdate
 
         Dim vFile As String
 
-        Dim sr As System.IO.StreamReader
-        Dim MyClient As Net.WebClient
+        Dim sr As System.IO.StreamReader = Nothing
+        Dim MyClient As Net.WebClient = Nothing
 
         Try
 
@@ -79,7 +79,8 @@ Public Class FormUpdate
             LabelUpdateAvailable.Text = String.Empty
             LabelLatestVersion.Text = "Unable to retrieve version information."
         Finally
-
+            If sr IsNot Nothing Then sr.Close()
+            If MyClient IsNot Nothing Then MyClient.Dispose()
         End Try
 
     End Sub
