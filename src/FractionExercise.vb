@@ -294,6 +294,7 @@ Public MustInherit Class FractionExercise
         'Operand label
         Labels("operand").Left = localLeft
         localLeft += Labels("operand").Width
+        localLeft += 2
 
         Me.Fraction2.SetHorizontalLeft(localLeft)
         localLeft += Me.Fraction2.Width
