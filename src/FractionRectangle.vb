@@ -160,6 +160,7 @@ Public Class FractionRectangle
         y1 = Top * zoom - topOffset
         y2 = (Top + Height) * zoom - topOffset
         myGraphics.DrawLine(thickPen, x1, y1, x2, y2)
+        thickPen.Dispose()
 
         ' Rows are drawn before columns so that divider lines are painted over the shading.
         For Each row As Row In Rows
@@ -264,6 +265,7 @@ Public Class FractionRectangle
             y1 = Top * zoom - topOffset
             y2 = (Top + Height) * zoom - topOffset
             myGraphics.DrawLine(thickPen, x1, y1, x2, y2)
+            thickPen.Dispose()
         End Sub
 
         ''' <summary>
@@ -386,6 +388,7 @@ Public Class FractionRectangle
             y1 = Top * zoom - topOffset
             y2 = Top * zoom - topOffset
             myGraphics.DrawLine(thickPen, x1, y1, x2, y2)
+            thickPen.Dispose()
 
             For Each cell As Cell In Cells
                 If cell.Shaded Then
@@ -397,6 +400,10 @@ Public Class FractionRectangle
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
             Dim newRow As Row = CType(Me.MemberwiseClone, Row)
+            newRow.Cells = New MyCollections.TCollection(Of Cell)
+            For Each cell As Cell In Cells
+                newRow.Cells.Add(CType(cell.Clone, Cell))
+            Next
             Return newRow
         End Function
 
@@ -518,6 +525,7 @@ Public Class FractionRectangle
             w = Width * zoom
             h = Height * zoom
             myGraphics.FillRectangle(cellBrush, x, y, w, h)
+            cellBrush.Dispose()
         End Sub
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
