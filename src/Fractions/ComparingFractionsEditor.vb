@@ -52,7 +52,7 @@ Public Class ComparingFractionsEditor
     ''' </summary>
     Private Sub TextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNum2.KeyPress, txtNum1.KeyPress, txtWhl2.KeyPress, txtWhl1.KeyPress, txtDen2.KeyPress, txtDen1.KeyPress
         Select Case True
-            Case Char.IsNumber(e.KeyChar) = True
+            Case e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c
                 e.Handled = False
             Case Char.IsControl(e.KeyChar) = True
                 e.Handled = False
@@ -62,27 +62,43 @@ Public Class ComparingFractionsEditor
     End Sub
 
     ''' <summary>
-    ''' Numerators and denominators must not be empty or exactly "0", but whole-number boxes may be
+    ''' Numerators and denominators must be whole numbers greater than zero, but whole-number boxes may be
     ''' empty. Boxes are checked in this order, and the first bad one gets the message and the
     ''' focus.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
         Select Case True
-            Case Me.txtNum1.Text = "" Or Me.txtNum1.Text = CStr(0)
+            Case Not IsPositiveNumber(Me.txtNum1.Text)
                 InvalidMessage(Me.txtNum1)
                 Return False
-            Case Me.txtDen1.Text = "" Or Me.txtDen1.Text = CStr(0)
+            Case Not IsPositiveNumber(Me.txtDen1.Text)
                 InvalidMessage(Me.txtDen1)
                 Return False
-            Case Me.txtNum2.Text = "" Or Me.txtNum2.Text = CStr(0)
+            Case Not IsPositiveNumber(Me.txtNum2.Text)
                 InvalidMessage(Me.txtNum2)
                 Return False
-            Case Me.txtDen2.Text = "" Or Me.txtDen2.Text = CStr(0)
+            Case Not IsPositiveNumber(Me.txtDen2.Text)
                 InvalidMessage(Me.txtDen2)
+                Return False
+            Case Not IsWholeNumberOrEmpty(Me.txtWhl1.Text)
+                InvalidMessage(Me.txtWhl1)
+                Return False
+            Case Not IsWholeNumberOrEmpty(Me.txtWhl2.Text)
+                InvalidMessage(Me.txtWhl2)
                 Return False
             Case Else
                 Return True
         End Select
+    End Function
+
+    Private Shared Function IsPositiveNumber(ByVal text As String) As Boolean
+        Dim value As Integer
+        Return Integer.TryParse(text, Globalization.NumberStyles.None, Globalization.CultureInfo.InvariantCulture, value) AndAlso value > 0
+    End Function
+
+    Private Shared Function IsWholeNumberOrEmpty(ByVal text As String) As Boolean
+        Dim value As Integer
+        Return text = String.Empty OrElse Integer.TryParse(text, Globalization.NumberStyles.None, Globalization.CultureInfo.InvariantCulture, value)
     End Function
 
     Private Shared Sub InvalidMessage(ByVal txtBox As TextBox)
