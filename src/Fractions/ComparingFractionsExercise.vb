@@ -331,7 +331,7 @@ Public Class ComparingFractionsExercise
     End Function
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New ZallaLor.MathResourceStudio5.Fractions.ComparingFractionsEditor()
+        Using editor As New ZallaLor.MathResourceStudio5.Fractions.ComparingFractionsEditor()
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.Setup(Me.FractionValueGroup)
         ' On anything but OK, the values stay as they were and False is returned. Layout is not
@@ -346,6 +346,7 @@ Public Class ComparingFractionsExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     ''' <summary>
