@@ -196,7 +196,7 @@ Namespace Fractions
 
 					'Always check for duplicates, except exercise 0.
 					For dupes As Integer = 0 To exer - 1
-						If fraction1 = ValueSets.Item(dupes).Fraction1 And fraction2 = ValueSets.Item(dupes).Fraction2 Then
+						If (taskValue = 0 And fraction1 = ValueSets.Item(dupes).Fraction1 And fraction2 = ValueSets.Item(dupes).Fraction2) Or (taskValue <> 0 And fraction2 = ValueSets.Item(dupes).Fraction1 And fraction1 = ValueSets.Item(dupes).Fraction2) Then
 							blnDupCheck = True
 							Exit For
 						Else
