@@ -39,7 +39,7 @@ Namespace Fractions
 
 			' Only numeric and control characters such as Backspace pass, so a minus sign or
 			' decimal point cannot be typed.
-			If IS_NUMBER = Char.IsNumber(e.KeyChar) Then
+			If IS_NUMBER = (e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c) Then
 				e.Handled = False
 			ElseIf IS_NUMBER = Char.IsControl(e.KeyChar) Then
 				e.Handled = False
@@ -49,11 +49,11 @@ Namespace Fractions
 		End Sub
 
 		Private Function IsValidEdit() As Boolean
-			' Numerator and denominator must be non-empty and not "0"; the whole number may be 0.
-			If (txtNum.Text.Trim = "") Or (txtNum.Text.Trim = CType(0, String)) Then
+			' Numerator and denominator must be non-empty and not zero; the whole number may be 0.
+			If (txtNum.Text.Trim = "") Or (Val(txtNum.Text.Trim) = 0) Then
 				InvalidMessage(txtNum)
 				Return False
-			ElseIf (txtDen.Text.Trim = "") Or (txtDen.Text.Trim = CType(0, String)) Then
+			ElseIf (txtDen.Text.Trim = "") Or (Val(txtDen.Text.Trim) = 0) Then
 				InvalidMessage(txtDen)
 				Return False
 			ElseIf txtWhl.Text.Trim = "" Then
