@@ -213,13 +213,13 @@ Namespace Fractions
 
         Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
             ' The solution display is left out here; its color follows the key color.
-            _fraction1Display.SetColor(Me.Color)
-            _fraction2Display.SetColor(Me.Color)
-            _labels("operand").Color = Me.Color
-            _labels("equals").Color = Me.Color
+            _fraction1Display.SetColor(newColor)
+            _fraction2Display.SetColor(newColor)
+            _labels("operand").Color = newColor
+            _labels("equals").Color = newColor
 
             For Each line As XLine In _lines
-                line.Color = Me.Color
+                line.Color = newColor
             Next
         End Sub
 
@@ -258,7 +258,7 @@ Namespace Fractions
         ''' only on OK; on cancel nothing changes.
         ''' </summary>
         Public Overrides Function Edit() As Boolean
-            Dim editor As New DivisionWholeNumbersEditor()
+            Using editor As New DivisionWholeNumbersEditor()
 
             editor.GroupBox1.Text = ExerciseNumber.Text
             If _valueSet.Task = 0 Then
@@ -281,6 +281,7 @@ Namespace Fractions
                 UpdateValues(_valueSet)
                 Return True
             End If
+            End Using
             Return False
         End Function
 
