@@ -38,7 +38,7 @@ Namespace Fractions
         Private Sub TextBox_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNum1.KeyPress, txtDen1.KeyPress
             Dim test As Boolean
             test = True
-            If test = Char.IsNumber(e.KeyChar) Then
+            If test = (e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c) Then
                 e.Handled = False
             ElseIf test = Char.IsControl(e.KeyChar) Then
                 e.Handled = False
@@ -49,11 +49,11 @@ Namespace Fractions
 
         Private Function IsValidEdit() As Boolean
             ' An empty field or "0" fails, since both values must be greater than zero.
-            If Me.txtNum1.Text = "" Or Me.txtNum1.Text = CStr(0) Then
+            If Me.txtNum1.Text = "" Or Me.txtNum1.Text.TrimStart("0"c) = "" Then
                 EquivalentFractionsEditor.InvalidMessage(Me.txtNum1)
                 Return False
             End If
-            If Me.txtDen1.Text = "" Or Me.txtDen1.Text = CStr(0) Then
+            If Me.txtDen1.Text = "" Or Me.txtDen1.Text.TrimStart("0"c) = "" Then
                 EquivalentFractionsEditor.InvalidMessage(Me.txtDen1)
                 Return False
             End If
