@@ -168,6 +168,7 @@ Public Class EquivalentFractionsExercise
             If count < (DisplayFractions.Count - 1) Then
                 _labels(count).Left = localLeft
                 localLeft += _labels(count).Width
+                localLeft += 2
             End If
         Next
     End Sub
@@ -218,10 +219,10 @@ Public Class EquivalentFractionsExercise
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
         For Each displayFraction As XFractionLabel In DisplayFractions
-            displayFraction.SetColor(Me.Color)
+            displayFraction.SetColor(newColor)
         Next
         For Each label As XLabel In _labels
-            label.Color = Me.Color
+            label.Color = newColor
         Next
     End Sub
 
@@ -258,7 +259,7 @@ Public Class EquivalentFractionsExercise
     ''' function's default of False.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim editingBox As New EquivalentFractionsEditor
+        Using editingBox As New EquivalentFractionsEditor
         ' Set values on the form
         editingBox.GroupBox1.Text = ExerciseNumber.Text
         editingBox.Setup(ValueSet.BaseFraction)
@@ -280,6 +281,7 @@ Public Class EquivalentFractionsExercise
 
             Return True
         End If
+        End Using
     End Function
 
 
