@@ -30,9 +30,8 @@ Public Class Fraction
     ''' <summary>
     ''' The value held is the cardinal number plus numerator / denominator. No setter validates, so
     ''' a zero denominator can be stored. ToString, ToDecimal and the +, * and / operators read it
-    ''' as having no fractional part. Normalize, ToMixedNumber, the subtraction members and the
-    ''' ordering comparisons can divide by it with integer division, which throws
-    ''' DivideByZeroException.
+    ''' as having no fractional part. Normalize, ToMixedNumber and the ordering comparisons can
+    ''' divide by it with integer division, which throws DivideByZeroException.
     ''' </summary>
     Private _numerator As Int32
 
@@ -158,8 +157,8 @@ Public Class Fraction
 
         ' Set the cardinal number to 1, if zero
         If (wholeNumber = 0) Then
-            ' A value below 1 would make Remainder divide by zero. Forcing 1 avoids that, but the
-            ' cardinal number is then stored as 1 too, so 0.4 gives 1 4/10.
+            ' A value below 1 would make Remainder divide by zero. Forcing 1 avoids that; the
+            ' cardinal number itself is taken from the rounded value, so 0.4 gives 4/10.
             wholeNumber = 1
         End If
 
@@ -176,7 +175,7 @@ Public Class Fraction
             fractionDenominator))
 
         ' Assign the arguments to the new fraction
-        Me._cardinalNumber = wholeNumber
+        Me._cardinalNumber = CType(Fix(roundedValue), Int32)
         Me._numerator = fractionNumerator
         Me._denominator = fractionDenominator
 
@@ -323,7 +322,8 @@ Public Class Fraction
                 cardNum = 0
             Else
                 ' With a zero or negative numerator, the numerator is replaced by the scaled whole
-                ' number alone: 3 with denominator 4 becomes 12/4.
+                ' number alone: 3 with denominator 4 becomes 12/4. A zero denominator is read as 1.
+                If (den = 0) Then den = 1
                 num = cardNum * den
                 cardNum = 0
             End If
@@ -444,22 +444,25 @@ Public Class Fraction
     End Function
 
     ''' <summary>
-    ''' Only a positive cardinal number is folded in. A zero or negative one is not carried into the
-    ''' result, which always has cardinal 0 and the same denominator.
+    ''' The cardinal number is folded into the numerator. The result always has cardinal 0 and the
+    ''' same denominator, with a zero denominator read as 1.
     ''' </summary>
     Private Shared Function MixedNumberToImproperFraction(ByVal frac As Fraction) _
         As Fraction
 
         Dim improperFraction As Fraction
         Dim num As Int32
+        Dim den As Int32 = frac.Denominator
 
-        If (frac.CardinalNumber > 0) Then
-            num = (frac.CardinalNumber * frac.Denominator) + frac.Numerator
+        If (den = 0) Then den = 1
+
+        If (frac.CardinalNumber <> 0) Then
+            num = (frac.CardinalNumber * den) + frac.Numerator
         Else
             num = frac.Numerator
         End If
 
-        improperFraction = New Fraction(num, frac.Denominator, 0)
+        improperFraction = New Fraction(num, den, 0)
 
         Return improperFraction
 
@@ -480,8 +483,9 @@ Public Class Fraction
 
 
         ' The numerator and denominator are always printed with invariant digits, and the cardinal
-        ' number goes through the culture-aware helper. A zero numerator, or a denominator of 0 or
-        ' 1, prints the cardinal number alone. The possible forms are "3", "3/4" and "2 3/4".
+        ' number goes through the culture-aware helper. A zero numerator or a denominator of 0
+        ' prints the cardinal number alone, and a denominator of 1 prints the cardinal number plus
+        ' the numerator. The possible forms are "3", "3/4" and "2 3/4".
         Try
 
             If (Me._numerator = 0) Then
@@ -490,7 +494,7 @@ Public Class Fraction
                 )
             ElseIf ((Me._denominator = 0) Or (Me._denominator = 1)) Then
                 Return String.Format(CultureInfo.InvariantCulture, "{0}", _
-                Utilities.NumberToCurrentCultureFormat(Me._cardinalNumber) _
+                Utilities.NumberToCurrentCultureFormat(Me._cardinalNumber + If(Me._denominator = 1, Me._numerator, 0)) _
                 )
             Else
                 If (Me._cardinalNumber = 0) Then
@@ -649,9 +653,7 @@ Public Class Fraction
         Dim LCD As Int32
 
         If newImproperFraction1.Denominator <> newImproperFraction2.Denominator Then
-            ' The product of the denominators is used, not the least common denominator. Both
-            ' denominators must be non-zero, or the integer divisions below throw
-            ' DivideByZeroException.
+            ' The product of the denominators is used, not the least common denominator.
             LCD = newImproperFraction1.Denominator * newImproperFraction2.Denominator
         Else
             LCD = newImproperFraction1.Denominator
@@ -834,6 +836,8 @@ Public Class Fraction
             If fractionCopy1._denominator <> fractionCopy2._denominator Then
                 ' Numerators are scaled to the product of the two denominators, so 1/2 against 2/3
                 ' becomes 3/6 against 4/6.
+                If fractionCopy1._denominator = 0 Then fractionCopy1._denominator = 1
+                If fractionCopy2._denominator = 0 Then fractionCopy2._denominator = 1
                 intGCD = fractionCopy1._denominator * fractionCopy2._denominator
 
                 intTempNumerator1 = CType((intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator, Int32)
@@ -876,6 +880,8 @@ Public Class Fraction
             Return -1
         Else
             If fractionCopy1._denominator <> fractionCopy2._denominator Then
+                If fractionCopy1._denominator = 0 Then fractionCopy1._denominator = 1
+                If fractionCopy2._denominator = 0 Then fractionCopy2._denominator = 1
                 intGCD = fractionCopy1._denominator * fractionCopy2._denominator
 
                 intTempNumerator1 = CType((intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator, Int32)
@@ -919,6 +925,8 @@ Public Class Fraction
             Return False
         Else
             If fractionCopy1._denominator <> fractionCopy2._denominator Then
+                If fractionCopy1._denominator = 0 Then fractionCopy1._denominator = 1
+                If fractionCopy2._denominator = 0 Then fractionCopy2._denominator = 1
                 intGCD = fractionCopy1._denominator * fractionCopy2._denominator
 
                 intTempNumerator1 = CType((intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator, Int32)
@@ -938,8 +946,8 @@ Public Class Fraction
         If fraction1 Is Nothing Then Throw New ArgumentNullException("fraction1")
         If fraction2 Is Nothing Then Throw New ArgumentNullException("fraction2")
 
-        ' Equality here is the field-wise operator =, while < compares by value.
-        If (fraction1 = fraction2) Or (fraction1 < fraction2) Then
+        ' Equality here is by value through Compare, and < also compares by value.
+        If (Compare(fraction1, fraction2) = 0) Or (fraction1 < fraction2) Then
             Return True
         Else
             Return False
@@ -950,8 +958,8 @@ Public Class Fraction
         If fraction1 Is Nothing Then Throw New ArgumentNullException("fraction1")
         If fraction2 Is Nothing Then Throw New ArgumentNullException("fraction2")
 
-        ' Equality here is the field-wise operator =, while > compares by value.
-        If (fraction1 = fraction2) Or (fraction1 > fraction2) Then
+        ' Equality here is by value through Compare, and > also compares by value.
+        If (Compare(fraction1, fraction2) = 0) Or (fraction1 > fraction2) Then
             Return True
         Else
             Return False
@@ -1028,7 +1036,8 @@ Public Class Fraction
 
     ''' <summary>
     ''' iterator.Current must be the parent of the fraction element, and only its first child
-    ''' element is read. The hidden flags are not read back, so they keep their current values.
+    ''' element is read. The hidden flags are read back when present; otherwise they keep their
+    ''' current values.
     ''' </summary>
     Public Sub ReadXml(ByVal iterator As XPathNodeIterator)
 
@@ -1053,6 +1062,13 @@ Public Class Fraction
 
             i.Current.MoveToNextAttribute()
             Me.Denominator = Utilities.IntegerStringToInvariantInteger(i.Current.Value)
+
+            If (i.Current.MoveToNextAttribute()) Then
+                Me.HiddenDenominator = CBool(i.Current.Value)
+                If (i.Current.MoveToNextAttribute()) Then
+                    Me.HiddenNumerator = CBool(i.Current.Value)
+                End If
+            End If
 
         End If
 
