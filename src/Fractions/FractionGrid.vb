@@ -152,6 +152,7 @@ Namespace Fractions
             gridY1 = (Top) * zoom - topOffset
             gridY2 = (Top + Height) * zoom - topOffset
             myGraphics.DrawLine(linePen, gridX1, gridY1, gridX2, gridY2)
+            linePen.Dispose()
             For Each row In Rows
                 row.Draw(myGraphics, leftOffset, topOffset, zoom, drawKey)
             Next
@@ -202,6 +203,7 @@ Namespace Fractions
                 gridY1 = Top * zoom - topOffset
                 gridY2 = (Top + Height) * zoom - topOffset
                 myGraphics.DrawLine(linePen, gridX1, gridY1, gridX2, gridY2)
+                linePen.Dispose()
             End Sub
 
 #Region " Clone "
@@ -326,6 +328,7 @@ Namespace Fractions
                 ' This draws the row's top line only. Each row's lower boundary is the next row's
                 ' top line, or the grid's bottom edge for the last row.
                 myGraphics.DrawLine(linePen, gridX1, gridY1, gridX2, gridY2)
+                linePen.Dispose()
                 For Each cell In Cells
                     ' Unshaded cells are not painted, so whatever is underneath shows through.
                     If cell.Shaded Then
@@ -338,9 +341,13 @@ Namespace Fractions
 
             Public Function Clone() As Object Implements System.ICloneable.Clone
                 Dim newRow As Row
-                ' MemberwiseClone is shallow, so the clone refers to the same Cells collection and
-                ' the same Cell objects as this row.
+                ' MemberwiseClone is shallow, so the Cells collection is replaced with one holding
+                ' clones of this row's cells.
                 newRow = MemberwiseClone()
+                newRow.Cells = New MyCollections.TCollection(Of Cell)
+                For Each cell In Cells
+                    newRow.Cells.Add(cell.Clone)
+                Next
                 Return newRow
             End Function
 
@@ -430,6 +437,7 @@ Namespace Fractions
                 cellWidth = Width * zoom
                 cellHeight = Height * zoom
                 myGraphics.FillRectangle(myBrush, cellX1, cellY1, cellWidth, cellHeight)
+                myBrush.Dispose()
             End Sub
 
 #Region " Clone "
