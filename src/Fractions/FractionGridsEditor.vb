@@ -38,7 +38,7 @@ Public Class FractionGridsEditor
 
         Dim myNumbersOnly As Boolean = True
 
-        If myNumbersOnly = Char.IsNumber(e.KeyChar) Then
+        If myNumbersOnly = (e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c) Then
             e.Handled = False
         ElseIf myNumbersOnly = Char.IsControl(e.KeyChar) Then
             e.Handled = False
@@ -49,14 +49,14 @@ Public Class FractionGridsEditor
     End Sub
 
     ''' <summary>
-    ''' Rejects an empty box or the exact text "0", numerator first.
+    ''' Rejects an empty box or a value of zero, numerator first.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
 
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        If txtNum1.Text = "" Or txtNum1.Text.TrimStart("0"c) = "" Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf txtDen1.Text = "" Or txtDen1.Text.TrimStart("0"c) = "" Then
             InvalidMessage(txtDen1)
             Return False
         Else
