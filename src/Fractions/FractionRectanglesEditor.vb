@@ -31,7 +31,7 @@ Public Class FractionRectanglesEditor
         Const ALLOWNUMAL_INPUT As Boolean = True
 
         ' Only digits and control keys such as backspace reach the text boxes.
-        If ALLOWNUMAL_INPUT = Char.IsNumber(e.KeyChar) Then
+        If ALLOWNUMAL_INPUT = (e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c) Then
             e.Handled = False
         ElseIf ALLOWNUMAL_INPUT = Char.IsControl(e.KeyChar) Then ' For backspace and delete
             e.Handled = False
@@ -43,12 +43,13 @@ Public Class FractionRectanglesEditor
 
     ' Test all text box values for validity.
     Private Function IsValidEdit() As Boolean
-        ' Check for blank cells.
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        ' Check for blank, zero or non-numeric cells.
+        Dim value As Integer
+        If Not Integer.TryParse(txtNum1.Text, value) OrElse value <= 0 Then
             InvalidMessage(txtNum1)
             Return False
         End If
-        If txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        If Not Integer.TryParse(txtDen1.Text, value) OrElse value <= 0 Then
             InvalidMessage(txtDen1)
             Return False
         End If
