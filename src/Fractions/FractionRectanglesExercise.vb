@@ -223,15 +223,15 @@ Namespace Fractions
 
         Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
             Select Case ValueSet.Task
-                Case FractionRectanglesTaskEnumeration.IdentifyFraction
-                    m_fractionLabel.SetColor(Me.Color)
+                Case FractionRectanglesTaskEnumeration.ShadeFraction
+                    m_fractionLabel.SetColor(newColor)
             End Select
 
-            m_labels("equals").Color = Me.Color
+            m_labels("equals").Color = newColor
 
             'change all the answer lines'
             For Each x In m_lines
-                x.Color = Me.Color
+                x.Color = newColor
             Next
         End Sub
 
@@ -288,7 +288,7 @@ Namespace Fractions
         ''' rectangle is rebuilt only in RefreshStructureFormat.
         ''' </summary>
         Public Overrides Function Edit() As Boolean
-            Dim editor As New FractionRectanglesEditor()
+            Using editor As New FractionRectanglesEditor()
             editor.GroupBox1.Text = Me.ExerciseNumber.Text
 
             editor.Setup(ValueSet.Fraction)
@@ -308,6 +308,7 @@ Namespace Fractions
             Else
                 Return False
             End If
+            End Using
         End Function
 
         ''' <summary>
