@@ -49,13 +49,17 @@ Public Class FractionsDecimalsEditor
     End Sub
 
     Private Function IsValidEdit() As Boolean
-        ' Numerator and denominator must be non-empty and not "0", while the whole number may stay
-        ' empty. Only the first failing box is reported.
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        ' Numerator and denominator must be integers other than zero, while the whole number may stay
+        ' empty or hold an integer. Only the first failing box is reported.
+        Dim num As Integer, den As Integer, whl As Integer
+        If Not Integer.TryParse(txtNum1.Text, num) OrElse num = 0 Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf Not Integer.TryParse(txtDen1.Text, den) OrElse den = 0 Then
             InvalidMessage(txtDen1)
+            Return False
+        ElseIf txtWhl1.Text <> "" AndAlso Not Integer.TryParse(txtWhl1.Text, whl) Then
+            InvalidMessage(txtWhl1)
             Return False
         End If
 
