@@ -244,15 +244,15 @@ Public Class FractionsDecimalsExercise
     ''' </summary>
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Drawing.Color)
         If ValueSet.FractionToDecimal = True Then
-            FractionDisplay.SetColor(Me.Color)
+            FractionDisplay.SetColor(newColor)
         Else
-            _labels("decimal").Color = Me.Color
+            _labels("decimal").Color = newColor
         End If
 
-        _labels("equals").Color = Me.Color
+        _labels("equals").Color = newColor
 
         For Each line As Components.XLine In _lines
-            line.Color = Me.Color
+            line.Color = newColor
         Next
     End Sub
 
@@ -265,9 +265,9 @@ Public Class FractionsDecimalsExercise
     ''' </summary>
     Public Overrides Sub ApplyKeyColorChange(keyColor As Drawing.Color)
         If ValueSet.FractionToDecimal = True Then
-            FractionDisplay.SetColor(keyColor)
-        Else
             _labels("decimal").Color = keyColor
+        Else
+            FractionDisplay.SetColor(keyColor)
         End If
     End Sub
 
@@ -324,6 +324,7 @@ Public Class FractionsDecimalsExercise
             UpdateValues(ValueSet.Fraction)
             tempEdited = True
         End If
+        editor.Dispose()
 
         Return tempEdited
     End Function
