@@ -55,22 +55,37 @@ Public Class MixedOperationsEditor
     Private Function IsValidEdit() As Boolean
 
 
-        ' Whole-number boxes are not checked here, because an empty whole part means zero.
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        ' Whole-number boxes may be empty, because an empty whole part means zero.
+        If Not IsNonZero(txtNum1) Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf Not IsNonZero(txtDen1) Then
             InvalidMessage(txtDen1)
             Return False
-        ElseIf txtNum2.Text = "" Or txtNum2.Text = CStr(0) Then
+        ElseIf Not IsNonZero(txtNum2) Then
             InvalidMessage(txtNum2)
             Return False
-        ElseIf txtDen2.Text = "" Or txtDen2.Text = CStr(0) Then
+        ElseIf Not IsNonZero(txtDen2) Then
             InvalidMessage(txtDen2)
+            Return False
+        ElseIf Not IsWhole(txtWhl1) Then
+            InvalidMessage(txtWhl1)
+            Return False
+        ElseIf Not IsWhole(txtWhl2) Then
+            InvalidMessage(txtWhl2)
             Return False
         Else
             Return True
         End If
+    End Function
+    Private Shared Function IsNonZero(ByVal txtBox As TextBox) As Boolean
+        Dim value As Integer
+        Return Integer.TryParse(txtBox.Text.Trim, value) AndAlso value <> 0
+    End Function
+    Private Shared Function IsWhole(ByVal txtBox As TextBox) As Boolean
+        Dim value As Integer
+        If txtBox.Text.Trim = String.Empty Then Return True
+        Return Integer.TryParse(txtBox.Text.Trim, value)
     End Function
     Private Shared Sub InvalidMessage(ByVal txtBox As TextBox)
         MsgBox("Not a valid number. Must be greater than zero.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, Application.ProductName)
