@@ -227,12 +227,12 @@ Public Class MixedOperationsExercise
         Next
     End Sub
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
-        Fraction1Display.SetColor(Color)
-        Fraction2Display.SetColor(Color)
-        _labels("operand").Color = Color
-        _labels("equals").Color = Color
+        Fraction1Display.SetColor(newColor)
+        Fraction2Display.SetColor(newColor)
+        _labels("operand").Color = newColor
+        _labels("equals").Color = newColor
         For Each line As XLine In _lines
-            line.Color = Color
+            line.Color = newColor
         Next
     End Sub
 
@@ -270,7 +270,7 @@ Public Class MixedOperationsExercise
     End Function
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New MixedOperationsEditor
+        Using editor As New MixedOperationsEditor
         Dim result As DialogResult
 
 
@@ -294,6 +294,7 @@ Public Class MixedOperationsExercise
         Else
             Return False
         End If
+        End Using
     End Function
     Public Overrides Function Clone() As Object
         Dim copy As MixedOperationsExercise
