@@ -42,14 +42,19 @@ Public Class MixedToImproperEditor
     End Sub
 
     Private Function IsValidEdit() As Boolean
-        ' The numerator and denominator must be non-empty and not "0". The whole part may be empty
-        ' or zero.
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        ' The numerator and denominator must be whole numbers other than zero. The whole part may
+        ' be empty or a whole number.
+        Dim value As Integer
+        If Not Integer.TryParse(txtNum1.Text, value) OrElse value = 0 Then
             InvalidMessage(txtNum1)
             Return False
         End If
-        If txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        If Not Integer.TryParse(txtDen1.Text, value) OrElse value = 0 Then
             InvalidMessage(txtDen1)
+            Return False
+        End If
+        If txtWhl1.Text <> String.Empty AndAlso Not Integer.TryParse(txtWhl1.Text, value) Then
+            InvalidMessage(txtWhl1)
             Return False
         End If
         Return True
