@@ -148,7 +148,7 @@ Public Class MixedToImproperExercise
         width = width + 2
         width = width + Me.ImproperFractionDisplay.Width
         Me.InnerWidth = width
-        Me.OuterWidth = width + Me.ExerciseNumberingAreaWidth
+        Me.OuterWidth = width + Me.ExerciseNumberingAreaWidth + 2
     End Sub 'end sub - CalculateInnerWidthHorizontal
 
     Private Sub CalculateInnerHeightHorizontal()
@@ -377,6 +377,7 @@ Public Class MixedToImproperExercise
             Me.CalculateSolution()
             noCancel = True
         End If
+        editor.Dispose()
         Return noCancel
     End Function
 
