@@ -388,9 +388,13 @@ Public Class MultiplicationXWholeNumbers
                 For sets As Integer = 0 To count - 1
 
                     ' Candidates are compared in their fraction-first order, before the task swap
-                    ' below is applied.
-                    If fraction1 = ValueSets(sets).Fraction1 And _
-                        fraction2 = ValueSets(sets).Fraction2 Then _
+                    ' below is applied, against stored sets read back in fraction-first order.
+                    If (ValueSets(sets).Task = 0 AndAlso _
+                        fraction1 = ValueSets(sets).Fraction1 And _
+                        fraction2 = ValueSets(sets).Fraction2) OrElse _
+                        (ValueSets(sets).Task <> 0 AndAlso _
+                        fraction1 = ValueSets(sets).Fraction2 And _
+                        fraction2 = ValueSets(sets).Fraction1) Then _
                         duplicate = True
 
                 Next
