@@ -57,16 +57,17 @@ Public Class MultiplicationXWholeNumbersEditor
     End Sub
 
     ''' <summary>
-    ''' Checks the boxes in order and stops at the first failure. Numerator and denominator must be
-    ''' non-blank and not "0". The whole number only has to be non-blank.
+    ''' Checks the boxes in order and stops at the first failure. Every box must hold a whole number,
+    ''' and numerator and denominator must not be 0.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
 
-        If Me.txtNum.Text.Trim = "" Or Me.txtNum.Text.Trim = CStr(0) Then
+        Dim value As Integer
+        If Me.txtNum.Text.Trim = "" Or Me.txtNum.Text.Trim = CStr(0) OrElse Not Integer.TryParse(Me.txtNum.Text, value) Then
             InvalidMessage(Me.txtNum) : Return False
-        ElseIf Me.txtDen.Text.Trim = "" Or Me.txtDen.Text.Trim = CStr(0) Then
+        ElseIf Me.txtDen.Text.Trim.TrimStart("0"c) = "" OrElse Not Integer.TryParse(Me.txtDen.Text, value) Then
             InvalidMessage(Me.txtDen) : Return False
-        ElseIf Me.txtWhl.Text.Trim = "" Then
+        ElseIf Me.txtWhl.Text.Trim = "" OrElse Not Integer.TryParse(Me.txtWhl.Text, value) Then
             InvalidMessage(Me.txtWhl) : Return False
         End If
 
