@@ -264,14 +264,14 @@ Public Class MultiplicationXWholeNumbersExercise : Inherits ZallaLor.MathResourc
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)
 
-        Fraction1Display.SetColor(Me.Color)
-        Fraction2Display.SetColor(Me.Color)
+        Fraction1Display.SetColor(newColor)
+        Fraction2Display.SetColor(newColor)
 
-        _labels("operand").Color = Me.Color
-        _labels("equals").Color = Me.Color
+        _labels("operand").Color = newColor
+        _labels("equals").Color = newColor
 
         For Each line As XLine In _lines
-            line.Color = Me.Color
+            line.Color = newColor
         Next
 
     End Sub
@@ -334,7 +334,7 @@ Public Class MultiplicationXWholeNumbersExercise : Inherits ZallaLor.MathResourc
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New MultiplicationXWholeNumbersEditor
+        Using editor As New MultiplicationXWholeNumbersEditor
         'Set text of caption on GroupBox.
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         If Me.ValueSet.Task = 0 Then
@@ -359,6 +359,7 @@ Public Class MultiplicationXWholeNumbersExercise : Inherits ZallaLor.MathResourc
 
             Return True
         End If
+        End Using
 
     End Function
 
