@@ -212,7 +212,7 @@ Public Class SimplifyingFractions
                 ' 3/4 times 5 gives 15/20.
                 If (EquivalentFractions = True) Then
                     Dim ii As Integer = i
-                    If i < 2 Then i = 2
+                    If ii < 2 Then ii = 2
                     multiple = MyRandom.Next(ii, j + 1)
                     numerator = numerator * multiple
                     denominatorCounter = denominatorCounter * multiple
