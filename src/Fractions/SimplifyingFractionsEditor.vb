@@ -49,11 +49,15 @@ Public Class SimplifyingFractionsEditor
     ''' The whole-number box may be empty. The numerator and denominator must not be empty or 0.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If Me.txtNum1.Text = "" Or Me.txtNum1.Text = CStr(0) Then
+        Dim n As Integer
+        If Me.txtNum1.Text = "" OrElse Not Integer.TryParse(Me.txtNum1.Text, n) OrElse n = 0 Then
             Me.InvalidMessage(Me.txtNum1)
             Return False
-        ElseIf Me.txtDen1.Text = "" Or Me.txtDen1.Text = CStr(0) Then
+        ElseIf Me.txtDen1.Text = "" OrElse Not Integer.TryParse(Me.txtDen1.Text, n) OrElse n = 0 Then
             Me.InvalidMessage(Me.txtDen1)
+            Return False
+        ElseIf Me.txtWhl1.Text <> "" AndAlso Not Integer.TryParse(Me.txtWhl1.Text, n) Then
+            Me.InvalidMessage(Me.txtWhl1)
             Return False
         Else
             Return True
