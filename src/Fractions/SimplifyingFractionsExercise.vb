@@ -349,7 +349,7 @@ Namespace Fractions
 #Region " Editing "
 
         Public Overrides Function Edit() As Boolean
-            Dim editor As New SimplifyingFractionsEditor
+            Using editor As New SimplifyingFractionsEditor
 
             editor.GroupBox1.Text = ExerciseNumber.Text
             editor.Setup(Fraction)
@@ -367,6 +367,7 @@ Namespace Fractions
             Else
                 Return False
             End If
+            End Using
         End Function
 
 #End Region
