@@ -17,11 +17,12 @@ Public Class FractionsAdditionAddend2
     Private _cardinalNumbers As New FractionsCardinalNumberProperties
 
     ''' <summary>
-    ''' MemberwiseClone is shallow, so the copy shares the same CardinalNumbers object. Changing its
-    ''' settings on one instance changes them on both.
+    ''' MemberwiseClone is shallow, so the CardinalNumbers object is copied separately to keep the
+    ''' copy's settings independent of the original's.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
         Dim newInstance As FractionsAdditionAddend2 = CType(Me.MemberwiseClone, FractionsAdditionAddend2)
+        newInstance._cardinalNumbers = CType(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
         Return newInstance
     End Function
 
@@ -98,7 +99,9 @@ Public Class FractionsAdditionAddend2
     ''' </summary>
     Public Function ReadProperties(ByVal iterator As XPathNodeIterator) As Boolean
         Dim iterator2 As XPathNodeIterator = iterator.Current.SelectDescendants("Addend2", "http://www.zallalor.com", True)
-        iterator2.MoveNext()
+        If Not iterator2.MoveNext() Then
+            Return True
+        End If
         iterator2 = iterator2.Current.SelectChildren(Xml.XPath.XPathNodeType.Element)
         If iterator2.Count > 0 Then
             XmlUtilities.ReadProperties(iterator2, Me, "General")
