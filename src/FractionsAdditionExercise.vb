@@ -76,6 +76,7 @@ Public Class FractionsAdditionExercise
             CalculateSolution()
             value = True
         End If
+        editor.Dispose()
         Return value
     End Function
 
