@@ -15,9 +15,12 @@ Public Class FractionsDivisionDivisor
     Public Function Clone() As Object Implements System.ICloneable.Clone
         Dim fdd As FractionsDivisionDivisor
 
-        ' MemberwiseClone is shallow, so the clone shares the same CardinalNumbers object with the
-        ' original. Changing its ranges on one changes them on both.
+        ' MemberwiseClone is shallow, so the CardinalNumbers object is copied separately to keep
+        ' the clone's ranges independent of the original's.
         fdd = CType(MemberwiseClone(), FractionsDivisionDivisor)
+        If _cardinalNumbers IsNot Nothing Then
+            fdd._cardinalNumbers = CType(CType(_cardinalNumbers, ICloneable).Clone(), FractionsCardinalNumberProperties)
+        End If
 
         Return fdd
     End Function
@@ -114,7 +117,7 @@ Public Class FractionsDivisionDivisor
         ' declares this namespace as default.
         iter = iterator.Current.SelectDescendants("Divisor", "http://www.zallalor.com", True)
 
-        iter.MoveNext()
+        If Not iter.MoveNext() Then Return True
 
         ' The general properties and the cardinal number settings are both read from this one set
         ' of child elements.
@@ -148,8 +151,11 @@ Public Class FractionsDivisionDividend
     Public Function Clone() As Object Implements System.ICloneable.Clone
         Dim fdd2 As FractionsDivisionDividend
 
-        ' Shallow copy: the clone shares CardinalNumbers with the original.
+        ' Shallow copy, then CardinalNumbers is copied separately so it is not shared.
         fdd2 = CType(MemberwiseClone(), FractionsDivisionDividend)
+        If _cardinalNumbers IsNot Nothing Then
+            fdd2._cardinalNumbers = CType(CType(_cardinalNumbers, ICloneable).Clone(), FractionsCardinalNumberProperties)
+        End If
 
         Return fdd2
     End Function
@@ -237,7 +243,7 @@ Public Class FractionsDivisionDividend
         ' Takes the first Dividend element in the namespace, the current node included.
         iter = iterator.Current.SelectDescendants("Dividend", "http://www.zallalor.com", True)
 
-        iter.MoveNext()
+        If Not iter.MoveNext() Then Return True
 
         iter = iter.Current.SelectChildren(System.Xml.XPath.XPathNodeType.Element)
 
