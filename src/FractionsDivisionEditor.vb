@@ -67,20 +67,29 @@ Public Class FractionsDivisionEditor
     ''' Numerators and denominators must be non-empty and not "0". Whole numbers may be left blank.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        Dim value As Integer
+        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) OrElse Not Integer.TryParse(txtNum1.Text, value) Then
             InvalidMessage(txtNum1)
             Return False
         End If
-        If txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        If txtDen1.Text = "" Or txtDen1.Text.TrimStart("0"c) = "" OrElse Not Integer.TryParse(txtDen1.Text, value) Then
             InvalidMessage(txtDen1)
             Return False
         End If
-        If txtNum2.Text = "" Or txtNum2.Text = CStr(0) Then
+        If txtNum2.Text = "" Or txtNum2.Text.TrimStart("0"c) = "" OrElse Not Integer.TryParse(txtNum2.Text, value) Then
             InvalidMessage(txtNum2)
             Return False
         End If
-        If txtDen2.Text = "" Or txtDen2.Text = CStr(0) Then
+        If txtDen2.Text = "" Or txtDen2.Text.TrimStart("0"c) = "" OrElse Not Integer.TryParse(txtDen2.Text, value) Then
             InvalidMessage(txtDen2)
+            Return False
+        End If
+        If txtWhl1.Text <> "" AndAlso Not Integer.TryParse(txtWhl1.Text, value) Then
+            InvalidMessage(txtWhl1)
+            Return False
+        End If
+        If txtWhl2.Text <> "" AndAlso Not Integer.TryParse(txtWhl2.Text, value) Then
+            InvalidMessage(txtWhl2)
             Return False
         End If
         Return True
