@@ -76,7 +76,7 @@ Public Class FractionsDivisionExercise
     ''' Returns False on cancel and leaves the exercise unchanged.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim MyEditor As New FractionsDivisionEditor
+        Using MyEditor As New FractionsDivisionEditor
         'Copy legend to title of dialog.
         MyEditor.GroupBox1.Text = Me.ExerciseNumber.Text
         MyEditor.Setup(Me.FractionValueGroup)
@@ -89,6 +89,7 @@ Public Class FractionsDivisionExercise
             Return True
         End If
         Return False
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object
