@@ -68,26 +68,33 @@ Public Class FractionsMultiplicationEditor
     End Sub
 
     ''' <summary>
-    ''' Only numerators and denominators are checked, in box order, stopping at the first empty or
-    ''' "0". Whole numbers may be left empty.
+    ''' The boxes are checked in box order, stopping at the first one that is not a whole number or,
+    ''' for numerators and denominators, is empty or 0. Whole numbers may be left empty.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
 
         'To prevent divide by zero errors check that denominator won't be zero.
 
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        Dim value As Integer
+        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) OrElse Not Integer.TryParse(txtNum1.Text, value) Then
             InvalidMessage(txtNum1)
             Return False
 
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf txtDen1.Text.TrimStart("0"c) = "" OrElse Not Integer.TryParse(txtDen1.Text, value) Then
             InvalidMessage(txtDen1)
             Return False
 
-        ElseIf txtNum2.Text = "" Or txtNum2.Text = CStr(0) Then
+        ElseIf txtNum2.Text = "" Or txtNum2.Text = CStr(0) OrElse Not Integer.TryParse(txtNum2.Text, value) Then
             InvalidMessage(txtNum2)
             Return False
-        ElseIf txtDen2.Text = "" Or txtDen2.Text = CStr(0) Then
+        ElseIf txtDen2.Text.TrimStart("0"c) = "" OrElse Not Integer.TryParse(txtDen2.Text, value) Then
             InvalidMessage(txtDen2)
+            Return False
+        ElseIf txtWhl1.Text <> "" AndAlso Not Integer.TryParse(txtWhl1.Text, value) Then
+            InvalidMessage(txtWhl1)
+            Return False
+        ElseIf txtWhl2.Text <> "" AndAlso Not Integer.TryParse(txtWhl2.Text, value) Then
+            InvalidMessage(txtWhl2)
             Return False
 
 
