@@ -67,7 +67,7 @@ Public Class FractionsMultiplicationExercise
 
         'Render dialog and optionally update values.
 
-        Dim myEditor As New FractionsMultiplicationEditor
+        Using myEditor As New FractionsMultiplicationEditor
         Dim displayEditorResult As DialogResult
 
         myEditor.GroupBox1.Text = ExerciseNumber.Text
@@ -87,6 +87,7 @@ Public Class FractionsMultiplicationExercise
 
             Return False
         End If
+        End Using
 
     End Function
 
