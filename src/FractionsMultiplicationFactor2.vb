@@ -20,12 +20,13 @@ Public Class FractionsMultiplicationFactor2
 
 
     ''' <summary>
-    ''' MemberwiseClone is shallow, so the copy shares the same CardinalNumbers object as the
-    ''' original. Changing one changes both.
+    ''' MemberwiseClone is shallow, so the CardinalNumbers object is copied separately to keep the
+    ''' copy's settings independent of the original's.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
         Dim copy As FractionsMultiplicationFactor2 = CType(MemberwiseClone(), FractionsMultiplicationFactor2)
+        copy._cardinalNumbers = CType(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
         Return copy
 
     End Function
@@ -113,7 +114,7 @@ Public Class FractionsMultiplicationFactor2
 
         nodeNavigator = iterator.Current.SelectDescendants("Factor2", "http://www.zallalor.com", True)
 
-        nodeNavigator.MoveNext()
+        If Not nodeNavigator.MoveNext() Then Return True
         nodeNavigator = nodeNavigator.Current.SelectChildren(XPathNodeType.Element)
         If nodeNavigator.Count > 0 Then
             XmlUtilities.ReadProperties(nodeNavigator, Me, "General")
