@@ -68,17 +68,24 @@ Public Class FractionsSubtractionEditor
     Private Function IsValidEdit() As Boolean
 
 
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        Dim value As Integer
+        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) OrElse Not Integer.TryParse(txtNum1.Text, value) Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) OrElse Not Integer.TryParse(txtDen1.Text, value) OrElse value = 0 Then
             InvalidMessage(txtDen1)
             Return False
-        ElseIf txtNum2.Text = "" Or txtNum2.Text = CStr(0) Then
+        ElseIf txtNum2.Text = "" Or txtNum2.Text = CStr(0) OrElse Not Integer.TryParse(txtNum2.Text, value) Then
             InvalidMessage(txtNum2)
             Return False
-        ElseIf txtDen2.Text = "" Or txtDen2.Text = CStr(0) Then
+        ElseIf txtDen2.Text = "" Or txtDen2.Text = CStr(0) OrElse Not Integer.TryParse(txtDen2.Text, value) OrElse value = 0 Then
             InvalidMessage(txtDen2)
+            Return False
+        ElseIf txtWhl1.Text <> "" AndAlso Not Integer.TryParse(txtWhl1.Text, value) Then
+            InvalidMessage(txtWhl1)
+            Return False
+        ElseIf txtWhl2.Text <> "" AndAlso Not Integer.TryParse(txtWhl2.Text, value) Then
+            InvalidMessage(txtWhl2)
             Return False
         Else
             Return True
