@@ -81,6 +81,8 @@ Public Class FractionsSubtractionExercise
             result = True
         End If
 
+        editor.Dispose()
+
         Return result
     End Function
 
