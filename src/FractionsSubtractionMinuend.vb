@@ -23,11 +23,12 @@ Public Class FractionsSubtractionMinuend
 
 #Region "Methods"
     ''' <summary>
-    ''' This is a shallow copy. The clone and the original share one CardinalNumbers object, so a
-    ''' range or style change made through either shows in both.
+    ''' The clone gets its own copy of the CardinalNumbers object, so a range or style change made
+    ''' through either does not show in the other.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
         Dim instance As FractionsSubtractionMinuend = DirectCast(Me.MemberwiseClone, FractionsSubtractionMinuend)
+        If _cardinalNumbers IsNot Nothing Then instance._cardinalNumbers = DirectCast(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
 
         Return instance
     End Function
@@ -119,7 +120,7 @@ Public Class FractionsSubtractionMinuend
         ' The search starts at the current node, itself included, in the given namespace. Only the
         ' first Minuend element found is used.
         Dim matches As XPathNodeIterator = iterator.Current.SelectDescendants("Minuend", "http://www.zallalor.com", True)
-        matches.MoveNext()
+        If Not matches.MoveNext() Then Return True
 
         'Change context
         matches = matches.Current.SelectChildren(XPathNodeType.Element)
@@ -154,10 +155,11 @@ Public Class FractionsSubtractionSubtrahend
 
 #Region "Methods"
     ''' <summary>
-    ''' This is also shallow, so the clone shares its CardinalNumbers object with the original.
+    ''' The clone also gets its own copy of the CardinalNumbers object.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
         Dim instance As FractionsSubtractionSubtrahend = DirectCast(Me.MemberwiseClone, FractionsSubtractionSubtrahend)
+        If _cardinalNumbers IsNot Nothing Then instance._cardinalNumbers = DirectCast(_cardinalNumbers.Clone, FractionsCardinalNumberProperties)
 
         Return instance
     End Function
@@ -237,7 +239,7 @@ Public Class FractionsSubtractionSubtrahend
     Public Function ReadProperties(ByVal iterator As XPathNodeIterator) As Boolean
         ' Only the first Subtrahend element at or below the current node is read.
         Dim matches As XPathNodeIterator = iterator.Current.SelectDescendants("Subtrahend", "http://www.zallalor.com", True)
-        matches.MoveNext()
+        If Not matches.MoveNext() Then Return True
 
         'Change context
         matches = matches.Current.SelectChildren(XPathNodeType.Element)
