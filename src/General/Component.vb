@@ -98,6 +98,7 @@ Public Class Component
         '*** Dispose
         myBrush.Dispose()
         myFont.Dispose()
+        myCustomFormat.Dispose()
 
     End Sub
 
