@@ -178,7 +178,7 @@ Public Class MeasuringRectanglesExercise
     ''' only when new values were applied.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim theEditor As New MeasuringRectanglesEditor
+        Using theEditor As New MeasuringRectanglesEditor
         theEditor.GroupBox1.Text = Me.ExerciseNumber.Text
         theEditor.TextBox1.Text = mValueSet.BaseWidth
         theEditor.TextBox2.Text = mValueSet.BaseHeight
@@ -193,6 +193,7 @@ Public Class MeasuringRectanglesExercise
                 Return True
             End If
         End If
+        End Using
         Return False
     End Function
     ''' <summary>
