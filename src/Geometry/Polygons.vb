@@ -461,6 +461,10 @@ Namespace Geometry
             ' change this instance's list.
             Dim this As Polygons = CType(MemberwiseClone(), Polygons)
             this._valueSets = CType(ValueSets.Clone(), TCollection(Of PolygonsValueSet))
+            this._polygonItems = New TCollection(Of PolygonItem)()
+            For Each sourceItem As PolygonItem In PolygonItems
+                this._polygonItems.Add(CType(sourceItem.Clone(), PolygonItem))
+            Next sourceItem
             this = CType(MyBase.Clone(this), Polygons)
 
             Return this
@@ -605,7 +609,7 @@ Namespace Geometry
 
         Public Overrides Function EditElement1() As Boolean
 
-            Dim checkForm As New PolygonSelector(PolygonItems)
+            Using checkForm As New PolygonSelector(PolygonItems)
 
             Dim result As DialogResult = checkForm.ShowDialog()
             If result = System.Windows.Forms.DialogResult.OK Then
@@ -624,6 +628,7 @@ Namespace Geometry
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
 
             Return False
 
