@@ -369,7 +369,7 @@ Public Class ShapeTriangleScalene
       End If
 
       ' Fractions sides
-      _fractionSide1.SetHorizontalLeft(CInt((left + (CDec(m_triangleVertex) / 2)) - _fractionSide2.Width))
+      _fractionSide1.SetHorizontalLeft(CInt((left + (CDec(m_triangleVertex) / 2)) - _fractionSide1.Width))
       _fractionSide2.SetHorizontalLeft(CInt((left + m_triangleVertex + ((Width - m_triangleVertex) / 2))))
    End Sub
 
