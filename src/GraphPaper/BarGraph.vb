@@ -571,6 +571,7 @@ Namespace GraphPaper
                 left = (_innerLeft + _innerWidth - 0.5) * zoom - offsetLeft
                 top = (_innerTop + _innerHeight - 0.5) * zoom - offsetTop
                 graphics.FillEllipse(brush, left, top, 2 * zoom, 2 * zoom)
+                brush.Dispose()
             Else
                 ' Each column draws only its left line and each row only its top line. DrawBorder
                 ' then supplies the right and bottom lines.
@@ -628,8 +629,8 @@ Namespace GraphPaper
             pen.Dispose()
         End Sub
         ''' <summary>
-        ''' Columns, rows and grid cells are copied into new lists. The four label sets are not
-        ''' replaced, so the copy and the original hold the same label objects.
+        ''' Columns, rows and grid cells are copied into new lists. The four label sets are also
+        ''' cloned, so the copy and the original hold separate label objects.
         ''' </summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Dim copiedBarGraph As BarGraph = CType(Me.MemberwiseClone(), BarGraph)
@@ -653,6 +654,11 @@ Namespace GraphPaper
                 newCells.Add(CType(cell.Clone(), Cell))
             Next
             copiedBarGraph._cells = newCells
+
+            copiedBarGraph._leftCoordinates = CType(_leftCoordinates.Clone(), Column)
+            copiedBarGraph._rightCoordinates = CType(_rightCoordinates.Clone(), Column)
+            copiedBarGraph._topCoordinates = CType(_topCoordinates.Clone(), Row)
+            copiedBarGraph._bottomCoordinates = CType(_bottomCoordinates.Clone(), Row)
 
             Return copiedBarGraph
         End Function
@@ -1000,6 +1006,7 @@ Namespace GraphPaper
                 backColorBrush.Dispose()
                 keyColorBrush.Dispose()
                 font.Dispose()
+                stringFormat.Dispose()
             End Sub
             Public Function Clone() As Object Implements ICloneable.Clone
                 ' MemberwiseClone copies field values, so the Font reference is shared between the

@@ -647,6 +647,7 @@ Namespace MakeABarGraph
           brush.Dispose()
           linePen.Dispose()
           font.Dispose()
+          stringFormat.Dispose()
         End If
       End Sub
 
