@@ -389,6 +389,7 @@ Public Class LineGraph
             solidBrush.Dispose()
             solidBrushKey.Dispose()
             adjustedFont.Dispose()
+            cellFormat.Dispose()
         End Sub
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
@@ -1108,6 +1109,7 @@ Public Class LineGraph
             x = (Me._innerLeft + Me._innerWidth - 0.5) * zoom - offsetLeft
             y = (Me._innerTop + Me._innerHeight - 0.5) * zoom - offsetTop
             graphics.FillEllipse(blackBrush, x, y, 2 * zoom, 2 * zoom)
+            blackBrush.Dispose()
 
         Else
 
@@ -1186,7 +1188,7 @@ Public Class LineGraph
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Columns, rows and grid cells are copied into new collections. The coordinate Column and
-        ' Row fields are taken as they are from MemberwiseClone.
+        ' Row fields are cloned as well.
         Dim mClone As LineGraph = CType(MyBase.MemberwiseClone, LineGraph)
 
         ' We should also make a clone of the Columns collection
@@ -1218,6 +1220,11 @@ Public Class LineGraph
         Next
         ' Now set the clone's collecttion to be the collection of cloned cells.
         mClone._cells = clonedCells
+
+        mClone._leftCoordinates = CType(Me._leftCoordinates.Clone, Column)
+        mClone._rightCoordinates = CType(Me._rightCoordinates.Clone, Column)
+        mClone._topCoordinates = CType(Me._topCoordinates.Clone, Row)
+        mClone._bottomCoordinates = CType(Me._bottomCoordinates.Clone, Row)
 
         Return mClone
     End Function

@@ -673,7 +673,7 @@ Namespace MakeALineGraph
             Me.m_xScaleHeight = CalculateXScaleHeight(font)
 
             'find the width and height
-            Me.Height = CInt(Me.m_gridHeight + Me.m_graphTitle.Height + 10 + Me.m_xAxisTitle.Height _
+            Me.Height = CInt(Me.m_gridHeight + Me.m_graphTitle.Height + 20 + 10 + Me.m_xAxisTitle.Height _
                              + Me.m_xScaleHeight)
             ' The Y-axis title is drawn rotated, so its Height counts as horizontal space here.
             ' One column is subtracted because nothing is drawn past the trailing hidden column's
