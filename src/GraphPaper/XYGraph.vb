@@ -378,6 +378,7 @@ Public Class XYGraph
             myBrush.Dispose()
             myKeyBrush.Dispose()
             myFont.Dispose()
+            myDrawFormat.Dispose()
         End Sub
 
         ''' <summary>
@@ -670,6 +671,7 @@ Public Class XYGraph
             x = CSng(((Me._innerLeft + Me._innerWidth - 0.5) * zoom) - offsetLeft)
             y = CSng(((Me._innerTop + Me._innerHeight - 0.5) * zoom) - offsetTop)
             graphics.FillEllipse(myBrush, x, y, 2 * zoom, 2 * zoom)
+            myBrush.Dispose()
             For Each cell As Cell In Me._cells
                 cell.Draw(graphics, offsetLeft, offsetTop, zoom, myStringFormat, drawKey)
             Next
