@@ -222,6 +222,9 @@ Module ImageUtilities
                 If Not stream Is Nothing Then
                     stream.Close()
                 End If
+                If Not bitmap Is Nothing Then
+                    bitmap.Dispose()
+                End If
             End Try
         End If
 
@@ -447,6 +450,10 @@ Module ImageUtilities
                 rectanglePen.Dispose()
             End If
 
+            If Not blankImage Is Nothing Then
+                blankImage.Dispose()
+            End If
+
         End Try
     End Function
 
@@ -524,7 +531,7 @@ Module ImageUtilities
                         result.SetPixel(x, y, Color.DarkGray)
                     Case 0.8F To 0.9F
                         result.SetPixel(x, y, Color.Silver)
-                    Case 0.91F To 0.95F
+                    Case 0.9F To 0.95F
                         result.SetPixel(x, y, Color.LightGray)
                     Case 0.95F To 0.98F
                         result.SetPixel(x, y, Color.LightGray)
@@ -661,6 +668,7 @@ Module ImageUtilities
 
             'Return result
             resultImage = New Bitmap(targetWidth, targetHeight)
+            graphic.Dispose()
             graphic = Graphics.FromImage(resultImage)
             graphic.Clear(Color.White)
 
@@ -723,7 +731,6 @@ Module ImageUtilities
             Dim destinationTopOffset As Integer
             Dim destinationLeftOffset As Integer
 
-            stringFormat = New StringFormat
             stringFormat = StringFormat.GenericDefault
             stringFormat.FormatFlags = StringFormatFlags.NoClip
             graphic.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
@@ -761,6 +768,7 @@ Module ImageUtilities
 
             'Return result
             resultImage = New Bitmap(targetWidth, targetHeight)
+            graphic.Dispose()
             graphic = Graphics.FromImage(resultImage)
             graphic.Clear(Color.White)
 
@@ -866,10 +874,12 @@ Module ImageUtilities
 
         Catch ex As XmlException
             'There is a load or parse error in the XML.
+            xmlStream.Dispose()
             Return Nothing
 
         Catch ex As System.IO.IOException
             'An I/O error occurs.
+            xmlStream.Dispose()
             Return Nothing
 
         End Try
@@ -898,7 +908,9 @@ Module ImageUtilities
                 'Do we need to scale the image?
                 If resultImage.Width > targetWidth Then
                     'Scale the image
-                    resultImage = ScaleImageToWidth(resultImage, targetWidth)
+                    Dim originalImage As Image = resultImage
+                    resultImage = ScaleImageToWidth(originalImage, targetWidth)
+                    originalImage.Dispose()
                 End If
             End If
 
@@ -971,6 +983,7 @@ Module ImageUtilities
         Try
             'Attempt to load the file to an image. 
             Dim imageToCheck As Image = Image.FromFile(fileName)
+            imageToCheck.Dispose()
         Catch ex As OutOfMemoryException
             'If the file specified does not have a recognized image file format
             Return False
