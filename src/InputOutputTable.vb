@@ -328,7 +328,7 @@ Public Class InputOutputTable
             End Set
         End Property
         Public Sub New(ByVal numberOfCells As Integer)
-            For i = 0 To numberOfCells
+            For i = 0 To numberOfCells - 1
                 Dim newCell As New Cell
                 newCell.Index = i
                 Cells.Add(newCell)
@@ -573,6 +573,8 @@ Public Class InputOutputTable
             If BackgroundColor <> Color.White Then
                 textBrush = New SolidBrush(BackgroundColor)
                 graphics.FillRectangle(textBrush, rect)
+                textBrush.Dispose()
+                textBrush = Nothing
             End If
 
             'draw text
@@ -597,6 +599,7 @@ Public Class InputOutputTable
 
             If textBrush IsNot Nothing Then textBrush.Dispose()
             If theFont IsNot Nothing Then theFont.Dispose()
+            myStringFormat2.Dispose()
         End Sub
         ''' <summary>
         ''' Shallow copy: the clone shares the Font object with the original, which Draw only reads.
