@@ -37,6 +37,7 @@ Namespace MakeABarGraph
     ''' Holds ScaleEnd − ScaleStart. Each bar is this range's share of the full grid height.
     ''' </summary>
     Private m_yScale As Decimal
+    Private m_scaleStart As Decimal
     Private m_yScaleColumn As New Column
     Private m_xScaleRow As New Row
 
@@ -310,6 +311,7 @@ Namespace MakeABarGraph
         Dim color As New Color
         ' The middle line uses a lightened copy of LineColor so it reads as a minor line.
         color = ImageUtilities.LightenColor(Me.LineColor, 200)
+        linePen.Dispose()
         linePen = New Pen(color, penWidth)
 
         y1 = (Me.Top + Me.Height / 2) * zoom - offsetTop
@@ -573,6 +575,7 @@ Namespace MakeABarGraph
         If Not Me.YScale Then
           solidBrush = New SolidBrush(Me.BackgroundColor)
           graphics.FillRectangle(solidBrush, rectangle)
+          solidBrush.Dispose()
         End If
 
         ' Cloning keeps this cell's alignment from changing the caller's shared StringFormat.
@@ -595,6 +598,7 @@ Namespace MakeABarGraph
         solidBrush.Dispose()
         keybrush.Dispose()
         font.Dispose()
+        stringFormat.Dispose()
       End Sub
 
       Public Sub DrawXAxisItem(ByVal graphics As Graphics,
@@ -742,6 +746,7 @@ Namespace MakeABarGraph
 
       'calculate the YScaleLabels
       m_yScale = valueSet.ScaleEnd - valueSet.ScaleStart
+      m_scaleStart = valueSet.ScaleStart
 
       'create columns
       For i As Integer = 0 To valueSet.Values.Count - 1
@@ -844,7 +849,7 @@ Namespace MakeABarGraph
       m_xScaleHeight = CalculateXScaleHeight(font)
 
       'calculate the graph's position and set the location of all items
-      Me.Height = m_gridHeight + m_graphTitle.Height + 10 + m_xAxisTitle.Height + m_xScaleHeight
+      Me.Height = m_gridHeight + m_graphTitle.Height + 20 + 10 + m_xAxisTitle.Height + m_xScaleHeight
       ' The y-axis title is drawn rotated, so its Height counts toward the graph's width.
       Me.Width = m_gridWidth + 10 + m_yAxisTitle.Height + m_yScaleWidth + 4
 
@@ -854,6 +859,7 @@ Namespace MakeABarGraph
         column.Width = m_columnWidth
         column.KeyColor = keyColor
         column.CalculateBarHeight(m_yScale)
+        column.BarHeight -= Convert.ToSingle(m_scaleStart) * column.Height / Convert.ToSingle(m_yScale)
       Next column
 
       'set the row properties
@@ -928,7 +934,7 @@ Namespace MakeABarGraph
         ByVal scaleEnd As Decimal)
 
       ' The clamp affects only the increment. The number of labels still comes from the row count.
-      If gridLines < 3 Then gridLines = 3
+      If gridLines < 2 Then gridLines = 2
 
       Dim cell As Cell
       Dim increment As Decimal
