@@ -94,15 +94,15 @@ Namespace MakeABarGraph
 #Region "Build Methods"
 
         ''' <summary>
-        ''' Rebuilds every row from the value set, discarding the old rows. Row(n) creates n + 1
-        ''' cells, so Row(1) gives the title row two cells and Row(2) gives each other row three.
+        ''' Rebuilds every row from the value set, discarding the old rows. Row(1) gives the title
+        ''' row one cell and Row(2) gives each other row two.
         ''' </summary>
         Public Sub Build(ByVal valueSet As BarGraphsValueSet)
             Dim tempRow As Row = Nothing
             Rows.Clear()
 
             'main header don't need defaultfont
-            tempRow = New Row(1) 'one other column makes it actually zero-based
+            tempRow = New Row(1)
             tempRow.Index = 0
             Rows.Add(tempRow)
 
@@ -388,13 +388,12 @@ Namespace MakeABarGraph
 #Region "Constructors"
 
             ''' <summary>
-            ''' Creates numberOfCells + 1 cells, because the loop bound is inclusive. New Row(2)
-            ''' yields cells indexed 0, 1 and 2.
+            ''' Creates numberOfCells cells. New Row(2) yields cells indexed 0 and 1.
             ''' </summary>
             Public Sub New(ByVal numberOfCells As Integer)
 
                 Dim cellIndex As Integer
-                For cellIndex = 0 To numberOfCells
+                For cellIndex = 0 To numberOfCells - 1
                     Dim newCell As New Cell
                     newCell.Index = cellIndex
                     Me.Cells.Add(newCell)
@@ -695,6 +694,7 @@ Namespace MakeABarGraph
                 If Me.BackgroundColor.ToArgb() <> Color.White.ToArgb() Then
                     myBackgroundBrush = New System.Drawing.SolidBrush(Me.BackgroundColor)
                     graphics.FillRectangle(myBackgroundBrush, myCellBox)
+                    myBackgroundBrush.Dispose()
                 End If
 
                 Dim myStringFormatTextCentered As StringFormat
@@ -707,6 +707,7 @@ Namespace MakeABarGraph
                 'DRAW TEXT
                 myBackgroundBrush = New System.Drawing.SolidBrush(Me.TextColor)
                 graphics.DrawString(Me.Text, myFont, myBackgroundBrush, myCellBox, myStringFormatTextCentered)
+                myStringFormatTextCentered.Dispose()
                 If myBackgroundBrush IsNot Nothing Then
                     myBackgroundBrush.Dispose()
                 End If
