@@ -879,13 +879,14 @@ Namespace MakeABarGraph
         ''' once. Cancelling leaves the labels unchanged and returns False.
         ''' </summary>
         Public Overrides Function EditElement1() As Boolean
-            Dim dlgLabels As New DataItemsEditor(DataLabels)
+            Using dlgLabels As New DataItemsEditor(DataLabels)
             Dim returnValue As DialogResult = dlgLabels.ShowDialog
             If returnValue = DialogResult.OK Then
                 _dataLabels = dlgLabels.DataLabels
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
         End Function
 #Region "ICloneable Members"
         ''' <summary>
@@ -895,6 +896,13 @@ Namespace MakeABarGraph
         Public Overloads Overrides Function Clone() As Object
             Dim newMe As BarGraphs = CType(Me.MemberwiseClone, BarGraphs)
             newMe._valueSets = CType(Me.ValueSets.Clone, MyCollections.TCollection(Of BarGraphsValueSet))
+            newMe._dataLabels = CType(DataLabels.Clone, MyCollections.TCollection(Of DataLabel))
+            newMe._graphProgressions = New GraphProgressions
+            newMe._graphProgressions.Arc = GraphProgressions.Arc
+            newMe._graphProgressions.ReverseArc = GraphProgressions.ReverseArc
+            newMe._graphProgressions.Ascending = GraphProgressions.Ascending
+            newMe._graphProgressions.Descending = GraphProgressions.Descending
+            newMe._graphProgressions.Random = GraphProgressions.Random
             newMe = CType(Me.Clone(newMe), BarGraphs)
             Return newMe
         End Function
