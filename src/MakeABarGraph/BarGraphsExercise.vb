@@ -129,7 +129,7 @@ Namespace MakeABarGraph
         End Function
         Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
             Table.ApplyTextColorChange(newColor)
-            Graph.ApplyFontColorChange(KeyColor)
+            Graph.ApplyFontColorChange(newColor)
         End Sub
         ''' <summary>
         ''' Moving the graph and table by the same amount keeps their layout relative to the
