@@ -90,6 +90,7 @@ Public Class DataItemsEditor
                 filePath = ofd.FileName
                 If filePath Is Nothing Then Exit Sub
             Else
+                ofd.Dispose()
                 Exit Sub
             End If
         End With
@@ -196,6 +197,7 @@ Public Class DataItemsEditor
                          "Do you want to load a default data set?")
         If dr = Windows.Forms.DialogResult.Yes Then   'load defaults, otherwise leave untouched
             _dataLabels = MakeBarGraphUtilities.GetDefaultItems()
+            CollectionToGrid()
         End If
 
     End Sub
@@ -278,6 +280,7 @@ Public Class DataItemsEditor
                 If .FileName Is Nothing Then Return False
                 m_filePath = .FileName
             Else
+                sfd.Dispose()
                 Return False
             End If
         End With
@@ -305,28 +308,34 @@ Public Class DataItemsEditor
         fs = FileUtilities.OpenFileStreamWrite(filePath, True)
         If fs Is Nothing Then Return False
         Dim xtw As XmlTextWriter = XmlUtilities.GetNewXmlTextWriter(fs)
-        If xtw Is Nothing Then Return False
-
-        ' The root name is what DataFileTypeIsMatch checks when the file is opened again.
-        xtw.WriteStartElement("BarGraphDataLabels", "http://www.zallalor.com")
-        xtw = XmlUtilities.WriteApplicationInfo(xtw, "BarGraphDataLabels")
-
-        xtw.WriteStartElement("DataLabels", "http://www.zallalor.com")
-        For Each dl As DataLabel In DataLabels
-            xtw = dl.WriteXml(xtw)
-        Next
-        xtw.WriteEndElement()
-
-        xtw.WriteEndElement()
-
-        xtw.WriteEndDocument()
-        xtw.Flush()
-        ' The writer is closed before the stream it writes to.
-        If xtw IsNot Nothing Then xtw.Close()
-        If fs IsNot Nothing Then
-            fs.Close()
+        If xtw Is Nothing Then
             fs.Dispose()
+            Return False
         End If
+
+        Try
+            ' The root name is what DataFileTypeIsMatch checks when the file is opened again.
+            xtw.WriteStartElement("BarGraphDataLabels", "http://www.zallalor.com")
+            xtw = XmlUtilities.WriteApplicationInfo(xtw, "BarGraphDataLabels")
+
+            xtw.WriteStartElement("DataLabels", "http://www.zallalor.com")
+            For Each dl As DataLabel In DataLabels
+                xtw = dl.WriteXml(xtw)
+            Next
+            xtw.WriteEndElement()
+
+            xtw.WriteEndElement()
+
+            xtw.WriteEndDocument()
+            xtw.Flush()
+        Finally
+            ' The writer is closed before the stream it writes to.
+            If xtw IsNot Nothing Then xtw.Close()
+            If fs IsNot Nothing Then
+                fs.Close()
+                fs.Dispose()
+            End If
+        End Try
         Return True
     End Function
 

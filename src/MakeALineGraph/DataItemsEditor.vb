@@ -341,9 +341,11 @@ Public Class DataItemsEditor
         Dim myWriter As System.Xml.XmlTextWriter = XmlUtilities.GetNewXmlTextWriter(myStream)
         Dim myDataLabel As DataLabel
         If myWriter Is Nothing Then
+            myStream.Dispose()
             Return False
         End If
 
+        Try
         ' The element names and namespace here must stay in step with the ones OpenCollection
         ' looks for. Otherwise saved files will not reopen.
         myWriter.WriteStartElement("LineGraphDataLabels", "http://www.zallalor.com")
@@ -359,6 +361,7 @@ Public Class DataItemsEditor
         myWriter.WriteEndDocument()
         myWriter.Flush()
 
+        Finally
         If myWriter Is Nothing = False Then
             myWriter.Close()
         End If
@@ -367,6 +370,7 @@ Public Class DataItemsEditor
             myStream.Close()
             myStream.Dispose()
         End If
+        End Try
 
         Return True
     End Function
