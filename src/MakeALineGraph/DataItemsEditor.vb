@@ -106,9 +106,11 @@ Public Class DataItemsEditor
         If myFileDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             myFilePath = myFileDialog.FileName
             If myFilePath Is Nothing Then
+                myFileDialog.Dispose()
                 Exit Sub
             End If
         Else
+            myFileDialog.Dispose()
             Exit Sub
         End If
         myFileDialog.Dispose()
@@ -224,6 +226,7 @@ Public Class DataItemsEditor
 
         If myDialogResult = Windows.Forms.DialogResult.Yes Then
             Me._dataLabels = MakeLineGraphUtilities.GetDefaultItems()
+            Me.CollectionToGrid()
         End If
     End Sub
     Private Function OkToClose() As Boolean
@@ -304,6 +307,7 @@ Public Class DataItemsEditor
         mySaveFileDialog.InitialDirectory = FileUtilities.AcquireDataDirectory()
         If mySaveFileDialog.ShowDialog = DialogResult.OK Then
             If mySaveFileDialog.FileName Is Nothing Then
+                mySaveFileDialog.Dispose()
                 Return False
             Else
                 ' m_filePath changes even if the write below fails, so a later Save goes to this
@@ -311,6 +315,7 @@ Public Class DataItemsEditor
                 m_filePath = mySaveFileDialog.FileName
             End If
         Else
+            mySaveFileDialog.Dispose()
             Return False
         End If
         mySaveFileDialog.Dispose()
