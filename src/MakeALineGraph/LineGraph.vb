@@ -49,19 +49,22 @@ Namespace MakeALineGraph
 
             Public Property YValue As Integer
 
+            Public Property ScaleStart As Decimal
+
             Public Property Cells As TCollection(Of Cell)
 
             Public Property KeyColor As Color
 
             ''' <summary>
-            ''' The point height is YValue's share of yScale applied to the column height, measured
-            ''' up from the grid bottom: Height 300, yScale 50 and YValue 20 give 120. Height must
+            ''' The point height is YValue's rise above ScaleStart as a share of yScale, applied to
+            ''' the column height, measured up from the grid bottom: Height 300, yScale 50,
+            ''' ScaleStart 0 and YValue 20 give 120. Height must
             ''' be set before this runs. A zero yScale is a Single division, so it gives a
             ''' non-finite ratio rather than an exception.
             ''' </summary>
             Public Sub CalculateDataPointHeight(ByVal yScale As Decimal)
                 Dim PointHeightRatio As Single = Me.Height / CSng(yScale)
-                Me.DataPointHeight = Me.YValue * PointHeightRatio
+                Me.DataPointHeight = CSng(Me.YValue - Me.ScaleStart) * PointHeightRatio
             End Sub
 
             Public Sub SetLocationLeft(ByVal left As Single)
@@ -190,6 +193,7 @@ Namespace MakeALineGraph
                 'draw the light line about halfway down
                 Dim LightColor As New Color
                 LightColor = ImageUtilities.LightenColor(Me.LineColor, 200)
+                Pen.Dispose()
                 Pen = New Pen(LightColor, PenWidth)
                 ' The light line at half the row height splits each band, and it uses the same
                 ' zoomed pen width as the dark line.
@@ -342,6 +346,7 @@ Namespace MakeALineGraph
                 If Not Me.YScale Then
                     Brush = New SolidBrush(Me.BackgroundColor)
                     graphics.FillRectangle(Brush, Rectangle)
+                    Brush.Dispose()
                 End If
 
                 'draw the text                
@@ -364,6 +369,7 @@ Namespace MakeALineGraph
                 Brush.Dispose()
                 KeyBrush.Dispose()
                 ZoomFont.Dispose()
+                StringFormat.Dispose()
 
             End Sub
 
@@ -432,6 +438,7 @@ Namespace MakeALineGraph
                     graphics.Restore(GraphicsState)
                     KeyBrush.Dispose()
                     Pen.Dispose()
+                    StringFormat.Dispose()
                     ZoomFont.Dispose()
 
                 End If
@@ -561,6 +568,7 @@ Namespace MakeALineGraph
             For yIndex = 0 To valueSet.Values.Count - 1
                 Column = New Column
                 Column.YValue = valueSet.Values(yIndex).YValue
+                Column.ScaleStart = valueSet.ScaleStart
                 Me.m_columns.Add(Column)
             Next
 
@@ -1149,6 +1157,7 @@ Namespace MakeALineGraph
             GraphicsPath.AddLines(Points.ToArray)
             graphics.DrawPath(Pen, GraphicsPath)
             Pen.Dispose()
+            GraphicsPath.Dispose()
 
         End Sub
 
