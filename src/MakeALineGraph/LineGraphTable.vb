@@ -293,6 +293,7 @@ Namespace MakeALineGraph
                     If Me.BackgroundColor.ToArgb() <> Color.White.ToArgb() Then
                         bgBrush = New SolidBrush(Me.BackgroundColor)
                         graphics.FillRectangle(bgBrush, myRect)
+                        bgBrush.Dispose()
                     End If
                     ' The caller's format is cloned so that forcing centred alignment here leaves
                     ' the caller's object unchanged.
@@ -302,6 +303,7 @@ Namespace MakeALineGraph
                     bgBrush = New SolidBrush(Me.TextColor)
                     graphics.DrawString(Me.Text, myFont, bgBrush, myRect, format)
                     bgBrush.Dispose()
+                    format.Dispose()
                     myFont.Dispose()
                 End If
             End Sub
@@ -327,7 +329,7 @@ Namespace MakeALineGraph
             Public Property Height() As Integer
             Public Property Cells() As New TCollection(Of Cell)
             Public Sub New(ByVal numberOfCells As Integer)
-                For i As Integer = 0 To numberOfCells
+                For i As Integer = 0 To numberOfCells - 1
                     Dim newCell As New Cell
                     newCell.Index = i
                     Me.Cells.Add(newCell)
