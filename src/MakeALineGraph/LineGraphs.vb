@@ -718,6 +718,13 @@ Namespace MakeALineGraph
             ' applied.
             Dim returnval As LineGraphs = CType(MemberwiseClone(), LineGraphs)
             returnval._valueSets = CType(ValueSets.Clone, TCollection(Of LineGraphsValueSet))
+            returnval._dataLabels = CType(DataLabels.Clone, TCollection(Of DataLabel))
+            returnval._graphProgressions = New GraphProgressions
+            returnval._graphProgressions.Arc = GraphProgressions.Arc
+            returnval._graphProgressions.ReverseArc = GraphProgressions.ReverseArc
+            returnval._graphProgressions.Ascending = GraphProgressions.Ascending
+            returnval._graphProgressions.Descending = GraphProgressions.Descending
+            returnval._graphProgressions.Random = GraphProgressions.Random
             returnval = CType(Clone(returnval), LineGraphs)
             Return returnval
         End Function
