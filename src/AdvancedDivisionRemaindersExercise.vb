@@ -452,7 +452,7 @@ Public Class AdvancedDivisionRemaindersExercise
 
   Overrides Function Edit() As Boolean
     'create new form object
-    Dim frmEditor As New AdvancedDivisionEditor()
+    Using frmEditor As New AdvancedDivisionEditor()
     frmEditor.GroupBox1.Text = ExerciseNumber.Text
 
     'load last value into edit textboxes
@@ -484,6 +484,10 @@ Public Class AdvancedDivisionRemaindersExercise
           ' Currency entries with 0 or 1 decimal places are scaled up to hundredths: 12 becomes
           ' 1200 and 12.5 becomes 1250. DecimalPlaces then always ends at 2.
           If currentNumber.Currency Then
+            If currentNumber.DecimalPlaces > 2 Then
+              tempValue = Math.Round(tempValue, 2)
+              currentNumber.DecimalPlaces = MyMath.Utilities.GetNumberOfDecimalPlaces(tempValue)
+            End If
             If currentNumber.DecimalPlaces = 1 Then
               tempValue = tempValue * 100
             End If
@@ -510,6 +514,7 @@ Public Class AdvancedDivisionRemaindersExercise
     Else
       Return False
     End If
+    End Using
 
   End Function
 
