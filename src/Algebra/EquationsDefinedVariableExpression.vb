@@ -22,6 +22,10 @@ Public Class EquationsDefinedVariableExpression
     Private _equalsLabel As New XLabel
     Private _parseComponents As New TCollection(Of ParseComponent)
     Private _displayGroups As New TCollection(Of ComponentGroup)
+    ''' <summary>
+    ''' First part index not yet placed in a group while fraction groups are built.
+    ''' </summary>
+    Private _fractionScanStart As Integer
     '*****************************************************************************************************************
   
     '*****************************************************************************************************************
@@ -369,6 +373,7 @@ Public Class EquationsDefinedVariableExpression
         Dim divisionCount, divisionIndex As Integer
         Dim divisionIndexes() As Integer = Nothing
         DisplayGroups.Clear()
+        _fractionScanStart = 0
         Dim hasDivision, hasFractionalMultiplicand As Boolean
         For i As Integer = 0 To ParseComponents.Count - 1
             If ParseComponents(i).ParseType = AlgebraComponentTypeEnumeration.SymbolDivision Then
@@ -425,7 +430,7 @@ Public Class EquationsDefinedVariableExpression
         Dim denominatorStartIndex, denominatorEndIndex As Integer
 
         'Set start and end indexes: Needs to be bracketed in curly braces
-        For i As Integer = 0 To divisionIndex - 1
+        For i As Integer = _fractionScanStart To divisionIndex - 1
             Select Case ParseComponents(i).ParseType
                 Case AlgebraComponentTypeEnumeration.LeftCurlyBrace
                     If ParseComponents.Count - 1 >= (i + 1) Then
@@ -471,8 +476,8 @@ Public Class EquationsDefinedVariableExpression
         Next
 
         'Set indexes for multiplicands components
-        If numeratorStartIndex >= 2 Then
-            rightMultiplicandStartIndex = 0
+        If numeratorStartIndex >= _fractionScanStart + 2 Then
+            rightMultiplicandStartIndex = _fractionScanStart
             leftMultiplicandEndIndex = numeratorStartIndex - 2
             Dim nonFractionalGroup As New ComponentGroup
             AddComponents(rightMultiplicandStartIndex, leftMultiplicandEndIndex, nonFractionalGroup.NonFractionalComponents)
@@ -487,8 +492,15 @@ Public Class EquationsDefinedVariableExpression
             DisplayGroups.Add(fractionalGroup)
         End If
 
-        'Does a right multiplicand exist?
-        If denominatorEndIndex < (ParseComponents.Count - 2) Then
+        'Does a right multiplicand exist? Only after the last fraction.
+        _fractionScanStart = denominatorEndIndex + 2
+        Dim lastFraction As Boolean = True
+        For i As Integer = denominatorEndIndex + 2 To ParseComponents.Count - 1
+            If ParseComponents(i).ParseType = AlgebraComponentTypeEnumeration.SymbolDivision AndAlso ParseComponents(i - 1).ParseType = AlgebraComponentTypeEnumeration.RightCurlyBrace Then
+                lastFraction = False
+            End If
+        Next
+        If lastFraction AndAlso denominatorEndIndex < (ParseComponents.Count - 2) Then
             Dim rightMultiplicandLength As Integer
             rightMultiplicandStartIndex = denominatorEndIndex + 2
             ' This is the last index, passed as the inclusive end.
@@ -616,6 +628,9 @@ Public Class EquationsDefinedVariableExpression
 
         'Calculate the height of the solution
         i = _solutionGroup.CalculateHeight
+        If i > maxHeight Then
+            maxHeight = i
+        End If
         Return maxHeight
     End Function
 
