@@ -81,6 +81,8 @@ Public Class BasicAdditionDoublesExercise
                 retval = True
         End Select
 
+        Ed.Dispose()
+
         Return retval
 
     End Function
