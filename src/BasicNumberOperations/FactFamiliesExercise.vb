@@ -53,7 +53,7 @@ Public Class FactFamiliesExercise
         Me.m_table.RefreshKeyColor(keyColor)
     End Sub
     Public Overrides Function Edit() As Boolean
-        Dim editor As New ZallaLor.MathResourceStudio5.BasicNumberOperations.FactFamiliesEditor()
+        Using editor As New ZallaLor.MathResourceStudio5.BasicNumberOperations.FactFamiliesEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = Me.m_ValueSet.Value1
         editor.TextBox2.Text = Me.m_ValueSet.Value2
@@ -69,6 +69,7 @@ Public Class FactFamiliesExercise
             Me.CreateStructure()
             Return True
         End If
+        End Using
     End Function
 
     Public Overloads Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)
