@@ -144,6 +144,7 @@ Public Class MatchAnswer
     Next
   End Sub
   Public Sub ApplyFontColorChange(ByVal newColor As Color)
+    _color = newColor
     For Each item As XLabel In _labels
       item.Color = newColor
     Next
