@@ -116,6 +116,7 @@ Public Class CircleDrillAddition
             ' Every set takes the Target current at generation time; later Target changes reach
             ' the sets only through regeneration.
             valueSet.Target = Target
+            values = Nothing
             For j As Integer = 0 To 9
                 ' Despite its name, isUnique stays True only when every attempt below drew a
                 ' duplicate.
@@ -239,6 +240,10 @@ Public Class CircleDrillAddition
         For Each exerciseItem As Exercise In shuffledItems
             Me.Items.Add(CType(exerciseItem.Clone(), Exercise))
         Next
+        ' Rebuild the exercises on the reordered value sets so indexes and references match.
+        CreateExercises()
+        CreateStructure()
+        RefreshStructure()
 
     End Sub
 #End Region
