@@ -297,6 +297,7 @@ Public Class CircleDrillMultiplication
             ' Target is copied into each value set here, so a new Target only appears after
             ' regeneration. This is why its grid tag is ExerciseSetGenerate.
             vs.Target = Target
+            values = Nothing
 
             'create numbers used for each vs
             For nNumber = 0 To 9
@@ -452,6 +453,11 @@ Public Class CircleDrillMultiplication
         For Each ex As Exercise In exerciseItems
             Me.Items.Add(CType(ex.Clone, Exercise))
         Next
+
+        ' Rebuild the exercises on the reordered value sets so indexes and references match.
+        CreateExercises()
+        CreateStructure()
+        RefreshStructure()
 
     End Sub
 
