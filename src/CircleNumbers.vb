@@ -589,6 +589,10 @@ Public Class CircleNumbers
         For Each returnExercise As Items.Exercise In tempItems
             Items.Add(CType(returnExercise.Clone, Items.Exercise))
         Next
+        ' Rebuild the exercises on the reordered value sets so indexes and references match.
+        CreateExercises()
+        CreateStructure()
+        RefreshStructure()
     End Sub
 
     Public Overrides Function WriteElement(ByVal writer As XmlTextWriter) As XmlTextWriter
