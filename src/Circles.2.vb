@@ -231,6 +231,8 @@ Public Class CirclesExercise : Inherits Exercise
 
         End If
 
+        form.Dispose()
+
         Return editComplete
 
     End Function
