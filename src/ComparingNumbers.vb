@@ -258,6 +258,8 @@ Public Class ComparingNumbers
 
         For Each exercise As Items.Exercise In tempExercises
             Items.Add(CType(exercise.Clone, Items.Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            CType(Items(Items.Count - 1), ComparingNumbersExercise).ValueSet = ValueSets(Items.Count - 1)
         Next
     End Sub
 
