@@ -360,11 +360,13 @@ Namespace Components
       If drawKey AndAlso Me.DrawAnswerCircle Then
         Dim redPen As New Pen(KeyColor)
         graphics.DrawEllipse(redPen, rectangle)
+        redPen.Dispose()
       End If
 
       solidBrush.Dispose()
       pen.Dispose()
       myFont.Dispose()
+      clonedStringFormat.Dispose()
     End Sub
 
     ''' <summary>
@@ -408,6 +410,7 @@ Namespace Components
 
       solidBrush.Dispose()
       myFont.Dispose()
+      clonedStringFormat.Dispose()
     End Sub
 
     ''' <summary>
@@ -446,6 +449,7 @@ Namespace Components
         KeepMeasuredLineWhole(clonedStringFormat)
         graphics.DrawString(Text, myFont, solidBrush, rectangle, clonedStringFormat)
         myFont.Dispose()
+        clonedStringFormat.Dispose()
       End If
 
       solidBrush.Dispose()
@@ -495,6 +499,7 @@ Namespace Components
       solidBrush.Dispose()
       pen.Dispose()
       myFont.Dispose()
+      clonedStringFormat.Dispose()
     End Sub
 
     ''' <summary>
@@ -567,10 +572,8 @@ Namespace Components
         Select Case hiddenValueStyle
           Case 0
             graphics.DrawLine(pen, x1, y2, x2, y2)
-            pen.Dispose()
           Case 1
             graphics.DrawRectangle(pen, r)
-            pen.Dispose()
         End Select
       Else
         ' The blank starts 1 unit right of Left and is 2 units wider than the label. For example,
@@ -582,16 +585,16 @@ Namespace Components
         Select Case hiddenValueStyle
           Case 0
             graphics.DrawLine(pen, left, top + height, left + width, top + height)
-            pen.Dispose()
           Case 1
             graphics.DrawRectangle(pen, left, top, width, height)
-            pen.Dispose()
         End Select
       End If
 
 
       solidBrush.Dispose()
+      pen.Dispose()
       myFont.Dispose()
+      clonedStringFormat.Dispose()
     End Sub
 
     ''' <summary>
