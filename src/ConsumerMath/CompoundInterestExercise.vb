@@ -155,9 +155,8 @@ Public Class CompoundInterestExercise
     End Sub
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
-        ' The solution label also gets newColor here, and the key colour is not reapplied.
         For Each child As XLabel In m_labels
-            child.Color = newColor
+            If child.Key <> "solution" Then child.Color = newColor
         Next
         m_answerLine.Color = newColor
     End Sub
