@@ -598,7 +598,7 @@ Public Class SimpleInterest
 #End Region
     Public Overrides Function EditElement1() As Boolean
         ' The editor works on a copy, so cancelling leaves the current templates untouched.
-        Dim dlg As New SimpleInterestTemplateEditor(DirectCast(ProblemTemplates.Clone, TCollection(Of SimpleInterestProblemTemplate)))
+        Using dlg As New SimpleInterestTemplateEditor(DirectCast(ProblemTemplates.Clone, TCollection(Of SimpleInterestProblemTemplate)))
         Dim dlgResult As DialogResult
         dlgResult = dlg.ShowDialog
         If dlgResult = DialogResult.OK Then
@@ -608,6 +608,7 @@ Public Class SimpleInterest
             Me.ExerciseSetGenerate()
             Return True
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object
