@@ -172,10 +172,8 @@ Public Class SimpleInterestExercise
     End Sub
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)
-        ' The solution label also takes newColor here, losing its key color until
-        ' ApplyKeyColorChange runs.
         For Each label As XLabel In Me.m_labels
-            label.Color = newColor
+            If label.Key <> "solution" Then label.Color = newColor
         Next
         Me.m_answerLine.Color = newColor
 
