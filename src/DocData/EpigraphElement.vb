@@ -319,13 +319,14 @@ Namespace DocData
         End Function
 
         Private Function EditFont() As Boolean
-            Dim dialog As New FormFontDialog
-            dialog.HideColorOption = True
-            dialog.MyFont = MyFont
-            If dialog.ShowDialog = DialogResult.OK Then
-                MyFont = dialog.MyFont
-                Return True
-            End If
+            Using dialog As New FormFontDialog
+                dialog.HideColorOption = True
+                dialog.MyFont = MyFont
+                If dialog.ShowDialog = DialogResult.OK Then
+                    MyFont = dialog.MyFont
+                    Return True
+                End If
+            End Using
         End Function
 
 
