@@ -306,6 +306,7 @@ Public Class TextElement
             Text = frm.MyText
             bChanged = True
         End If
+        frm.Dispose()
         Return bChanged
     End Function
 
@@ -320,6 +321,7 @@ Public Class TextElement
             MyFont = frm.MyFont
             bChanged = True
         End If
+        frm.Dispose()
 
         Return bChanged
     End Function
@@ -634,6 +636,7 @@ Public Class TitleElement
             Text = frm.MyText
             bChanged = True
         End If
+        frm.Dispose()
         Return bChanged
     End Function
 
@@ -647,6 +650,7 @@ Public Class TitleElement
             MyFont = frm.MyFont
             bChanged = True
         End If
+        frm.Dispose()
 
         Return bChanged
     End Function
