@@ -78,13 +78,20 @@ Namespace DocData
         Public Overrides Function WriteOptions(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
             If writer Is Nothing Then Throw New ArgumentNullException("writer")
             writer.WriteStartElement(Me.SectionType.ToString, "http://www.zallalor.com")
-            ' Both flags are cleared on the live section, not only in the output, and they stay
-            ' False afterwards. No elements are written here.
+            ' Both flags are written as False, and the section's own values are put back once
+            ' the options are written. No elements are written here.
+            Dim savedRestartNumbering As Boolean = Me.RestartNumbering
+            Dim savedStartOnNewPage As Boolean = Me.StartOnNewPage
             Me.RestartNumbering = False
             Me.StartOnNewPage = False
-            writer = ZallaLor.MathResourceStudio5.XmlUtilities.WriteProperties(writer, Me, "General")
-            writer = Me.Border.WriteProperties(writer)
-            writer = Me.Padding.WriteProperties(writer)
+            Try
+                writer = ZallaLor.MathResourceStudio5.XmlUtilities.WriteProperties(writer, Me, "General")
+                writer = Me.Border.WriteProperties(writer)
+                writer = Me.Padding.WriteProperties(writer)
+            Finally
+                Me.RestartNumbering = savedRestartNumbering
+                Me.StartOnNewPage = savedStartOnNewPage
+            End Try
             writer.WriteEndElement()
             Return writer
         End Function
