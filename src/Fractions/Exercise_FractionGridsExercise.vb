@@ -287,6 +287,7 @@ Namespace Fractions
           hasChanged = True
         Case Else
       End Select
+      editor.Dispose()
 
       Return hasChanged
 
