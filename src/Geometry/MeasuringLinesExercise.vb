@@ -89,7 +89,7 @@ Public Class MeasuringLinesExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim form As New MeasuringLinesEditor
+        Using form As New MeasuringLinesEditor
         form.GroupBox1.Text = Me.ExerciseNumber.Text
         form.TextBox1.Text = Me.ValueSet.RawLineLength
         Dim result As DialogResult = form.ShowDialog
@@ -104,6 +104,7 @@ Public Class MeasuringLinesExercise
             Me.UpdateFraction()
             Return True
         End If
+        End Using
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
