@@ -76,7 +76,7 @@ Public Class MakeSumExercise
     Public Overrides Function Edit() As Boolean
         Dim i As Integer
         Dim value As Decimal
-        Dim editor As New MakeSumEditor
+        Using editor As New MakeSumEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
 
         For i = 0 To NumberGroup.Numbers.Count - 1
@@ -98,6 +98,7 @@ Public Class MakeSumExercise
             n.ModifiedValue = n.GeneratedValue
             n.SetDecimalFormatting()
         Next
+        End Using
         CalculateSolution()
 
         Return True
