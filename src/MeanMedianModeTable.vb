@@ -519,6 +519,7 @@ Public Class MeanMedianModeTable
             keySolidBrush.Dispose()
             myFont.Dispose()
             myPen.Dispose()
+            tempStringFormat.Dispose()
         End Sub
 
         ''' <summary>
