@@ -155,7 +155,7 @@ Public MustInherit Class MeasureConversionExercise
     ''' Returns True only for OK with a value.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim editor As New MetricConversion.USMeasureEditor
+        Using editor As New MetricConversion.USMeasureEditor
 
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = AcquireAmount().ToString(CultureInfo.CurrentCulture)
@@ -164,6 +164,7 @@ Public MustInherit Class MeasureConversionExercise
             ChangeAmount(Decimal.Parse(editor.TextBox1.Text.Trim, CultureInfo.CurrentCulture))
             Return True
         End If
+        End Using
         Return False
     End Function
 
