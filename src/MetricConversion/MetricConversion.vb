@@ -679,7 +679,7 @@ Public Class MetricConversion
 	''' any other result nothing changes and False is returned.
 	''' </summary>
 	Public Overrides Function EditElement1() As Boolean
-		Dim mse As New MetricConversionSelector(ConversionItems)
+		Using mse As New MetricConversionSelector(ConversionItems)
 		Dim result As DialogResult = mse.ShowDialog()
 
 		If result = DialogResult.OK Then
@@ -687,6 +687,7 @@ Public Class MetricConversion
 			ExerciseSetGenerate()
 			Return True
 		End If
+		End Using
 	End Function
 
 	Public Overrides Function Clone() As Object
