@@ -176,7 +176,7 @@ Public Class MetricConversionExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim val As New USMeasureEditor
+        Using val As New USMeasureEditor
 
         'INITIALIZE EDITOR CONTROLS
         val.GroupBox1.Text = Me.ExerciseNumber.Text
@@ -196,6 +196,7 @@ Public Class MetricConversionExercise
                 Return True
             End If
         End If
+        End Using
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
