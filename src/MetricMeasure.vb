@@ -1047,7 +1047,7 @@ Public Class MetricMeasure
     ''' sheet, which replaces every value set and exercise.
     ''' </summary>
     Public Overrides Function EditElement1() As Boolean
-        Dim f As New MetricMeasuresSelector(Me.Measures)
+        Using f As New MetricMeasuresSelector(Me.Measures)
         Dim ctr As DialogResult
         Dim i, j As Integer
         ctr = f.ShowDialog
@@ -1068,6 +1068,7 @@ Public Class MetricMeasure
             ExerciseSetGenerate()
             Return True
         End If
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object
