@@ -1009,7 +1009,7 @@ Namespace Money
 
             ' Check-list entries are matched by their text against the value formatted as currency
             ' in the current culture. The dialog must format them the same way.
-            Dim regionalEdit As New MoneySelector(MoneyImages)
+            Using regionalEdit As New MoneySelector(MoneyImages)
             Dim result As DialogResult = regionalEdit.ShowDialog()
 
             If result = Windows.Forms.DialogResult.OK Then
@@ -1030,6 +1030,7 @@ Namespace Money
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
 
             Return False
 
