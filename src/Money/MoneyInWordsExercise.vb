@@ -225,7 +225,7 @@ Public Class MoneyInWordsExercise
     End Sub
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New MoneyInWordsEditor
+        Using editor As New MoneyInWordsEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = CStr(Me.ValueSet.Number)
         Dim result As DialogResult = editor.ShowDialog
@@ -237,6 +237,7 @@ Public Class MoneyInWordsExercise
             Me.ValueSet.CalculateSolution()
             Return True
         End If
+        End Using
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
