@@ -131,6 +131,7 @@ Public Class ShoppingItemsEditor
             fileName = openDialog.FileName
             If fileName Is Nothing Then Return
         Else
+            openDialog.Dispose()
             Return
         End If
         openDialog.Dispose()
@@ -337,6 +338,7 @@ Public Class ShoppingItemsEditor
                 m_filePath = saveDialog.FileName
             End If
         Else
+            saveDialog.Dispose()
             Return False
         End If
         saveDialog.Dispose()
@@ -414,7 +416,7 @@ Public Class ShoppingItemsEditor
         End If
         Dim hasData As Boolean
         For Each row As DataGridViewRow In Me.DataGridView.Rows
-            If Not row.Cells(1).ToString = String.Empty Then
+            If Not String.IsNullOrEmpty(CStr(row.Cells(1).Value)) Then
                 hasData = True
                 Exit For
             End If
