@@ -1184,19 +1184,20 @@ Namespace Money
             If propertyId <> ButtonEditTemplates Then Return MyBase.EditItem(propertyId)
 
             ' The editor works on a copy, so Cancel leaves the templates untouched.
-            Dim editor As New ShoppingTemplateEditor(CType(ProblemTemplates.Clone, TCollection(Of ShoppingProblemTemplate)))
+            Using editor As New ShoppingTemplateEditor(CType(ProblemTemplates.Clone, TCollection(Of ShoppingProblemTemplate)))
             If editor.ShowDialog = DialogResult.OK Then
                 _problemTemplates = CType(editor.ProblemTemplates.Clone, TCollection(Of ShoppingProblemTemplate))
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
 
         End Function
 
         Public Overrides Function EditElement1() As Boolean
 
             Dim dr As DialogResult
-            Dim editor As New ProblemSelector(Problems)
+            Using editor As New ProblemSelector(Problems)
             dr = editor.ShowDialog
 
             If dr = DialogResult.OK Then
@@ -1206,13 +1207,14 @@ Namespace Money
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
 
         End Function
 
         Public Overrides Function EditElement2() As Boolean
 
             Dim dr As DialogResult
-            Dim editor As New ShoppingItemsEditor(ShoppingItems)
+            Using editor As New ShoppingItemsEditor(ShoppingItems)
             dr = editor.ShowDialog
 
             If dr = DialogResult.OK Then
@@ -1220,6 +1222,7 @@ Namespace Money
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
 
         End Function
 
@@ -1228,7 +1231,7 @@ Namespace Money
             Dim dr As DialogResult
             ' The editor works on a copy, so cancelling leaves ProblemNames unchanged; the result
             ' is copied again on OK.
-            Dim editor As New ProblemNamesEditor(CType(ProblemNames.Clone, TCollection(Of ProblemName)))
+            Using editor As New ProblemNamesEditor(CType(ProblemNames.Clone, TCollection(Of ProblemName)))
             dr = editor.ShowDialog
 
             If dr = DialogResult.OK Then
@@ -1236,6 +1239,7 @@ Namespace Money
                 ExerciseSetGenerate()
                 Return True
             End If
+            End Using
 
         End Function
 
