@@ -345,8 +345,9 @@ Public Class ShoppingTemplateEditor
         Dim dr As DialogResult = fd.ShowDialog
         If dr = Windows.Forms.DialogResult.OK Then
             filePath = fd.FileName
-            If filePath Is Nothing Then Exit Sub
+            If filePath Is Nothing Then fd.Dispose() : Exit Sub
         Else
+            fd.Dispose()
             Exit Sub 'dialog was canceled
         End If
 
@@ -522,11 +523,11 @@ Public Class ShoppingTemplateEditor
         Dim dr As DialogResult = fd.ShowDialog
         If dr = Windows.Forms.DialogResult.OK Then
             filePath = fd.FileName
-            If filePath Is Nothing Then Return False
+            If filePath Is Nothing Then fd.Dispose() : Return False
             ' The chosen name is stored before writing, so m_filePath holds it even when
             ' SaveCollection fails.
             m_filePath = fd.FileName
-        Else : Return False
+        Else : fd.Dispose() : Return False
         End If
         fd.Dispose()
         fd = Nothing
