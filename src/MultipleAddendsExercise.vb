@@ -302,7 +302,7 @@ Public Class MultipleAddendsExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
         Dim I As Integer
-        Dim editor As MultipleAddendsEditor = New MultipleAddendsEditor()
+        Using editor As MultipleAddendsEditor = New MultipleAddendsEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         For Each number As Number In NumberGroup.Numbers
             ' IsValidEdit checks only enabled boxes, so enabling one per number marks the boxes in
@@ -323,6 +323,10 @@ Public Class MultipleAddendsExercise
                     ' Currency values always end with two decimal places: 3 becomes 300 and 2.5
                     ' becomes 250.0 before DecimalPlaces is set to 2.
                     If number.Currency Then
+                        If number.DecimalPlaces > 2 Then
+                            D = Math.Round(D, 2)
+                            number.DecimalPlaces = Utilities.GetNumberOfDecimalPlaces(D)
+                        End If
                         If number.DecimalPlaces = 1 Then D = D * 100
                         If number.DecimalPlaces = 0 Then D = D * 100
                         number.DecimalPlaces = 2
@@ -340,6 +344,7 @@ Public Class MultipleAddendsExercise
             CalculateSolution()
             Return True
         End If
+        End Using
     End Function
     Public Overrides Function Clone() As System.Object
         Dim clone1 As MultipleAddendsExercise
