@@ -186,7 +186,7 @@ Public Class MultiplesExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
         ' cue the editor
-        Dim editor As New MultiplesEditor
+        Using editor As New MultiplesEditor
 
         ' use the exercise number
         editor.GroupBox1.Text = ExerciseNumber.Text
@@ -209,6 +209,7 @@ Public Class MultiplesExercise
                 Return True
             End If
         End If
+        End Using
     End Function
 
 
