@@ -193,31 +193,40 @@ Public Class MultiplicationBoxValuesTable
 #Region " ICloneable Members "
 
     ''' <summary>
-    ''' Each collection is copied on its own, so in the copy Rows, Columns and Cells hold separate
-    ''' Cell objects rather than shared ones.
+    ''' In the copy, as in the original, Rows, Columns and Cells hold the same Cell objects.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
         Dim newTable As MultiplicationBoxValuesTable
         newTable = MemberwiseClone()
 
-        Dim newColumns As TCollection(Of Column) = New TCollection(Of Column)
-        For Each myColumn As Column In Me.Columns
-            newColumns.Add(CType(myColumn.Clone, Column))
-        Next
-        newTable.Columns = newColumns
-
-        Dim newRows As TCollection(Of Row) = New TCollection(Of Row)
-        For Each myRow As Row In Me.Rows
-            newRows.Add(CType(myRow.Clone, Row))
-        Next
-        newTable.Rows = newRows
-
         Dim newCells As TCollection(Of Cell) = New TCollection(Of Cell)
         For Each myCell As Cell In Me.Cells
             newCells.Add(CType(myCell.Clone, Cell))
         Next
         newTable.Cells = newCells
+
+        Dim newColumns As TCollection(Of Column) = New TCollection(Of Column)
+        For Each myColumn As Column In Me.Columns
+            Dim newColumn As Column = CType(myColumn.Clone, Column)
+            newColumn.Cells = New TCollection(Of Cell)
+            For Each myCell As Cell In myColumn.Cells
+                newColumn.Cells.Add(newCells(myCell.Index))
+            Next
+            newColumns.Add(newColumn)
+        Next
+        newTable.Columns = newColumns
+
+        Dim newRows As TCollection(Of Row) = New TCollection(Of Row)
+        For Each myRow As Row In Me.Rows
+            Dim newRow As Row = CType(myRow.Clone, Row)
+            newRow.Cells = New TCollection(Of Cell)
+            For Each myCell As Cell In myRow.Cells
+                newRow.Cells.Add(newCells(myCell.Index))
+            Next
+            newRows.Add(newRow)
+        Next
+        newTable.Rows = newRows
 
         newTable.AnswerColumn = CType(Me.AnswerColumn.Clone, Column)
         newTable.AnswerRow = CType(Me.AnswerRow.Clone, Row)
