@@ -147,7 +147,7 @@ Public Class NumberPatternsExercise
     ''' Returns True only on OK with a non-empty pattern. Both texts are stored trimmed.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim editor = New NumberPatternsEditor()
+        Using editor = New NumberPatternsEditor()
 
         'fill editor with current model values
         editor.GroupBox1.Text = ExerciseNumber.Text
@@ -162,6 +162,7 @@ Public Class NumberPatternsExercise
                 Return True
             End If
         End If
+        End Using
         Return False
     End Function
 
