@@ -102,7 +102,7 @@ Public Class CountingPatternsExercise
 #Region " Convert To Editor "
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New CountingPatternsEditor()
+        Using editor As New CountingPatternsEditor()
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = CStr(m_valueSet.CountFrom)
         editor.TextBox2.Text = CStr(m_valueSet.CountBy)
@@ -127,6 +127,7 @@ Public Class CountingPatternsExercise
 
             Return True
         End If
+        End Using
 
         Return False
     End Function
