@@ -772,6 +772,7 @@ Public Class CountingPatternsTable
             playerBrush.Dispose()
             myKeyBrush.Dispose()
             myFont.Dispose()
+            stringFormat.Dispose()
         End Sub
 #End Region
 #Region "Clone Method"
