@@ -66,7 +66,7 @@ Namespace Numeration
         ''' its old text until RefreshStructureFormat rebuilds it.
         ''' </summary>
         Public Overrides Function Edit() As Boolean
-            Dim editor As New CountUpDownEditor
+            Using editor As New CountUpDownEditor
             'Transfer the before info
             editor.GroupBox1.Text = ExerciseNumber.Text
             editor.TextBox1.Text = _valueSet.CountFrom
@@ -80,6 +80,7 @@ Namespace Numeration
                 _valueSet.CalculateSolution()
                 Return True
             End If
+            End Using
 
             Return False
 
@@ -964,6 +965,7 @@ Namespace Numeration
                     textBrush.Dispose()
                     keyBrush.Dispose()
                     drawFont.Dispose()
+                    format.Dispose()
 
                 Catch ex As NullReferenceException
 
