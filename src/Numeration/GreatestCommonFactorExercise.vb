@@ -379,7 +379,7 @@ Namespace Numeration
         ''' until RefreshStructureFormat runs again.
         ''' </summary>
         Public Overrides Function Edit() As Boolean
-            Dim editor As New GreatestCommonFactorEditor
+            Using editor As New GreatestCommonFactorEditor
             editor.GroupBox1.Text = ExerciseNumber.Text
             editor.TextBox1.Text = CStr(m_valueSet.Value1)
             editor.TextBox2.Text = CStr(m_valueSet.Value2)
@@ -390,6 +390,7 @@ Namespace Numeration
                 m_valueSet.CalculateSolution()
                 Return True
             End If
+            End Using
             Return False
         End Function
 
