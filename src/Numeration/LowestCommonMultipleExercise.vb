@@ -392,7 +392,7 @@ Public Class LowestCommonMultipleExercise
         Dim Edited As Boolean
 
         'LAUNCH EDITOR.
-        Dim editor As New LowestCommonMultipleEditor
+        Using editor As New LowestCommonMultipleEditor
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         editor.TextBox1.Text = CStr(m_valueSet.Value1)
         editor.TextBox2.Text = CStr(m_valueSet.Value2)
@@ -411,6 +411,7 @@ Public Class LowestCommonMultipleExercise
             m_valueSet.CalculateSolution()
             Edited = True
         End If
+        End Using
 
         Return Edited
 
