@@ -260,6 +260,8 @@ Public Class OrderingNumbersExercise
             ReturnValue = True
         End If
 
+        Editor.Dispose()
+
         'Return the return value.
         Return ReturnValue
     End Function
