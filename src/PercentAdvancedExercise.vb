@@ -186,6 +186,8 @@ Public Class PercentAdvancedExercise
             Case DialogResult.Cancel
         End Select
 
+        ae.Dispose()
+
         Return ok
 
     End Function
