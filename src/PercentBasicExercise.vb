@@ -243,6 +243,8 @@ Public Class PercentBasicExercise
             End If
         End If
 
+        pbe.Dispose()
+
         Return success
     End Function
 
