@@ -37,7 +37,7 @@ Public Class PercentDecimalsEditor
         ' IsOK is always True, so each test is just the predicate. Only digits and control keys
         ' such as Backspace get through.
         Dim IsOK As Boolean = True
-        If IsOK = Char.IsNumber(e.KeyChar) Then
+        If IsOK = (e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c) Then
             e.Handled = False
         ElseIf IsOK = Char.IsControl(e.KeyChar) Then
             e.Handled = False
@@ -47,15 +47,19 @@ Public Class PercentDecimalsEditor
     End Sub
 
     ''' <summary>
-    ''' The numerator and denominator must be nonzero, while the whole number may be blank. Only the
-    ''' first failing box is reported.
+    ''' The numerator and denominator must be nonzero integers, while the whole number may be blank or
+    ''' an integer. Only the first failing box is reported.
     ''' </summary>
     Private Function IsValidEdit() As Boolean
-        If txtNum1.Text = "" Or txtNum1.Text = CStr(0) Then
+        Dim num As Integer, den As Integer, whl As Integer
+        If Not Integer.TryParse(txtNum1.Text, num) OrElse num = 0 Then
             InvalidMessage(txtNum1)
             Return False
-        ElseIf txtDen1.Text = "" Or txtDen1.Text = CStr(0) Then
+        ElseIf Not Integer.TryParse(txtDen1.Text, den) OrElse den = 0 Then
             InvalidMessage(txtDen1)
+            Return False
+        ElseIf txtWhl1.Text <> "" AndAlso Not Integer.TryParse(txtWhl1.Text, whl) Then
+            InvalidMessage(txtWhl1)
             Return False
         End If
         Return True
