@@ -258,16 +258,16 @@ Public Class PercentDecimalsExercise
 #Region "Apply Changes"
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Drawing.Color)
         If ValueSet.PercentToDecimal Then
-            m_fractionDisplay.SetColor(Color)
+            m_fractionDisplay.SetColor(newColor)
+            m_labels("percent").Color = newColor
         Else
-            m_labels("decimal").Color = Color
+            m_labels("decimal").Color = newColor
         End If
-        m_labels("equals").Color = Color
-        m_labels("percent").Color = Color
+        m_labels("equals").Color = newColor
 
         ' Lines
         For Each line As XLine In m_lines
-            line.Color = Color
+            line.Color = newColor
         Next
     End Sub
 
@@ -331,7 +331,7 @@ Public Class PercentDecimalsExercise
     ''' percent is stored, because it is derived from it.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim editor As New PercentDecimalsEditor
+        Using editor As New PercentDecimalsEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.Setup(ValueSet.Percent)
 
@@ -343,6 +343,7 @@ Public Class PercentDecimalsExercise
             UpdateValues(ValueSet.Percent)
             Return True
         End If
+        End Using
         Return False
     End Function
 #End Region
