@@ -605,9 +605,11 @@ Public Class PictorialAddition
 
 		If drDialogResult = DialogResult.OK Then
 			Me._imageItems = CType(staticFormImageSelector.ImageItems.Clone, TCollection(Of SmallImageItem))
+			staticFormImageSelector.Dispose()
 			Me.ExerciseSetGenerate()
 			Return True
 		End If
+		staticFormImageSelector.Dispose()
 	End Function
 
 	''' <summary>
