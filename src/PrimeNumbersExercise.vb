@@ -163,7 +163,7 @@ Public Class PrimeNumbersExercise
     ''' but the label text is only updated by RefreshStructureFormat.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim myPrimeNumberEditor As New PrimeNumbersEditor
+        Using myPrimeNumberEditor As New PrimeNumbersEditor
 
         'Set the interface with the existing values
         myPrimeNumberEditor.GroupBox1.Text = MyBase.ExerciseNumber.Text
@@ -177,6 +177,7 @@ Public Class PrimeNumbersExercise
         Else
             Return False
         End If
+        End Using
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
