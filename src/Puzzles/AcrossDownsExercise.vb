@@ -69,7 +69,7 @@ Public Class AcrossDownsExercise
 
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)
-        _table.ApplyFontColorChange(Color)
+        _table.ApplyFontColorChange(newColor)
     End Sub
 
 
