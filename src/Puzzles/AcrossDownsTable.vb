@@ -865,6 +865,7 @@ Namespace Puzzles
                 keySolidBrush.Dispose()
                 blankSolidBrush.Dispose()
                 zoomedFont.Dispose()
+                stringFormat.Dispose()
             End Sub
             Public Function Clone() As Object Implements System.ICloneable.Clone
                 Dim clonedItem As Cell = DirectCast(MyBase.MemberwiseClone(), Cell)
