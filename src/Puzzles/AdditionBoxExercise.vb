@@ -102,7 +102,7 @@ Public Class AdditionBoxExercise
     ''' <summary>Sets the inner objects for an exercise. (Used by controlling ExerciseSet for setting all exercises to same Color.)</summary>
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
         ' Set the font and color for cell lines.
-        _table.ApplyFontColorChange(Me.Color)
+        _table.ApplyFontColorChange(newColor)
     End Sub 'ApplyFontColorChange
 #End Region
 
