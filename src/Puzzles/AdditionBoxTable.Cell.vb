@@ -92,6 +92,7 @@ Partial Class AdditionBoxTable
             mainBrush.Dispose()
             keyBrush.Dispose()
             zoomFont.Dispose()
+            sf.Dispose()
 
         End Sub
 
