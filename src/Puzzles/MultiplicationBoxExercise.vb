@@ -64,7 +64,7 @@ Namespace Puzzles
         End Function
 
         Public Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)
-            _table.ApplyFontColorChange(Me.Color)
+            _table.ApplyFontColorChange(newColor)
         End Sub
 
         Public Overrides Sub AdjustLocationLeft(ByVal leftAdjustment As Integer)
