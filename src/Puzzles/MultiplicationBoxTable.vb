@@ -717,6 +717,7 @@ Public Class MultiplicationBoxTable
             brush.Dispose()
             brush2.Dispose()
             zoomFont.Dispose()
+            myStringFormat2.Dispose()
 
         End Sub
         Public Sub DrawBorderTop(ByVal graphics As Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, ByVal zoom As Single)
