@@ -514,6 +514,7 @@ Namespace Puzzles
 								Graphics.DrawString(Text, scaledFont, bgBrush, rect, stringFormatCopy)
 								bgBrush.Dispose()
 								scaledFont.Dispose()
+								stringFormatCopy.Dispose()
 							Else
 								Picture.Draw(Graphics, Zoom, OffsetLeft, OffsetTop)
 							End If
@@ -850,6 +851,7 @@ Namespace Puzzles
 				myPen.EndCap = Drawing2D.LineCap.RoundAnchor
 				graphics.DrawPath(myPen, g)
 				myPen.Dispose()
+				g.Dispose()
 			Else
 				Throw New ArgumentNullException("graphics")
 			End If
