@@ -537,7 +537,7 @@ Public Class QuickFactsExercise
     ''' result leaves the value set unchanged.
     ''' </summary>
     Public Overrides Function Edit() As Boolean
-        Dim myEditor As New QuickFactsEditor
+        Using myEditor As New QuickFactsEditor
 
         myEditor.GroupBox1.Text = Me.ExerciseNumber.Text
         myEditor.TextBox1.Text = _valueSet.FirstValue.ToString
@@ -558,6 +558,7 @@ Public Class QuickFactsExercise
             'answer was cancelled
             Return False
         End If
+        End Using
     End Function
 
     'non-essential methods
