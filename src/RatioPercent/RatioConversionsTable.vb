@@ -965,6 +965,7 @@ Namespace RatioPercent
 				fontBrush.Dispose()
 				keyBrush.Dispose()
 				newFont.Dispose()
+				cellStringFormat.Dispose()
 			End Sub
 
 			Public Function Clone() As Object Implements System.ICloneable.Clone
