@@ -147,7 +147,7 @@ Public Class RomanNumeralsExercise
     End Sub
     Public Overrides Function Edit() As Boolean
 
-        Dim Editor As RomanNumeralsEditor = New RomanNumeralsEditor
+        Using Editor As RomanNumeralsEditor = New RomanNumeralsEditor
         Editor.GroupBox1.Text = ExerciseNumber.Text
         Editor.TextBox1.Text = CStr(ValueSet.NumericValue)
         ' Keeps the existing direction. Only the number changes, and both question and answer
@@ -174,6 +174,7 @@ Public Class RomanNumeralsExercise
         Else
             Return False
         End If
+        End Using
 
     End Function
     Public Overrides Function AcquireFormattedSolution() As String
