@@ -212,6 +212,7 @@ Public Class RootsExercise
                 hasChanges = True
             End If
         End If
+        form.Dispose()
         Return hasChanges
     End Function
 
