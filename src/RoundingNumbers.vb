@@ -666,7 +666,7 @@ Public Class RoundingNumbers
     ''' regenerates the set, which replaces every number.
     ''' </summary>
     Public Overrides Function EditElement1() As Boolean
-        Dim Form As New RoundToSelector(RoundToCollection)
+        Using Form As New RoundToSelector(RoundToCollection)
         Dim result As DialogResult = Form.ShowDialog
         If result = Windows.Forms.DialogResult.OK Then
             For i As Integer = 0 To Form.checkList.Items.Count - 1
@@ -680,6 +680,7 @@ Public Class RoundingNumbers
             ExerciseSetGenerate()
             Return True
         End If
+        End Using
     End Function
 
 #End Region
