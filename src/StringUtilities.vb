@@ -47,7 +47,7 @@ Friend Module StringUtilities
 
         'Create the point for upper-left corner of drawing.
         Dim pnt As New PointF(0, 0)
-        Dim strFormat As StringFormat = New StringFormat
+        Dim strFormat As StringFormat
         strFormat = StringFormat.GenericDefault()
         strFormat.Alignment = StringAlignment.Near
         strFormat.LineAlignment = StringAlignment.Near
@@ -75,7 +75,7 @@ Friend Module StringUtilities
 
         ' Text wraps at intWidth. This function uses the SystemDefault hint, so heights can
         ' differ from the single-line measure.
-        Dim strFormat As StringFormat = New StringFormat
+        Dim strFormat As StringFormat
         strFormat = StringFormat.GenericDefault()
         MyGraphics.TextRenderingHint = Drawing.Text.TextRenderingHint.SystemDefault
         MyGraphics.SmoothingMode = Drawing2D.SmoothingMode.Default
@@ -93,7 +93,7 @@ Friend Module StringUtilities
         If objFont Is Nothing Then Return Nothing 'Cannot draw string if no font is specified
 
         Dim sizef As SizeF
-        Dim strFormat As StringFormat = New StringFormat
+        Dim strFormat As StringFormat
 
         strFormat = StringFormat.GenericDefault()
         ' Assigning FormatFlags replaces the flags from GenericDefault instead of adding to
@@ -121,7 +121,7 @@ Friend Module StringUtilities
         If objFont Is Nothing Then Return Nothing 'Cannot draw string if no font is specified
 
         Dim sizef As SizeF
-        Dim strFormat As StringFormat = New StringFormat
+        Dim strFormat As StringFormat
         strFormat = StringFormat.GenericDefault()
         strFormat.FormatFlags = StringFormatFlags.NoClip
         strFormat.Alignment = StringAlignment.Near
