@@ -75,7 +75,7 @@ Public Class TableDrillAdditionExercise
 #End Region
 
     Public Overrides Function Edit() As Boolean
-        Dim editor As New TableDrillAdditionEditor(Me.MyValuesTable)
+        Using editor As New TableDrillAdditionEditor(Me.MyValuesTable)
         ' Set the group box title to the exercise number to give the user context.
         editor.GroupBox1.Text = Me.ExerciseNumber.Text
         ' On Cancel the function returns the default False and the table stays unchanged, since
@@ -91,6 +91,7 @@ Public Class TableDrillAdditionExercise
                 Return True
             End If
         End If
+        End Using
     End Function
 
     ''' <summary>
