@@ -111,7 +111,7 @@ Public Class TableDrillDivisionExercise
     ''' <remarks></remarks>
     Public Overrides Function Edit() As Boolean
         ' The group box caption takes the exercise number text.
-        Dim form As New TableDrillDivisionEditor(MyValuesTable)
+        Using form As New TableDrillDivisionEditor(MyValuesTable)
         form.GroupBox1.Text = ExerciseNumber.Text
         Dim result As System.Windows.Forms.DialogResult = form.ShowDialog()
         ' Cancel leaves the table untouched, because the dialog only writes cells in
@@ -127,6 +127,7 @@ Public Class TableDrillDivisionExercise
                 Return True
             End If
         End If
+        End Using
     End Function
 
     ''' <summary>
