@@ -82,6 +82,7 @@ Public Class TableDrillMultiplicationExercise
         If Result = Windows.Forms.DialogResult.OK Then
             ' Update the Values Table.
             MyValuesTable = editor.UpdateValuesTable()
+            editor.Dispose()
 
             ' Make sure there is something to update.
             If MyValuesTable Is Nothing Then
@@ -94,6 +95,7 @@ Public Class TableDrillMultiplicationExercise
                 Return True
             End If
         End If
+        editor.Dispose()
     End Function
 
 
