@@ -54,7 +54,7 @@ Public Class TableDrillSubtractionExercise
         Return writer
     End Function
     Public Overrides Function Edit() As Boolean
-        Dim edtr As New TableDrillSubtractionEditor(MyValuesTable)
+        Using edtr As New TableDrillSubtractionEditor(MyValuesTable)
 
         'Set the header information for display
         edtr.GroupBox1.Text = ExerciseNumber.Text
@@ -71,6 +71,7 @@ Public Class TableDrillSubtractionExercise
                 Return True
             End If
         End If
+        End Using
     End Function
     ''' <summary>
     ''' Only the flex table, hints and exercise number are copied. MyValuesTable is shared with the
