@@ -195,10 +195,9 @@ Public Class TellingTimeExercise
 
         'variable declaration
         Dim editorResult As DialogResult
-        Dim _tellingTimeEditor As TellingTimeEditor
 
         'make new tellingTimeEditor
-        _tellingTimeEditor = New TellingTimeEditor()
+        Using _tellingTimeEditor As New TellingTimeEditor()
 
         'set editor property - Hours
         _tellingTimeEditor.GroupBox1.Text = Me.ExerciseNumber.Text
@@ -226,6 +225,7 @@ Public Class TellingTimeExercise
             Return True
 
         End If
+        End Using
 
     End Function
 
