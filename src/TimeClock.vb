@@ -332,6 +332,7 @@ Public Class AnalogClock
 
         timeBrush.Dispose()
         timeFont.Dispose()
+        timeStringFormat.Dispose()
 
     End Sub
 
@@ -664,6 +665,7 @@ Public Class DigitalClock
         timeBrush.Dispose()
         timePen.Dispose()
         timeFont.Dispose()
+        timeStringFormat.Dispose()
 
     End Sub
 
