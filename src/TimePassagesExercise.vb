@@ -154,6 +154,8 @@ Public Class TimePassagesExercise
             myResult = True
         End If
 
+        myEditor.Dispose()
+
         Return myResult
 
     End Function
