@@ -452,9 +452,11 @@ Partial Public Class UDocument
                 If saveDialog.FileName IsNot Nothing Then
                     newFilePath = saveDialog.FileName
                 Else
+                    saveDialog.Dispose()
                     Return False
                 End If
             Case Else
+                saveDialog.Dispose()
                 Return False
         End Select
 
@@ -518,7 +520,11 @@ Partial Public Class UDocument
     Friend Function SaveAsTemplate() As Boolean
 
         ' Check for the path existing
-        Dim documentsPath As String = FileUtilities.AcquireValriTecDocumentsPath() + "\Quick Documents"
+        Dim docsPath As String = FileUtilities.AcquireValriTecDocumentsPath()
+        If docsPath = String.Empty Then
+            Return False
+        End If
+        Dim documentsPath As String = docsPath + "\Quick Documents"
 
         If Not System.IO.Directory.Exists(documentsPath) Then
             Try
@@ -563,6 +569,7 @@ Partial Public Class UDocument
                 ' The typed name is used as-is. Invalid characters surface as ArgumentException
                 ' from File.Create below.
                 Dim path As String = documentsPath + "\" + dialog.TextBoxName.Text + ".mrd"
+                dialog.Dispose()
                 Dim fs As System.IO.FileStream = Nothing
                     Try
                         ' File.Create replaces an existing quick document of the same name without
@@ -592,6 +599,7 @@ Partial Public Class UDocument
                     Return True
                 End Using
         End Select
+        dialog.Dispose()
 
     End Function
 
