@@ -41,6 +41,7 @@ Partial Public Class UDocument
             End With
             Dim rect As New Rectangle(indicatorLeft, indicatorTop, iWidth, iHeight)
             graphics.DrawRectangle(dP, rect)
+            dP.Dispose()
         Next
 
         ' The bracket sits at x 6 to 16, unzoomed, and spans the section from top to bottom as a
@@ -256,6 +257,7 @@ Partial Public Class UDocument
                                                         RefreshActiveElementAndBuild()
                                                         Me.ElementPropertyGrid.Refresh()
                                                     End If
+                                                    textEditor.Dispose()
                                                 End If
                                                 Exit Sub
                                         End Select
