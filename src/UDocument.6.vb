@@ -141,7 +141,7 @@ Partial Public Class UDocument
     ''' <returns>Last number used.</returns>
     Private Shared Function NumberByColumn(ByVal exerciseSet As ExerciseSet, ByVal counter As Integer, _
                                            ByVal decoration As String, ByVal drawInCircle As Boolean) As Integer
-        Dim columnCount As Integer = exerciseSet.MyExercisesPerRow
+        Dim columnCount As Integer = Math.Max(exerciseSet.MyExercisesPerRow, 1)
         Dim rowCount As Integer
         Dim itemCount As Integer
         Dim itemsPerColumn As Integer = 0
@@ -275,7 +275,11 @@ Partial Public Class UDocument
     ''' </summary>
     ''' <returns>True if successful; false otherwise.</returns>
     Public Function SaveDesignGroup() As Boolean
-        Dim designGroupsPath As String = FileUtilities.AcquireValriTecDocumentsPath() & _
+        Dim docsPath As String = FileUtilities.AcquireValriTecDocumentsPath()
+        If docsPath = String.Empty Then
+            Return False
+        End If
+        Dim designGroupsPath As String = docsPath & _
                                          "\Design Objects"
 
         If Not (Directory.Exists(designGroupsPath)) Then
@@ -332,6 +336,7 @@ Partial Public Class UDocument
             ' The name typed in the dialog becomes the file name. File.Create replaces any
             ' existing file of that name.
             Dim designGroupName As String = designGroupsPath & "\" & form.TextBoxName.Text & ".dsg"
+            form.Dispose()
             Dim fs As FileStream
             ' Any failure to create the file returns False without a message.
             Try
@@ -360,6 +365,7 @@ Partial Public Class UDocument
             fs.Close()
             Return True
         End If
+        form.Dispose()
     End Function
 
     Private Sub DeleteDesignGroup(ByVal path As String)
