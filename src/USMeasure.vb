@@ -1660,7 +1660,7 @@ Public Class USMeasure
 	''' </summary>
 	Public Overrides Function EditElement1() As Boolean
 
-		Dim dialog As New USMeasuresSelector(Me.Measures)
+		Using dialog As New USMeasuresSelector(Me.Measures)
 		Dim rst As DialogResult = dialog.ShowDialog()
 		Dim tnc As System.Windows.Forms.TreeNodeCollection
 		Dim tn As System.Windows.Forms.TreeNode
@@ -1677,6 +1677,7 @@ Public Class USMeasure
 			Me.ExerciseSetGenerate()
 			Return True
 		End If
+		End Using
 	End Function
 	''' <summary>
 	''' ValueSets is cloned separately, so the copy does not share the value set list that
