@@ -162,7 +162,7 @@ Public MustInherit Class UnderlinedDigitExercise
     ''' </summary>
     Public Overrides Function Edit() As Boolean
 
-        Dim editor As New DecimalValueEditor
+        Using editor As New DecimalValueEditor
         editor.GroupBox1.Text = ExerciseNumber.Text
         editor.TextBox1.Text = AcquireDecimalValue().ToString(CultureInfo.CurrentCulture)
 
@@ -170,6 +170,7 @@ Public MustInherit Class UnderlinedDigitExercise
             ChangeValue(Decimal.Parse(editor.TextBox1.Text.Trim, CultureInfo.CurrentCulture))
             Return True
         End If
+        End Using
         Return False
 
     End Function
