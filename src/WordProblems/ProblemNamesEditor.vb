@@ -285,9 +285,11 @@ Public Class ProblemNamesEditor
         If (openFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK) Then
             filePath = openFileDialog1.FileName
             If filePath Is Nothing Then
+                openFileDialog1.Dispose()
                 Return
             End If
         Else
+            openFileDialog1.Dispose()
             Return
         End If
         openFileDialog1.Dispose()
@@ -391,10 +393,12 @@ Public Class ProblemNamesEditor
         saveDialog.InitialDirectory = FileUtilities.AcquireDataDirectory()
         If (saveDialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
             If saveDialog.FileName Is Nothing Then
+                saveDialog.Dispose()
                 Return False
             End If
             m_filePath = saveDialog.FileName
         Else
+            saveDialog.Dispose()
             Return False
         End If
         saveDialog.Dispose()
