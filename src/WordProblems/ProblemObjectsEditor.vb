@@ -178,9 +178,11 @@ Public Class ProblemObjectsEditor
             If .ShowDialog = DialogResult.OK Then
                 strPath = .FileName
                 If strPath Is Nothing Then
+                    .Dispose()
                     Exit Sub
                 End If
             Else
+                .Dispose()
                 Exit Sub
             End If
             .Dispose()
@@ -356,12 +358,14 @@ Public Class ProblemObjectsEditor
             .InitialDirectory = FileUtilities.AcquireDataDirectory()
             If .ShowDialog = DialogResult.OK Then
                 If .FileName Is Nothing Then
+                    .Dispose()
                     Return False
                 End If
                 ' The path is stored before the write, so it stays set even if the write then
                 ' fails.
                 m_filePath = .FileName
             Else
+                .Dispose()
                 Return False
             End If
             .Dispose()
