@@ -687,7 +687,7 @@ Namespace WordProblems
         ''' with new random ones.
         ''' </summary>
         Public Overrides Function EditElement1() As Boolean
-            Dim editor As New ProblemsAdditionTemplateEditor(DirectCast(Me.ProblemTemplates.Clone(), TCollection(Of ProblemTemplate)), Me.NumberFormat)
+            Using editor As New ProblemsAdditionTemplateEditor(DirectCast(Me.ProblemTemplates.Clone(), TCollection(Of ProblemTemplate)), Me.NumberFormat)
             Dim dr As DialogResult = editor.ShowDialog()
 
             If dr = Windows.Forms.DialogResult.OK Then
@@ -695,6 +695,7 @@ Namespace WordProblems
                 Me.ExerciseSetGenerate()
                 Return True
             End If
+            End Using
             Return False
         End Function
         ''' <summary>
@@ -702,7 +703,7 @@ Namespace WordProblems
         ''' by full regeneration.
         ''' </summary>
         Public Overrides Function EditElement2() As Boolean
-            Dim editor As New ProblemObjectsEditor(DirectCast(Me.ProblemObjects.Clone(), TCollection(Of ProblemObject)))
+            Using editor As New ProblemObjectsEditor(DirectCast(Me.ProblemObjects.Clone(), TCollection(Of ProblemObject)))
             Dim dr As DialogResult = editor.ShowDialog()
 
             If dr = Windows.Forms.DialogResult.OK Then
@@ -710,6 +711,7 @@ Namespace WordProblems
                 Me.ExerciseSetGenerate()
                 Return True
             End If
+            End Using
             Return False
         End Function
         ''' <summary>
@@ -717,7 +719,7 @@ Namespace WordProblems
         ''' full regeneration.
         ''' </summary>
         Public Overrides Function EditElement3() As Boolean
-            Dim editor As New ProblemNamesEditor(DirectCast(Me.ProblemNames.Clone(), TCollection(Of ProblemName)))
+            Using editor As New ProblemNamesEditor(DirectCast(Me.ProblemNames.Clone(), TCollection(Of ProblemName)))
             Dim dr As DialogResult = editor.ShowDialog()
 
             If dr = Windows.Forms.DialogResult.OK Then
@@ -725,6 +727,7 @@ Namespace WordProblems
                 Me.ExerciseSetGenerate()
                 Return True
             End If
+            End Using
             Return False
         End Function
 
