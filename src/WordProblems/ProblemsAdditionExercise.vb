@@ -154,7 +154,7 @@ Namespace WordProblems
 
       Public Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)
          For Each myLabel As XLabel In m_labels
-            myLabel.Color = newColor
+            If myLabel.Key <> "solution" Then myLabel.Color = newColor
          Next
          m_answerLine.Color = newColor
       End Sub
