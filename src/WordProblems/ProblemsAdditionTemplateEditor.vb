@@ -255,8 +255,9 @@ Public Class ProblemsAdditionTemplateEditor
         o.Filter = "Basic Addition Template Collection (*.xml)|*.xml"
         If o.ShowDialog = Windows.Forms.DialogResult.OK Then
             filePath = o.FileName
-            If filePath Is Nothing Then Exit Sub
+            If filePath Is Nothing Then o.Dispose() : Exit Sub
         Else
+            o.Dispose()
             Exit Sub
         End If
         o.Dispose()
@@ -402,10 +403,11 @@ Public Class ProblemsAdditionTemplateEditor
         s.InitialDirectory = FileUtilities.AcquireDataDirectory()
 
         If s.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            If s.FileName Is Nothing Then Return False
+            If s.FileName Is Nothing Then s.Dispose() : Return False
             ' The chosen path is kept before writing, so it remains even if the write fails.
             m_filePath = s.FileName
         Else
+            s.Dispose()
             Return False
         End If
         s.Dispose()
