@@ -620,7 +620,7 @@ Public Property NumberFormat() As NumberFormatType
 	Public Overrides Function EditElement1() As Boolean
 		' The dialog works on a clone, so Cancel leaves the templates unchanged. OK regenerates
 		' the whole set and discards the current problems.
-		Dim newTemplateDlg As New ProblemsSubtractionTemplateEditor(CType(ProblemTemplates.Clone, TCollection(Of ProblemTemplate)), NumberFormat)
+		Using newTemplateDlg As New ProblemsSubtractionTemplateEditor(CType(ProblemTemplates.Clone, TCollection(Of ProblemTemplate)), NumberFormat)
 		Dim result As DialogResult
 		result = newTemplateDlg.ShowDialog
 		If result = Windows.Forms.DialogResult.OK Then
@@ -628,11 +628,12 @@ Public Property NumberFormat() As NumberFormatType
 			ExerciseSetGenerate()
 			Return True
 		End If
+		End Using
 		Return False
 	End Function
 	Public Overrides Function EditElement2() As Boolean
 		' The dialog works on a clone. OK replaces the objects and regenerates the whole set.
-		Dim newObjectDlg As New ProblemObjectsEditor(CType(ProblemObjects.Clone, TCollection(Of ProblemObject)))
+		Using newObjectDlg As New ProblemObjectsEditor(CType(ProblemObjects.Clone, TCollection(Of ProblemObject)))
 		Dim result As DialogResult
 		result = newObjectDlg.ShowDialog
 		If result = Windows.Forms.DialogResult.OK Then
@@ -640,11 +641,12 @@ Public Property NumberFormat() As NumberFormatType
 			ExerciseSetGenerate()
 			Return True
 		End If
+		End Using
 		Return False
 	End Function
 	Public Overrides Function EditElement3() As Boolean
 		' The dialog works on a clone. OK replaces the names and regenerates the whole set.
-		Dim newNameDlg As New ProblemNamesEditor(CType(ProblemNames.Clone, TCollection(Of ProblemName)))
+		Using newNameDlg As New ProblemNamesEditor(CType(ProblemNames.Clone, TCollection(Of ProblemName)))
 		Dim result As DialogResult
 		result = newNameDlg.ShowDialog
 		If result = Windows.Forms.DialogResult.OK Then
@@ -652,6 +654,7 @@ Public Property NumberFormat() As NumberFormatType
 			ExerciseSetGenerate()
 			Return True
 		End If
+		End Using
 		Return False
 	End Function
 	''' <summary>
