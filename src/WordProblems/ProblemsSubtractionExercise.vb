@@ -165,7 +165,7 @@ Public Class ProblemsSubtractionExercise
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As Color)
         For Each xLabel As XLabel In m_labels
-            xLabel.Color = newColor
+            If xLabel.Key <> "solution" Then xLabel.Color = newColor
         Next
         m_answerLine.Color = newColor
     End Sub
