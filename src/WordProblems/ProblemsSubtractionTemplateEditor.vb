@@ -323,9 +323,11 @@ Public Class ProblemsSubtractionTemplateEditor
         If openDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             openFilePath = openDialog.FileName
             If openFilePath Is Nothing Then
+                openDialog.Dispose()
                 Exit Sub
             End If
         Else
+            openDialog.Dispose()
             Exit Sub
         End If
 
@@ -511,6 +513,7 @@ Public Class ProblemsSubtractionTemplateEditor
         ' Show the dialog and get result.
         If saveDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             If saveDialog.FileName Is Nothing Then
+                saveDialog.Dispose()
                 Return False
             Else
                 ' The path is taken before the write, so it holds the new name even if
@@ -518,6 +521,7 @@ Public Class ProblemsSubtractionTemplateEditor
                 m_filePath = saveDialog.FileName
             End If
         Else
+            saveDialog.Dispose()
             Return False
         End If
 
