@@ -257,9 +257,40 @@ Public Class CoreRulesProgramTests
             Assert.Equal("3.33", solve("10 / 3", 2))
             Assert.Equal("Invalid Expression", solve("7 / (2 - 2)", 2))
             Assert.Equal("Invalid Expression", solve("(2 + 3", 2))
+            ' A number after a closing bracket multiplies the next bracket too; a trailing caret is refused.
+            Assert.Equal("36", solve("(2 + 1)3(4)", 2))
+            Assert.Equal("Invalid Expression", solve("2^", 2))
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = previous
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Fractions_WholeValuesPrintAndSubtractByValue()
+        ' 4/2 reduced is 2/1 and prints 2; 0.4 has no whole part; a whole number with a zero
+        ' denominator minus 1/4 is 2 3/4.
+        Dim reduced As New Fractions.Fraction(4, 2, 0)
+        reduced.ToLowestTerms()
+        Assert.Equal("2", reduced.ToString())
+        Assert.Equal(0, New Fractions.Fraction(0.4D).CardinalNumber)
+        Dim difference As Fractions.Fraction = New Fractions.Fraction(0, 0, 3) - New Fractions.Fraction(1, 4, 0)
+        Assert.Equal(2.75D, difference.ToDecimal())
+        Assert.True(New Fractions.Fraction(1, 2, 0) <= New Fractions.Fraction(2, 4, 0))
+    End Sub
+
+    <Fact>
+    Public Sub SavingASectionsOptionsKeepsItsRestartAndNewPageSettings()
+        Dim section As New DocData.AutoColumnSection()
+        section.RestartNumbering = True
+        section.StartOnNewPage = True
+        Dim text As New StringWriter()
+        Dim writer As New XmlTextWriter(text)
+        section.WriteOptions(writer)
+        writer.Flush()
+        Assert.True(section.RestartNumbering)
+        Assert.True(section.StartOnNewPage)
+        ' The options file still stores both flags off.
+        Assert.Contains("name=""RestartNumbering"" type=""Boolean"" value=""False""", text.ToString())
     End Sub
 
 End Class

@@ -342,4 +342,28 @@ Public Class EngineTests
 
 #End Region
 
+#Region "Issue 32: mends"
+
+    <Fact>
+    Public Sub ZeroExercisesPerRowGivesEachExerciseItsOwnRow()
+        Dim doc As UDocument = NewDocument()
+        AddSets(doc, "Basic Addition", 1)
+        Dim exerciseSet As ExerciseSet = CType(doc.DocumentData.Sections(0).DataElements(0), ExerciseSet)
+        exerciseSet.ExercisesPerRow = "0"
+        doc.RefreshAllElementsAndBuild()
+        Dim exercises As List(Of Items.Exercise) = exerciseSet.Items.Cast(Of Items.Exercise).ToList()
+        Assert.All(exercises, Sub(e) Assert.True(e.Height > 0))
+        Assert.Equal(exercises.Count, exercises.Select(Function(e) e.Top).Distinct().Count())
+    End Sub
+
+    <Fact>
+    Public Sub FontFromString_NameWithoutSizeLoadsAt12Points()
+        Dim name As String = FontUtilities.GetInitialDefaultFont(10).Name
+        Using loaded As Font = FontUtilities.GetFontFromString(name)
+            Assert.Equal(12.0F, loaded.Size)
+        End Using
+    End Sub
+
+#End Region
+
 End Class

@@ -362,4 +362,81 @@ Public Class WorksheetTests
 
 #End Region
 
+#Region "Issue 32: mends"
+
+    <Fact>
+    Public Sub AdvancedDivision_CurrencyAnswersAreRoundedToCents()
+        Dim exerciseSet = Generate(Of AdvancedDivision)("Advanced Division", Sub(s) s.Currency = True)
+        For Each e In exerciseSet.Items.Cast(Of AdvancedDivisionExercise)()
+            Dim n = e.NumberGroup.Numbers
+            Assert.Equal(2, e.NumberGroup.Solution.DecimalPlaces)
+            Assert.Equal(Decimal.Round(n(0).DecimalValue / n(1).DecimalValue, 2, MidpointRounding.AwayFromZero), e.NumberGroup.Solution.DecimalValue)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedSubtraction_RoundedMinuendNeverGivesANegativeDifference()
+        Dim exerciseSet = Generate(Of AdvancedSubtraction)("Advanced Subtraction", Sub(s)
+            s.AllowNegativeDifferences = False
+            s.Minuend.RangeLow = 15 : s.Minuend.RangeHigh = 19 : s.Minuend.Round = True
+            s.Subtrahend.RangeLow = 15 : s.Subtrahend.RangeHigh = 19 : s.Subtrahend.Round = False
+        End Sub)
+        For Each e In exerciseSet.Items.Cast(Of AdvancedSubtractionExercise)()
+            Assert.True(e.NumberGroup.Solution.DecimalValue >= 0D, e.NumberGroup.Numbers(0).DecimalValue & " - " & e.NumberGroup.Numbers(1).DecimalValue)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Exponents_LargePowersShowEveryDigit()
+        Dim fraction As New ExponentsValueSet With {.Base = 999, .Exponent = -6}
+        fraction.CalculateSolution()
+        Assert.Equal("1", fraction.Numerator)
+        Assert.Equal("994014980014994001", fraction.Denominator)
+        Dim whole As New ExponentsValueSet With {.Base = 99, .Exponent = 9}
+        whole.CalculateSolution()
+        Assert.Equal(913517247483640899D, Parse(whole.WholeNumber))
+    End Sub
+
+    <Fact>
+    Public Sub EquationWithTwoFractions_ShowsEachFractionWithItsOwnNumerator()
+        ' {3} / {4} + {5} / {6}
+        Dim expression As New Algebra.EquationsExpression()
+        For Each part As String In {"{", "3", "}", "/", "{", "4", "}", "+", "{", "5", "}", "/", "{", "6", "}"}
+            Dim type As Algebra.AlgebraComponentTypeEnumeration = Algebra.AlgebraComponentTypeEnumeration.NumberInteger
+            Select Case part
+                Case "{" : type = Algebra.AlgebraComponentTypeEnumeration.LeftCurlyBrace
+                Case "}" : type = Algebra.AlgebraComponentTypeEnumeration.RightCurlyBrace
+                Case "/" : type = Algebra.AlgebraComponentTypeEnumeration.SymbolDivision
+                Case "+" : type = Algebra.AlgebraComponentTypeEnumeration.SymbolAddition
+            End Select
+            expression.ParseComponents.Add(New Algebra.ParseComponent(type, part))
+        Next
+        expression.AddDisplayComponents()
+        Assert.Equal({"3", "", "5"}, expression.DisplayGroups.Select(Function(g) String.Concat(g.NumeratorComponents.Select(Function(c) c.Value))))
+        Assert.Equal({"4", "", "6"}, expression.DisplayGroups.Select(Function(g) String.Concat(g.DenominatorComponents.Select(Function(c) c.Value))))
+    End Sub
+
+    <Fact>
+    Public Sub CoordinateTablesWithALargeFontStillLayOut()
+        For Each listName As String In {"Cartesian Coordinates - Four Quadrants", "Cartesian Coordinates - Single Quadrant"}
+            Dim exerciseSet = Generate(Of DocData.ExerciseSet)(listName, Sub(s) s.Appearance.MyFont = FontUtilities.GetInitialDefaultFont(72))
+            exerciseSet.Refresh()
+            Assert.All(exerciseSet.Items.Cast(Of ExerciseItem), Sub(e) Assert.True(e.InnerHeight > 0))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CircleDrills_ShuffledExercisesEditTheSavedValueSets()
+        Dim field As FieldInfo = GetType(CircleDrills.CircleDrillExercise).GetField("m_valueSet", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each listName As String In {"Circle Drill Addition", "Circle Drill Subtraction", "Circle Drill Multiplication", "Circle Drill Division"}
+            Dim drills = Generate(Of DocData.ExerciseSet)(listName, Sub(s) s.NumberOfExercises = 6)
+            drills.Shuffle()
+            For i As Integer = 0 To drills.Items.Count - 1
+                Assert.Same(CallByName(drills, "ValueSets", CallType.Get)(i), field.GetValue(drills.Items(i)))
+            Next
+        Next
+    End Sub
+
+#End Region
+
 End Class
