@@ -194,7 +194,8 @@ Public Class MakeSum
 
         ' Each group's sum is drawn first, then its first addend. While the sum is below sumHigh,
         ' the addend's upper bound is the sum. For example, a sum of 7 with an addend range of
-        ' 2..10 gives an addend drawn up to 7. A sum equal to sumHigh uses the whole addend range.
+        ' 2..10 gives an addend drawn up to 7. A sum equal to sumHigh uses the addend range up to
+        ' the sum.
         For Each ng In Me.NumberSet.Groups
             firstAddendNumber = ng.Numbers(0)
             sumNumber = ng.Numbers(1)
@@ -208,7 +209,7 @@ Public Class MakeSum
                     localNewLow = MyMath.NumberSet.CheckMinValue(firstAddendLow, localNew)
                 Else
                     localNewLow = firstAddendLow
-                    localNew = firstAddendHigh
+                    localNew = CInt(Math.Min(sumNumber.GeneratedValue, firstAddendHigh))
                 End If
 
                 firstAddendNumber.GeneratedValue = MyMath.Utilities.GetRandomLong(localNewLow, localNew, firstAddendDistribution, firstAddendPartition)
