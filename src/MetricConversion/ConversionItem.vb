@@ -55,16 +55,12 @@ Public Class ConversionItem
         If iterator Is Nothing = False Then
 
             'READ unitMetric ATTRIBUTE
-            iterator.Current.MoveToFirstAttribute()
-            Me.UnitMetric = iterator.Current.Value
+            Me.UnitMetric = iterator.Current.GetAttribute("unitMetric", String.Empty)
 
             'READ unitUS ATTRIBUTE
-            iterator.Current.MoveToNextAttribute()
-            Me.UnitUS = iterator.Current.Value
+            Me.UnitUS = iterator.Current.GetAttribute("unitUS", String.Empty)
 
-            iterator.Current.MoveToNextAttribute()
-            ' Moves from the attribute back to the element for the caller's iteration.
-            iterator.Current.MoveToParent()
+            ' The navigator stays on the element for the caller's iteration.
         End If
     End Sub
 #End Region
