@@ -496,6 +496,8 @@ Public Class MetricConversion
 		Next
 		For Each exercise As Exercise In exercises
 			Items.Add(CType(exercise.Clone(), Exercise))
+			' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+			CType(Items(Items.Count - 1), MetricConversionExercise).ValueSet = ValueSets(Items.Count - 1)
 		Next
 
 	End Sub
@@ -691,11 +693,16 @@ Public Class MetricConversion
 	End Function
 
 	Public Overrides Function Clone() As Object
-		' MemberwiseClone copies references, so _valueSets is replaced to keep the clone from
-		' sharing the original's list.
+		' MemberwiseClone copies references, so _valueSets and _conversionItems are replaced to keep
+		' the clone from sharing the original's lists.
 		Dim o As MetricConversion = CType(Me.MemberwiseClone(), MetricConversion)
 		'Needed because TCollection inherits from object and Clone is not shared
 		o._valueSets = CType(ValueSets.Clone(), TCollection(Of MetricConversionValueSet))
+		' TCollection.Clone would drop every ConversionItem (not ICloneable); the items are never changed in place.
+		o._conversionItems = New TCollection(Of ConversionItem)()
+		For Each ci As ConversionItem In ConversionItems
+			o._conversionItems.Add(ci)
+		Next
 		o = CType(Clone(o), MetricConversion)
 		Return o
 	End Function
