@@ -268,7 +268,7 @@ Namespace MetricConversion
                         Case 0  'US
                             intMultiplierTo = 0.0011023113109244D
                         Case Else  'Imperial
-                            intMultiplierTo = 0.0011023113109244D
+                            intMultiplierTo = 0.00098420652761106D
                     End Select
             End Select
 
@@ -456,7 +456,7 @@ Namespace MetricConversion
                         Case 0  ' US
                             intMultiplierFrom = 907184739.99999D
                         Case Else  ' Imperial
-                            intMultiplierFrom = 907184739.99999D
+                            intMultiplierFrom = 1016046908.8D
                     End Select
             End Select
 
