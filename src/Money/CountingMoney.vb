@@ -338,7 +338,7 @@ Namespace Money
             ' else propagates to the caller.
             Try
                 iFiles = iFolder.GetFiles("*.jpg")
-                ' Reverse pictures pair with obverse ones by order, so list them by name on every system.
+                ' List the pictures by name, so the coins keep the same order on every system.
                 Array.Sort(iFiles, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
             Catch ex As Security.SecurityException
                 Utilities.ShowWarningMessage("Money image could not be accessed. Details: " & ex.Message)
@@ -435,15 +435,25 @@ Namespace Money
                 ' This is a reverse image
                 If f.IsMatch(iFile.Name) Then
 
-                    ' Prepare image
-                    If mCount < MoneyImages.Count Then mImage = MoneyImages.Item(mCount)
+                    ' Prepare image: pair with the obverse image of the same file name
+                    mImage = Nothing
+                    Dim oName As String = f.Replace(iFile.Name, "obverse")
+                    For Each m As MoneyImage In MoneyImages
+                        If String.Equals(iFiles(m.Index).Name, oName, StringComparison.OrdinalIgnoreCase) Then mImage = m
+                    Next
                     mCount = mCount + 1
+                    If mImage Is Nothing Then
+                        Utilities.ShowWarningMessage("Money image has no matching obverse image: " & iFile.Name)
+                        Continue For
+                    End If
 
                     ' Set the reverse image
                     Try
                         mImage.ReverseImage = Drawing.Image.FromFile(iFile.FullName)
                     Catch ex As OutOfMemoryException
+                        Utilities.ShowWarningMessage("Money image could not be accessed. Details: " & ex.Message)
                     Catch ex As IO.FileNotFoundException
+                        Utilities.ShowWarningMessage("Money image could not be accessed. Details: " & ex.Message)
                     Catch ex As NullReferenceException
                     End Try
 
@@ -747,6 +757,8 @@ Namespace Money
 
             For Each exer As Exercise In mExer
                 Items.Add(CType(exer.Clone, Exercise))
+                ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+                CType(Items(Items.Count - 1), CountingMoneyExercise).ValueSet = ValueSets(Items.Count - 1)
             Next
 
         End Sub
