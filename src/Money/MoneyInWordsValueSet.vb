@@ -272,7 +272,7 @@ Namespace Money
                 ElseIf value_ >= 100 AndAlso value_ <= 999 Then
                     ' 305 gives "three hundred and five " when ConjunctionHundreds is set and
                     ' "three hundred five " when it is not.
-                    If Me.ConjunctionHundreds Then
+                    If Me.ConjunctionHundreds AndAlso number Mod 100 <> 0 Then
                         Return IntegerValueToWords(CLng(number \ 100)) & "hundred and " & IntegerValueToWords(number Mod 100)
                     Else
                         Return IntegerValueToWords(CLng(number \ 100)) & "hundred " & IntegerValueToWords(number Mod 100)
