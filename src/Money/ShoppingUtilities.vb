@@ -354,7 +354,7 @@ Namespace Money
                     ' NumberToWords spells out only 1 to 19.
                     Case 1
                         Dim number As Integer = CInt(value)
-                        percent = NumberToWords(number) & " percent"
+                        percent = If(number = 0, "zero", NumberToWords(number)) & " percent"
 
                 End Select
             End If
