@@ -702,8 +702,8 @@ Public Class ValuesTable
                 End Try
 
                 'get the remainder
-                If result = 0 Then
-                    remainder = rowValue
+                If rowValue = 0 Then
+                    remainder = 0
                 Else
                     ' For column 17 and row 5 the result is 3, so the remainder is 17 - 15 = 2.
                     Dim total As Integer = rowValue * result
