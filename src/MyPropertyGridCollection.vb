@@ -93,6 +93,7 @@ Public Class MyPropertyGridCollection
             End If
             Me.Clear()
             Me.Refresh()
+            CurrentObject = Nothing
         Else
             If (CurrentObject Is Nothing = False) Then
                 ' Saved before CurrentObject changes, so the state goes to the outgoing
@@ -126,8 +127,8 @@ Public Class MyPropertyGridCollection
         End If
     End Sub
     ''' <summary>
-    ''' Same flow as LoadProperties, except it does not call GetProperties or Refresh, and Clear
-    ''' is not guarded against ObjectDisposedException.
+    ''' Same flow as LoadProperties, except it does not call Refresh, and Clear and GetProperties
+    ''' are not guarded against exceptions.
     ''' </summary>
     Sub LoadPropertiesPostUndoRedo(ByVal docObject As DocData.DocObject)
         m_blockOnExpandedEvent = True
@@ -145,6 +146,7 @@ Public Class MyPropertyGridCollection
             End If
             Me.BeginUpdate()
             Me.Clear()
+            docObject.GetProperties(Me)
             ApplyPropertyExpansion(docObject.ElementPropertyExpansion)
             Me.EndUpdate()
             m_blockOnExpandedEvent = False
