@@ -43,8 +43,8 @@ Namespace Numeration
         End Property
 
         ''' <summary>
-        ''' Every start value is tested with Mod CountBy in GenerateNewData, so a CountBy of zero
-        ''' makes Mod throw a DivideByZeroException.
+        ''' Every start value is tested with Mod CountBy in GenerateNewData, except when CountBy is
+        ''' zero, in which case the start value is not rounded.
         ''' </summary>
         Private _countBy As Integer = 5
         <PropertyValidator(GetType(PropertyValidatorMinMax), -999, 999)> _
@@ -323,7 +323,7 @@ Namespace Numeration
                         ' Ascending starts are rounded up to the next multiple of CountBy, e.g.
                         ' CountBy 5 and a draw of 23 gives 25. The rounded start can pass the high
                         ' end: range 1 to 50, CountBy 7 and a draw of 50 gives 56.
-                        While count Mod CountBy <> 0
+                        While CountBy <> 0 AndAlso count Mod CountBy <> 0
                             count += 1
                         End While
                         valueSet.Direction = 0
@@ -333,7 +333,7 @@ Namespace Numeration
                         ' Descending starts are rounded down instead: CountBy 5 and a draw of 23
                         ' gives 20. VB's Mod keeps the dividend's sign, so with CountBy 5 a draw
                         ' of -7 steps down to -10.
-                        While count Mod CountBy <> 0
+                        While CountBy <> 0 AndAlso count Mod CountBy <> 0
                             count -= 1
                         End While
                         valueSet.Direction = 1
