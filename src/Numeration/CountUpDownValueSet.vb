@@ -207,6 +207,10 @@ Namespace Numeration
       Dim valueset As CountUpDownValueSet
 
       valueset = CType(MemberwiseClone(), CountUpDownValueSet)
+      valueset._values = New TCollection(Of Integer)
+      For Each item As Integer In Values
+        valueset._values.Add(item)
+      Next
       ' MemberwiseClone shares the Hints object, so the copy gets its own Hints and editing its
       ' hints leaves the original unchanged.
       valueset.Hints = CType(Hints.Clone, Hints)
