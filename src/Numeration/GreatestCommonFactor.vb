@@ -214,7 +214,7 @@ Namespace Numeration
 
 					' accept set if it doesn't already exist...
 
-					If (valueA = 0 Or valueB = 0 Or valueA = valueB) AndAlso attempt < maxTryBeforeExit Then
+					If (valueA = 0 Or valueB = 0 Or valueA = valueB) AndAlso attempt < maxTryBeforeExit AndAlso duplicateTries < 1000 Then
 						attempt += 1
 					Else
 
