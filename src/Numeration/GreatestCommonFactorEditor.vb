@@ -17,7 +17,7 @@ Public Class GreatestCommonFactorEditor
 		TextBox1.SelectionLength = TextBox1.Text.Length
 	End Sub
 
-	Private Sub TextBox1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+	Private Sub TextBox1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress, TextBox2.KeyPress
 		Dim AcceptAll As Boolean = True
 
 		' Digits and control keys such as Backspace pass through. Char.IsNumber also accepts
@@ -39,6 +39,12 @@ Public Class GreatestCommonFactorEditor
 			TextBox1.SelectionStart = 0
 			TextBox1.SelectionLength = 20
 			TextBox1.Focus()
+			Return False
+		ElseIf Integer.TryParse(TextBox2.Text, i) = False Then
+			MsgBox("Not a valid number.", MsgBoxStyle.Exclamation, Application.ProductName)
+			TextBox2.SelectionStart = 0
+			TextBox2.SelectionLength = 20
+			TextBox2.Focus()
 			Return False
 		Else
 			Return True
