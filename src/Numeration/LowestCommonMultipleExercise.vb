@@ -687,27 +687,23 @@ Public Class LowestCommonMultipleValueSet
     End Sub
 
     ''' <summary>
-    ''' Walks the multiples of firstValue in order. For each one it steps through the multiples of
-    ''' secondValue until one equals it (the answer) or passes it. For 4 and 6: 4 fails, 8 fails,
-    ''' then 12 = 6 × 2 returns 12. If no match turns up within 10000 multiples of each, the loop
-    ''' ends without a Return and the Integer default of 0 comes back.
+    ''' Finds the greatest common divisor by Euclid's method, then divides firstValue by it before
+    ''' multiplying by secondValue. For 4 and 6: the divisor is 2, and 4 \ 2 × 6 gives 12. Two zero
+    ''' values give 0.
     ''' </summary>
     Private Shared Function LCM(ByVal firstValue As Integer, ByVal secondValue As Integer) As Integer
 
         Dim v1 As Integer = firstValue
         Dim v2 As Integer = secondValue
+        Dim remainder As Integer
 
-
-        For i1 As Integer = 1 To 10000
-            v1 = firstValue * i1
-            For i2 As Integer = 1 To 10000
-                v2 = secondValue * i2
-                ' The multiples of secondValue only grow, so once one passes v1 no later one can
-                ' equal it. Move on to the next multiple of firstValue.
-                If v2 > v1 Then Exit For
-                If v2 = v1 Then Return v2
-            Next
-        Next
+        Do While v2 <> 0
+            remainder = v1 Mod v2
+            v1 = v2
+            v2 = remainder
+        Loop
+        If v1 = 0 Then Return 0
+        Return firstValue \ v1 * secondValue
 
     End Function
 
