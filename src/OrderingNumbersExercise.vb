@@ -89,7 +89,7 @@ Public Class OrderingNumbersExercise
         Next XLabel
 
         'Set the inner and outer widths.
-        _orderedColumnWidth = UnorderedColumnMaxWidth
+        _orderedColumnWidth = OrderedColumnMaxWidth
         ' The 2 is the gap between the columns: with column widths 40 and 45, InnerWidth is 87.
         InnerWidth = UnorderedColumnMaxWidth + 2 + OrderedColumnMaxWidth
         OuterWidth = UnorderedColumnMaxWidth + 2 + OrderedColumnMaxWidth + _
@@ -103,7 +103,7 @@ Public Class OrderingNumbersExercise
         ' top, beside them.
         For Each XLabel As XLabel In _labels
             If XLabel.Key = "unordered" Then
-                Height += _labels(Counter).Height
+                Height += XLabel.Height
             End If
         Next XLabel
 
