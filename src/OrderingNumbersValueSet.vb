@@ -82,7 +82,7 @@ Public Class OrderingNumbersValueSet : Implements ICloneable
         Select Case Order
             Case OrderingNumbersOrderEnumeration.GreatestToLeast
                 For i As Integer = 0 To Numbers.Count - 1
-                    largest = -9999999
+                    largest = Decimal.MinValue
                     For j As Integer = 0 To unordered.Count - 1
                         dim1 = unordered(j)
                         If dim1 > largest Then
@@ -102,7 +102,7 @@ Public Class OrderingNumbersValueSet : Implements ICloneable
                 Next 'i
             Case OrderingNumbersOrderEnumeration.LeastToGreatest
                 For i As Integer = 0 To Numbers.Count - 1
-                    smallest = 9999999
+                    smallest = Decimal.MaxValue
                     For j As Integer = 0 To unordered.Count - 1
                         dim1 = unordered(j)
                         If dim1 <= smallest Then
