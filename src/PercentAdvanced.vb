@@ -532,6 +532,15 @@ Public Class PercentAdvanced
         For Each ex As Items.Exercise In scrambledExercises
             Items.Add(CType(ex.Clone, Items.Exercise))
         Next
+
+        ' Exercises are rebuilt from the shuffled value sets so that each exercise shares its value
+        ' set. Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For index As Integer = 0 To Items.Count - 1
+            CType(Items(index), Items.Exercise).ExerciseIndex = CType(scrambledExercises(index), Items.Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
     End Sub
 
     Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
