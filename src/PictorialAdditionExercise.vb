@@ -127,7 +127,7 @@ Public Class PictorialAdditionExercise
 		Me.m_Table1.SetLocationLeft(left + ExerciseNumberingAreaWidth)
 
 		' set left position of all the labels
-		Me.m_Labels("operand").Left = Me.m_Table1.Left + Me.m_Table1.Width + 4 + 3
+		Me.m_Labels("operand").Left = Me.m_Table1.Left + Me.m_Table1.Width + 4
 		' Each element is placed from the Left and Width of the one before it, so widths must
 		' be set first and these steps must run in this order.
 		Me.m_Table2.SetLocationLeft(Me.m_Labels("operand").Left + Me.m_Labels("operand").Width + 4)
