@@ -120,6 +120,7 @@ Namespace Properties.Common
             End Get
             Set(ByVal value As Boolean)
                 _top = value
+                If value = False Then _all = False
             End Set
         End Property
 
@@ -135,6 +136,7 @@ Namespace Properties.Common
             End Get
             Set(ByVal value As Boolean)
                 _bottom = value
+                If value = False Then _all = False
             End Set
         End Property
 
@@ -482,11 +484,13 @@ Namespace Properties.Common
 #Region "Public Appearance Methods"
 
         ''' <summary>
-        ''' MemberwiseClone is shallow. The copy shares _padding, _border and _myFont with the
-        ''' original, so a change to the clone's Border or Padding also shows in the original.
+        ''' MemberwiseClone is shallow, so _padding and _border are cloned separately. The copy
+        ''' still shares _myFont with the original.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
             Dim newObj As AppearanceProperties = DirectCast(Me.MemberwiseClone, AppearanceProperties)
+            If _padding IsNot Nothing Then newObj._padding = DirectCast(_padding.Clone, PaddingProperties)
+            If _border IsNot Nothing Then newObj._border = DirectCast(_border.Clone, BorderProperties)
             Return newObj
         End Function
 
