@@ -69,7 +69,7 @@ Public Class EditorNumbersControl
                 End If
             Next
 
-            If _numbers <> String.Empty Then _numbers = _numbers.Substring(0, _numbers.Length - 1) Else _numbers = 2
+            If _numbers <> String.Empty Then _numbers = _numbers.Substring(0, _numbers.Length - 1) Else _numbers = aryCheckboxes(0).Text
         End If
     End Sub
 
