@@ -21,8 +21,8 @@ Partial Public Class AdditionBoxTable
     Private myDiagonalDownCell As New Cell
     Private myDiagonalUpCell As New Cell
     ''' <summary>
-    ''' Number of characters the cell width is sized for. ApplyValues sets it only to values above
-    ''' 2, so it is never below 2.
+    ''' Number of characters the cell width is sized for. ApplyValues sets it to the longest total,
+    ''' but never below 2.
     ''' </summary>
     Private m_maxTextLength As Integer = 2 'length in number of characters
     Private m_cellWidth, m_cellHeight As Integer
@@ -132,7 +132,7 @@ Partial Public Class AdditionBoxTable
 
         ' Totals of 1 or 2 characters keep the 2-character minimum. For example, a longest total
         ' formatted as "1250" gives 4.
-        If maxLength > 2 Then m_maxTextLength = maxLength
+        If maxLength > 2 Then m_maxTextLength = maxLength Else m_maxTextLength = 2
 
     End Sub
 
@@ -156,9 +156,9 @@ Partial Public Class AdditionBoxTable
         m_cellHeight = CInt(font.Height * 1.6)
 
         'set values table's dimension
-        m_valuesWidth = myRows.Count * m_cellWidth
+        m_valuesWidth = myColumns.Count * m_cellWidth
         ' Cell height is 1.6 font heights, so a font height of 20 gives 32.
-        m_valuesHeight = myColumns.Count * m_cellHeight
+        m_valuesHeight = myRows.Count * m_cellHeight
 
         'set table's dimensions
         Height = m_valuesHeight + CInt(m_cellHeight * 1.25) + CInt(m_cellHeight * 1.25)
