@@ -260,19 +260,22 @@ Namespace Puzzles
         End Sub
 
         ''' <summary>
-        ''' Returns True if any earlier set has the same value in the same cell position. One
-        ''' matching cell is enough. With no earlier sets it returns False. Cells are compared by
+        ''' Returns True if any earlier set has the same value in every cell position. With no
+        ''' earlier sets it returns False. Cells are compared by
         ''' index, which relies on all sets in one generation sharing BoxSize.
         ''' </summary>
         Private Function IsDuplicate(ByVal valueSet As MultiplicationBoxValueSet) As Boolean
             Dim j As Integer, k As Integer
 
             For j = 0 To Me.ValueSets.Count - 1
+                Dim same As Boolean = True
                 For k = 0 To Me.ValueSets(j).ValuesTable.Cells.Count - 1
-                    If Me.ValueSets(j).ValuesTable.Cells(k).Value = valueSet.ValuesTable.Cells(k).Value Then
-                        Return True
+                    If Not (Me.ValueSets(j).ValuesTable.Cells(k).Value = valueSet.ValuesTable.Cells(k).Value) Then
+                        same = False
+                        Exit For
                     End If
                 Next
+                If same Then Return True
             Next
 
 
