@@ -125,8 +125,8 @@ Public Class MultiplicationBoxTable
         End If
 
         ' Only the answer row, answer column and diagonal texts set the width; grid values do not.
-        ' Lengths of two or fewer leave m_maxTextLength unchanged, and it starts at 2.
-        If maxTextLength > 2 Then m_maxTextLength = maxTextLength
+        ' Lengths of two or fewer set m_maxTextLength to 2, the value it starts at.
+        m_maxTextLength = Math.Max(2, maxTextLength)
     End Sub
 
     ''' <summary>
@@ -147,8 +147,8 @@ Public Class MultiplicationBoxTable
         ' For example, a font height of 20 gives cells 32 high.
         m_cellHeight = CInt(font.Height * 1.6)
 
-        m_valuesWidth = myRows.Count * m_cellWidth
-        m_valuesHeight = myColumns.Count * m_cellHeight
+        m_valuesWidth = myColumns.Count * m_cellWidth
+        m_valuesHeight = myRows.Count * m_cellHeight
 
         ' This leaves one cell plus a quarter-cell gap above the grid for the upward diagonal
         ' cell, and the same below for the answer row. With a 3x3 grid and cells 28 by 32, Height
