@@ -463,7 +463,7 @@ Namespace Puzzles
                     arrTrail = New Integer(9) {8, 12, 13, 14, 10, 6, 7, 11, 15, 19}
                     Return arrTrail
                 Case 7
-                    arrTrail = New Integer(9) {8, 9, 10, 6, 5, 9, 13, 14, 15, 19}
+                    arrTrail = New Integer(9) {8, 4, 5, 6, 10, 9, 13, 14, 15, 19}
                     Return arrTrail
                 Case 8
                     arrTrail = New Integer(7) {0, 4, 5, 9, 10, 14, 15, 19}
