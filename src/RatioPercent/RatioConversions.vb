@@ -250,11 +250,11 @@ Public Class RatioConversions
                     fNumerator = MyRandom.Next(rangeStart, fDenominator + 1)
                     myRatio.Fraction = New Fraction(fNumerator, fDenominator, 0)
                     ' Only one ratio equal to one is allowed per value set. A further one is
-                    ' rejected and another pair is drawn.
+                    ' rejected and another pair is drawn, except on the last attempt.
                     If myRatio.Fraction.Numerator = myRatio.Fraction.Denominator Then
                         If includesUnity = False Then
                             includesUnity = True
-                        Else
+                        ElseIf k3 < 1000 Then
                             'has already has 1 included so do it again
                             Continue For
                         End If
