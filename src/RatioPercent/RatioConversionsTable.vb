@@ -444,6 +444,18 @@ Namespace RatioPercent
 			Next
 			newTable._cells = newCells
 
+			' Rows and columns hold the same cell objects as the flat list, as Build sets them up.
+			For Each column As Column In newColumns
+				column.Cells = New TCollection(Of Cell)()
+			Next
+			For Each row As Row In newRows
+				row.Cells = New TCollection(Of Cell)()
+			Next
+			For Each cell As Cell In newCells
+				newRows(cell.RowIndex).Cells.Add(cell)
+				newColumns(cell.ColumnIndex).Cells.Add(cell)
+			Next
+
 			' Returns copied Table object
 			Return newTable
 		End Function
