@@ -143,10 +143,10 @@ Public Class RatioValue
         ' place: 0.333 becomes 33.3.
         percentAsDecimal = Decimal.Multiply(Decimal.Round(decimalResult, 3), 100)
         integerValue = Decimal.ToInt32(percentAsDecimal)
-        ' A nonzero remainder means a fractional percent: 33.3 mod 33 = 0.3 prints "33.3%". A
+        ' A nonzero fractional part means a fractional percent: 33.3 - 33 = 0.3 prints "33.3%". A
         ' whole percent prints through the integer, so 60.0 shows as "60%" without a trailing
         ' ".0".
-        percentRounded = Decimal.Remainder(percentAsDecimal, integerValue)
+        percentRounded = Decimal.Subtract(percentAsDecimal, integerValue)
         If percentRounded > 0 Then
             PercentValue = Decimal.Round(percentAsDecimal, 1).ToString & My.Resources.Resources.SymbolPercent
         Else
