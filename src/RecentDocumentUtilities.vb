@@ -18,9 +18,10 @@ Friend Module RecentDocumentUtilities
         docItem.FileName = Path.GetFileName(filePath)
 
         Dim myDocuments As String = AcquireDocumentsFolder()
+        Dim fileDirectory As String = Path.GetDirectoryName(filePath)
 
-        If filePath.Contains(myDocuments) Then
-            docItem.FileFolder = "My Documents" & filePath.Substring(myDocuments.Length)
+        If myDocuments.Length > 0 AndAlso fileDirectory IsNot Nothing AndAlso (fileDirectory.Equals(myDocuments, StringComparison.Ordinal) OrElse fileDirectory.StartsWith(myDocuments & Path.DirectorySeparatorChar, StringComparison.Ordinal)) Then
+            docItem.FileFolder = "My Documents" & fileDirectory.Substring(myDocuments.Length)
         Else
             docItem.FileFolder = Path.GetDirectoryName(filePath)
         End If
