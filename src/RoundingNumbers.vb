@@ -519,6 +519,8 @@ Public Class RoundingNumbers
         Dim exercise As Exercise
         For Each exercise In exercises
             Items.Add(CType(exercise.Clone, Exercise))
+            ' Point the copy back at its reordered value set, so an edit reaches what is saved.
+            CType(Items(Items.Count - 1), RoundingNumbersExercise).ValueSet = ValueSets(Items.Count - 1)
         Next
     End Sub
 
@@ -694,6 +696,11 @@ Public Class RoundingNumbers
     Public Overrides Function Clone() As Object
         Dim copy As RoundingNumbers = CType(MyBase.MemberwiseClone, RoundingNumbers)
         copy._valueSets = CType(Me.ValueSets.Clone, TCollection(Of RoundingNumbersValueSet))
+        copy._roundToCollection = New TCollection(Of PatternItem)
+        copy.LoadRoundToCollection()
+        For i As Integer = 0 To Me.RoundToCollection.Count - 1
+            copy._roundToCollection(i).Active = Me.RoundToCollection(i).Active
+        Next
         copy = CType(MyBase.Clone(copy), RoundingNumbers)
         Return copy
     End Function
