@@ -72,10 +72,10 @@ Module SpellingUtilities
                 End Try
 
                 ' A saved Left of 0 counts as no saved position. Example: workspace Left 100,
-                ' Width 800, dialog Width 400 gives Left 100 + (1200 \ 2) = 700. Top is left
+                ' Width 800, dialog Width 400 gives Left 100 + (400 \ 2) = 300. Top is left
                 ' unchanged on this path.
                 If FormWorkspace.AppSettings.SpellCheckerLocation.Left = 0 Then
-                    .Left = FormWorkspace.Left + ((FormWorkspace.Width + .Width) \ 2)
+                    .Left = FormWorkspace.Left + ((FormWorkspace.Width - .Width) \ 2)
                 Else
                     .Left = FormWorkspace.AppSettings.SpellCheckerLocation.Left
                     .Top = FormWorkspace.AppSettings.SpellCheckerLocation.Top
