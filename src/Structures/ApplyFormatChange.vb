@@ -27,7 +27,7 @@ Namespace Structures
                 Return False
             End If
 
-            Return True
+            Return Me = CType(obj, ApplyFormatChange)
         End Function
 
         Public Overrides Function GetHashCode() As Integer
