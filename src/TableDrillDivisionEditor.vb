@@ -238,6 +238,8 @@ Public Class TableDrillDivisionEditor
 
     Private Sub MyTextBox_Leave(ByVal sender As Object, ByVal e As EventArgs)
         Dim userValue As TableDrillTextBox = CType(sender, TableDrillTextBox)
+        ' The corner holds the division format text, not a key value.
+        If userValue Is Me.tblLayout.Controls(0) Then Exit Sub
         If userValue.Text.Trim = My.Resources.NumericValue0 Then
             userValue.Text = My.Resources.NumericValue1
         End If
@@ -251,7 +253,7 @@ Public Class TableDrillDivisionEditor
         ' Prevent a zero divisor in the row key column
         If userValue.Column = 0 Then
             ' Only the divisor key column is checked here, so a dividend key may stay 0.
-            If userValue.Text = CStr(0) Then
+            If currentNumber = 0 Then
                 userValue.Text = CStr(1)
             End If
         End If
@@ -286,8 +288,8 @@ Public Class TableDrillDivisionEditor
 
                 ' Set the solution textbox control
                 myTextBox = TryCast(Me.tblLayout.Controls(col + cellIndex), TableDrillTextBox)
-                ' When either key is 0, the answer box keeps its previous text.
-                If dividend <> 0 And divisor <> 0 Then
+                ' When the divisor key is 0, the answer box keeps its previous text.
+                If divisor <> 0 Then
                     myTextBox.Text = CStr(dividend \ divisor)
                 End If
             Next col
