@@ -191,9 +191,9 @@ Public Class TableDrillMultiplicationEditor
         Dim TableTextBox As TableDrillTextBox = CType(sender, TableDrillTextBox)
         Dim value As Integer
 
-        ' Text that is not a whole Integer, including an empty box, becomes "0" so that
+        ' Outside cell 0, which keeps its sign, text that is not a whole Integer, including an empty box, becomes "0" so that
         ' CalculateAnswers can convert every header.
-        If Not Integer.TryParse(TableTextBox.Text, value) Then
+        If TableTextBox IsNot tblLayout.Controls(0) AndAlso Not Integer.TryParse(TableTextBox.Text, value) Then
             TableTextBox.Text = 0
         End If
 
