@@ -115,7 +115,7 @@ Public Class TableDrillSubtractionEditor
         Next rowCt
 
         'Set the top numbers second
-        For colCt = 1 To tblLayout.ColumnCount
+        For colCt = 1 To tblLayout.ColumnCount - 1
             Dim txtbx As TableDrillTextBox = TryCast(tblLayout.Controls(colCt), TableDrillTextBox)
             If Not txtbx Is Nothing Then
                 txtbx.ReadOnly = False
@@ -183,9 +183,9 @@ Public Class TableDrillSubtractionEditor
     Private Sub MyTextBox_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim txtbx As TableDrillTextBox = CType(sender, TableDrillTextBox)
         Dim val As Integer = 0
-        ' Text that does not parse, including an empty box, becomes 0 so the CInt calls in
-        ' CalculateAnswers get a number.
-        If Int32.TryParse(txtbx.Text, val) = False Then
+        ' Outside cell 0, which keeps its sign, text that does not parse, including an empty box,
+        ' becomes 0 so the CInt calls in CalculateAnswers get a number.
+        If txtbx IsNot tblLayout.Controls(0) AndAlso Int32.TryParse(txtbx.Text, val) = False Then
             txtbx.Text = 0
         End If
 
