@@ -228,8 +228,10 @@ Public Class TellingTime
     ''' set.
     ''' </summary>
     Public Overrides Sub ExerciseSetUpdate()
-        MyBase.ExerciseSetUpdate()
         SetOptions()
+        CreateExercises()
+        CreateStructure()
+        MyBase.ExerciseSetUpdate()
     End Sub
 
     ''' <summary>
@@ -446,6 +448,8 @@ Public Class TellingTime
 
         For Each myItem As Exercise In tmpItems
             Me.Items.Add(DirectCast(myItem.Clone(), Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            DirectCast(Me.Items(Me.Items.Count - 1), TellingTimeExercise).ValueSet = ValueSets(Me.Items.Count - 1)
         Next
 
     End Sub
