@@ -68,7 +68,7 @@ Public Class TellingTimeEditor
 
         HourCheck = CInt(TextBox1.Text)
         Select Case HourCheck
-            Case Is > 23
+            Case Is < 0, Is > 23
                 MsgBox("Hour must be between 0 and 23.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Application.ProductName)
                 Me.TextBox1.SelectionStart = 0
                 Me.TextBox1.SelectionLength = 20
@@ -78,7 +78,7 @@ Public Class TellingTimeEditor
 
         MinutesCheck = CInt(TextBox2.Text)
         Select Case MinutesCheck
-            Case Is > 59
+            Case Is < 0, Is > 59
                 MsgBox("Minutes must be between 0 and 59.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Application.ProductName)
                 Me.TextBox2.SelectionStart = 0
                 Me.TextBox2.SelectionLength = 20
