@@ -213,6 +213,12 @@ Public Class TimePassages
         'set options
         SetOptions()
 
+        'create exercises
+        CreateExercises()
+
+        'create structure
+        CreateStructure()
+
         'call base update
         MyBase.ExerciseSetUpdate()
 
@@ -397,7 +403,7 @@ Public Class TimePassages
         End Select
 
         'calculate next hour
-        nextHour = MyRandom.Next(rangeLow, rangeHigh)
+        nextHour = MyRandom.Next(rangeLow, rangeHigh + 1)
 
     End Sub
 
@@ -602,6 +608,15 @@ Public Class TimePassages
         For Each exercise As Exercise In tmpExercises
             Items.Add(CType(exercise.Clone, Exercise))
         Next exercise
+
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For i = 0 To Items.Count - 1
+            CType(Items(i), Exercise).ExerciseIndex = CType(tmpExercises(i), Exercise).ExerciseIndex
+        Next i
+        CreateStructure()
+        RefreshStructure()
 
     End Sub
 
