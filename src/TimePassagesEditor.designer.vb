@@ -73,7 +73,7 @@ Partial Public Class TimePassagesEditor
         'NumericUpDown2
         '
         resources.ApplyResources(Me.NumericUpDown2, "NumericUpDown2")
-        Me.NumericUpDown2.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.NumericUpDown2.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
         Me.NumericUpDown2.Name = "NumericUpDown2"
         '
         'NumericUpDown1
