@@ -183,6 +183,7 @@ Partial Public Class UDocument
         Try
             navDoc.Load(CType(optionsFile, Stream))
         Catch ex As XmlException
+            optionsFile.Close()
             Return False
         End Try
 
@@ -258,6 +259,7 @@ Partial Public Class UDocument
         Try
             navDoc.Load(CType(optionsFile, Stream))
         Catch ex As XmlException
+            optionsFile.Close()
             Exit Sub
         End Try
 
