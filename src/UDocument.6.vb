@@ -176,9 +176,9 @@ Partial Public Class UDocument
         message = My.Resources.MessageDuplicateExercises _
                   & newline & newline
 
-        For sectionCount As Integer = 0 To DocumentData.Sections.Count - 1
+        For Each dataSection As Section In DocumentData.Sections
             Dim element As Element
-            For Each element In AcquireActiveDataSection.DataElements
+            For Each element In dataSection.DataElements
                 If element.ElementType = ElementTypeEnumeration.ExerciseSet Then
                     Dim exerciseSet As ExerciseSet = CType(element, ExerciseSet)
                     ' ShowDuplicates is cleared once the set is listed. The same duplicates
@@ -443,6 +443,7 @@ Partial Public Class UDocument
             openMessage = Utilities.OpenFileStreamReadOnly(fs, filePath)
             If (openMessage <> String.Empty) Then
                 Utilities.ShowWarningMessage(My.Resources.MessageDesignGroupCannotBeOpened & " " & openMessage)
+                Return False
             End If
         End If
 
@@ -465,6 +466,7 @@ Partial Public Class UDocument
         Dim sectionIterator As XPathNodeIterator
         Dim nodeIterator As XPathNodeIterator
 
+        Try
         ' Passing True lets the search match the starting node as well as its descendants.
         sectionIterator = xmlNav.SelectDescendants("Info", "http://www.zallalor.com", True)
         sectionIterator.MoveNext()
@@ -488,6 +490,9 @@ Partial Public Class UDocument
         End If
         fs.Close()
         Return True
+        Finally
+            fs.Close()
+        End Try
     End Function
 
     Friend Sub ReadDesignGroupSection(ByVal iterator As XPathNodeIterator)
