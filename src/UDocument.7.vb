@@ -67,6 +67,9 @@ Partial Public Class UDocument
         bmpSize.Width = newWidth
         bmpSize.Height = newHeight
 
+        Dim oldImage As System.Drawing.Image = PictureBoxDocument.Image
+        Dim oldGraphics As System.Drawing.Graphics = m_myGraphics
+
         Try
             PictureBoxDocument.Image = New System.Drawing.Bitmap(bmpSize.Width, bmpSize.Height)
         Catch ex As System.ArgumentException
@@ -79,6 +82,9 @@ Partial Public Class UDocument
         PictureBoxDocument.Size = bmpSize
 
         m_myGraphics = System.Drawing.Graphics.FromImage(PictureBoxDocument.Image)
+
+        If oldGraphics IsNot Nothing Then oldGraphics.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         m_myGraphics.Clear(System.Drawing.Color.White)
 
@@ -116,7 +122,7 @@ Partial Public Class UDocument
                     ' printer's display name. A custom paper has Kind Custom, so its stored name
                     ' never matches and it falls through to the custom size below.
                     If item.Kind.ToString() = DocumentPages.PrintSettings.PaperName.Trim() Then
-                        MyPrintDocument.PrinterSettings.DefaultPageSettings.PaperSize = item
+                        MyPrintDocument.DefaultPageSettings.PaperSize = item
                         papersizefound = True
                         ' Both sides are in hundredths of an inch. When the printer's paper of
                         ' that kind has other dimensions, the flag is set and the paper is
@@ -140,12 +146,12 @@ Partial Public Class UDocument
             If papersizefound = False Then
                 ' PaperSize takes a name, then width and height in hundredths of an inch.
                 Dim paperSize As New PaperSize(DocumentPages.PrintSettings.PaperName, DocumentPages.PrintSettings.PaperWidth, DocumentPages.PrintSettings.PaperHeight)
-                MyPrintDocument.PrinterSettings.DefaultPageSettings.PaperSize = paperSize
+                MyPrintDocument.DefaultPageSettings.PaperSize = paperSize
             End If
 
             If realPageSizeSame = True Then
                 Dim paperSize As New PaperSize(DocumentPages.PrintSettings.PaperName, DocumentPages.PrintSettings.PaperWidth, DocumentPages.PrintSettings.PaperHeight)
-                MyPrintDocument.PrinterSettings.DefaultPageSettings.PaperSize = paperSize
+                MyPrintDocument.DefaultPageSettings.PaperSize = paperSize
             End If
 
             ' Margins are in hundredths of an inch; 100 is one inch.
@@ -163,7 +169,7 @@ Partial Public Class UDocument
                 ' the Letter standard.
                 Dim letterPaper As New PaperSize("Letter", DocumentPages.PrintSettings.PaperWidth, DocumentPages.PrintSettings.PaperHeight)
                 'Assign it to the default PaperSize for the Document.
-                MyPrintDocument.PrinterSettings.DefaultPageSettings.PaperSize = letterPaper
+                MyPrintDocument.DefaultPageSettings.PaperSize = letterPaper
             End If
         End If
 
@@ -241,6 +247,8 @@ Partial Public Class UDocument
                         PageSetupDialog.PageSettings.Margins = PrinterUnitConvert.Convert(PageSetupDialog.PageSettings.Margins, _
                                 PrinterUnit.HundredthsOfAMillimeter, PrinterUnit.ThousandthsOfAnInch)
                     End If
+
+                    Return Windows.Forms.DialogResult.Cancel
 
 
                 End If
