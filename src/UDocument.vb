@@ -177,6 +177,7 @@ Partial Public Class UDocument
 
         ' Add any initialization after the InitializeComponent() call.
         Zoom = FormWorkspace.AppSettings.DocumentZoom
+        _title = title
 
     End Sub
 
