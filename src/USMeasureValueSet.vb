@@ -428,20 +428,20 @@ Public Class USMeasureValueSet
                         ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "gi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
-                        Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
-                    Case "c"
                         ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
-                    Case "pt"
+                    Case "c"
                         ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
-                    Case "qt"
+                    Case "pt"
                         ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 32
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 32)
+                    Case "qt"
+                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 64
+                        Remainder = Decimal.Remainder(OriginalUnit.Value, 64)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 128
-                        Remainder = Decimal.Remainder(OriginalUnit.Value, 128)
+                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 256
+                        Remainder = Decimal.Remainder(OriginalUnit.Value, 256)
                 End Select
             Case "fl oz"
                 Select Case ConvertedUnit.Abbreviation
@@ -964,15 +964,15 @@ Public Class USMeasureValueSet
                     Case "fl oz"
                         ConvertedUnit.Value = OriginalUnit.Value / 2
                     Case "gi"
-                        ConvertedUnit.Value = OriginalUnit.Value / 4
-                    Case "c"
                         ConvertedUnit.Value = OriginalUnit.Value / 8
-                    Case "pt"
+                    Case "c"
                         ConvertedUnit.Value = OriginalUnit.Value / 16
-                    Case "qt"
+                    Case "pt"
                         ConvertedUnit.Value = OriginalUnit.Value / 32
+                    Case "qt"
+                        ConvertedUnit.Value = OriginalUnit.Value / 64
                     Case "gal"
-                        ConvertedUnit.Value = OriginalUnit.Value / 128
+                        ConvertedUnit.Value = OriginalUnit.Value / 256
                 End Select
             Case "fl oz"
                 Select Case ConvertedUnit.Abbreviation
