@@ -55,12 +55,12 @@ Public Class UndoRedo
     End Sub
 
     Public Function UndoPull() As MathResourceStudio5.DocData.DocumentData
-        RedoStack.Add(CurrentDocData)
-
         ' Returns Nothing when there is nothing to undo, so the caller keeps its own document.
         If UndoStack.Count = 0 Then
             Return Nothing
         End If
+
+        RedoStack.Add(CurrentDocData)
 
         Dim MostRecentItem As MathResourceStudio5.DocData.DocumentData = UndoStack.Item(UndoStack.Count - 1)
         ' The stored state becomes current, and only a clone is returned. The caller can edit the
@@ -77,9 +77,9 @@ Public Class UndoRedo
     ''' Requires RedoStack.Count &gt; 0, because this reads the last item with no check.
     ''' </summary>
     Public Function RedoPull() As MathResourceStudio5.DocData.DocumentData
+        Dim MostRecentItem As MathResourceStudio5.DocData.DocumentData = RedoStack.Item(RedoStack.Count - 1)
         UndoStack.Add(CurrentDocData)
 
-        Dim MostRecentItem As MathResourceStudio5.DocData.DocumentData = RedoStack.Item(RedoStack.Count - 1)
         Me.CurrentDocData = MostRecentItem
 
         Dim newDocumentData As MathResourceStudio5.DocData.DocumentData = DirectCast(MostRecentItem.Clone(), MathResourceStudio5.DocData.DocumentData)
