@@ -96,7 +96,7 @@ Public Class ProblemName
             Case "female"
                 ObjectivePronoun = "her"
                 SubjectivePronoun = "she"
-                PossessivePronoun = "her's"
+                PossessivePronoun = "hers"
             Case "male"
                 ObjectivePronoun = "him"
                 SubjectivePronoun = "he"
