@@ -429,9 +429,10 @@ Namespace WordProblems
             ' count.
             Do While startPos > -1
                 Try
-                    startPos = text.IndexOf("<obj>", startPos + 1)
+                    startPos = text.IndexOf("<obj>", startPos)
                     If startPos <> -1 Then
                         objCt += 1
+                        startPos += 1
                     End If
                 Catch ex As ArgumentOutOfRangeException
                     Exit Do
@@ -469,7 +470,8 @@ Namespace WordProblems
                 ' The placeholder becomes singular only when the phrase starts inside the stretch
                 ' and the placeholder begins less than 15 characters after it. For example, in
                 ' "has 1 red <obj>" the phrase is at 3 and the placeholder at 10, and 10 < 18.
-                If idxOne >= objStartPosNext AndAlso idxOne < objStartPos AndAlso objStartPos < idxOne + 15 Then
+                ' "one hundred <obj>" and "one thousand <obj>" stay plural.
+                If idxOne >= objStartPosNext AndAlso idxOne < objStartPos AndAlso objStartPos < idxOne + 15 AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(text.Substring(idxOne, objStartPos - idxOne), "hundred|thousand") Then
                     ' "<sng>" is the same length as "<obj>". Rebuilding the stretch therefore
                     ' leaves every later index in the text unchanged, which the loop relies on.
                     objText = text.Substring(objStartPosNext, objStartPos + 5 - objStartPosNext)
@@ -485,9 +487,9 @@ Namespace WordProblems
             text = System.Text.RegularExpressions.Regex.Replace(text, "<sng> were", "<sng> was")
             text = System.Text.RegularExpressions.Regex.Replace(text, "<sng> are", "<sng> is")
             ' These patterns match anywhere in the text, not only next to a placeholder.
-            text = System.Text.RegularExpressions.Regex.Replace(text, "one are", "one is")
-            text = System.Text.RegularExpressions.Regex.Replace(text, "one were", "one was")
-            text = System.Text.RegularExpressions.Regex.Replace(text, "are one", "is one")
+            text = System.Text.RegularExpressions.Regex.Replace(text, "(?<![-\w])one are", "one is")
+            text = System.Text.RegularExpressions.Regex.Replace(text, "(?<![-\w])one were", "one was")
+            text = System.Text.RegularExpressions.Regex.Replace(text, "are one(?! hundred| thousand)", "is one")
             text = System.Text.RegularExpressions.Regex.Replace(text, " 1 are", " 1 is")
             text = System.Text.RegularExpressions.Regex.Replace(text, " 1 were", " 1 was")
             text = System.Text.RegularExpressions.Regex.Replace(text, "are 1 ", "is 1 ")
