@@ -133,7 +133,7 @@ Public Class ProblemsSubtractionTemplateEditor
     End Sub
 
     Private Sub ButtonItemSaveAs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonItemSaveAs.Click
-        Me.SaveAs()
+        If Me.SaveAs() Then m_documentChanged = False
     End Sub
 
     Private Sub ButtonItemDeleteRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonItemDeleteRow.Click
@@ -298,6 +298,7 @@ Public Class ProblemsSubtractionTemplateEditor
 
         Me.ButtonItemSave.Enabled = False
         m_filePath = String.Empty
+        m_documentChanged = False
 
         Me.Text = "Basic Subtraction Problem Templates"
 
@@ -589,6 +590,8 @@ Public Class ProblemsSubtractionTemplateEditor
             xWriter.WriteEndDocument()
             xWriter.Flush()
 
+            Me.ButtonItemSave.Enabled = False
+
             Return True
 
         Catch xIO As System.IO.IOException
@@ -606,9 +609,6 @@ Public Class ProblemsSubtractionTemplateEditor
                 xFileStream.Close()
                 xFileStream.Dispose()
             End If
-
-            ' This runs in Finally, so Save is disabled even when the write failed.
-            Me.ButtonItemSave.Enabled = False
         End Try
 
     End Function
