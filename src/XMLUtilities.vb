@@ -261,7 +261,7 @@ Friend Module XmlUtilities
                                 ' Values starting with this marker are taken as base64
                                 ' binary-serialized fonts. Anything else goes through the text
                                 ' font format that WriteProperties produces.
-                                If propertyValue.Substring(0, 7) = "AAEAAAD" Then
+                                If propertyValue.Length > 6 AndAlso propertyValue.Substring(0, 7) = "AAEAAAD" Then
                                     propertyFont = DeserializeFontObject(propertyValue)
                                 Else
                                     propertyFont = FontUtilities.GetFontFromString(propertyValue)
@@ -933,6 +933,8 @@ Friend Module XmlUtilities
         Catch ex As Xml.XmlException
             Utilities.ShowWarningMessage("File cannot be accessed. Reason: " & ex.Message)
             Return Nothing
+        Finally
+            fs.Close()
         End Try
 
         Return xmlDoc
