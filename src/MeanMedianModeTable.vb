@@ -104,6 +104,9 @@ Public Class MeanMedianModeTable
             Rows(cellIndex).Column3Width = column3Width
             Rows(cellIndex).Column4Width = column4Width
         Next
+        If column1Width + column2Width + column3Width + column4Width > totalWidth Then
+            totalWidth = column1Width + column2Width + column3Width + column4Width
+        End If
 
 
         For i As Integer = 0 To Rows.Count - 1
