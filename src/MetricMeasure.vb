@@ -892,6 +892,8 @@ Public Class MetricMeasure
 
         For Each exercise As Exercise In itemsSorted
             Items.Add(CType(exercise.Clone, Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            CType(Items(Items.Count - 1), MetricMeasureExercise).ValueSet = ValueSets(Items.Count - 1)
         Next
     End Sub
 #End Region
@@ -1073,9 +1075,10 @@ Public Class MetricMeasure
 
     Public Overrides Function Clone() As Object
         Dim r As MetricMeasure = CType(MyBase.MemberwiseClone, MetricMeasure)
-        ' The memberwise copy would share the value set collection with this instance. It is
-        ' replaced before the base class completes the copy.
+        ' The memberwise copy would share the value set and measures collections with this
+        ' instance. They are replaced before the base class completes the copy.
         r._valueSets = CType(Me.ValueSets.Clone, TCollection(Of MetricMeasureValueSet))
+        r._measures = CType(Me.Measures.Clone, TCollection(Of MetricMeasuresCategory))
         r = CType(MyBase.Clone(r), MetricMeasure)
 
         Return r
