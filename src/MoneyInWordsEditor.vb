@@ -52,8 +52,8 @@ Public Class MoneyInWordsEditor
         End If
 
         ' The parse above succeeded, so the text is not empty here. The minus key is blocked while
-        ' typing, but the text is still checked in case a minus sign arrives another way.
-        If TextBox1.Text.Trim.Substring(0, 1) = "-" Then
+        ' typing, but the parsed value is still checked in case a minus sign arrives another way.
+        If usersNumber < 0 Then
             MsgBox("Value cannot be negative.", MsgBoxStyle.Exclamation, Application.ProductName)
             TextBox1.SelectionStart = 0
             TextBox1.SelectionLength = 0
