@@ -1,5 +1,6 @@
 Imports System.Xml
 Imports System.Xml.XPath
+Imports System.Globalization
 Imports ZallaLor.MathResourceStudio5.MyMath
 Imports ZallaLor.MathResourceStudio5.Enumerations
 Imports ZallaLor.MathResourceStudio5.MyCollections
@@ -467,9 +468,9 @@ Public Class MultiplicationBoxValuesTable
             If Not writer Is Nothing Then
 
                 writer.WriteStartElement("cell")
-                ' Implicit conversion to string uses the current culture, as does reading back, so
-                ' the decimal separator must match between save and load.
-                writer.WriteAttributeString("value", Me.Value)
+                ' The value is written with the invariant culture so it reads back the same under
+                ' any culture.
+                writer.WriteAttributeString("value", Me.Value.ToString(CultureInfo.InvariantCulture))
                 writer.WriteAttributeString("answer", Me.Answer)
                 writer.WriteEndElement()
 
@@ -489,7 +490,14 @@ Public Class MultiplicationBoxValuesTable
                 ' Attributes are read by position, first Value and then Answer, which matches the
                 ' order WriteXml uses.
                 myIterator.Current.MoveToFirstAttribute()
-                Me.Value = myIterator.Current.Value
+                ' Files saved before used the current culture, which is tried when the
+                ' invariant form does not parse.
+                Dim parsedValue As Decimal
+                If Decimal.TryParse(myIterator.Current.Value, NumberStyles.Float, CultureInfo.InvariantCulture, parsedValue) Then
+                    Me.Value = parsedValue
+                Else
+                    Me.Value = myIterator.Current.Value
+                End If
                 myIterator.Current.MoveToNextAttribute()
                 Me.Answer = myIterator.Current.Value
 
