@@ -156,7 +156,7 @@ Public Class NumberPatternsExercise
 
         Dim result As DialogResult = editor.ShowDialog()
         If result = Windows.Forms.DialogResult.OK Then
-            If editor.TextBox1.Text <> String.Empty Then
+            If editor.TextBox1.Text.Trim() <> String.Empty Then
                 ValueSet.Pattern = editor.TextBox1.Text.Trim()
                 ValueSet.Solution = editor.TextBox2.Text.Trim()
                 Return True
