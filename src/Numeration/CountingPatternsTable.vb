@@ -377,6 +377,17 @@ Public Class CountingPatternsTable
             cells.Add(CType(cell.Clone(), Cell))
         Next
         iClone._cells = cells
+        ' Rows and columns share the cells of _cells, as after Build.
+        For Each row As Row In rows
+            row.Cells.Clear()
+        Next
+        For Each column As Column In columns
+            column.Cells.Clear()
+        Next
+        For Each cell As Cell In cells
+            rows(cell.RowIndex).Cells.Add(cell)
+            columns(cell.ColumnIndex).Cells.Add(cell)
+        Next
         Return iClone
     End Function
 #End Region
