@@ -320,6 +320,7 @@ Public Class ShoppingTemplateEditor
 
         'disable the save button
         ButtonItemSave.Enabled = False 'no changes
+        m_documentChanged = False
 
         'update the windows title bar
         m_filePath = String.Empty
@@ -537,6 +538,7 @@ Public Class ShoppingTemplateEditor
 
         'save the document
         If SaveCollection(m_filePath) = True Then
+            m_documentChanged = False
             'update the windows title bar
             Me.Text = "Shopping Problem Templates: " & m_filePath
 
@@ -590,6 +592,7 @@ Public Class ShoppingTemplateEditor
 
             writer.WriteEndDocument()
             writer.Flush()
+            ButtonItemSave.Enabled = False
             Return True
         Catch ex As IOException
             Utilities.ShowWarningMessage("File could not be saved. Reason: " & ex.Message)
@@ -607,7 +610,6 @@ Public Class ShoppingTemplateEditor
                 fs.Close()
                 fs.Dispose()
             End If
-            ButtonItemSave.Enabled = False
         End Try
     End Function
 
