@@ -203,9 +203,9 @@ Public Class RootsExercise
         End With
         ' Cancelling leaves the value set untouched and returns False.
         If result = Windows.Forms.DialogResult.OK Then
-            ' Only the root box is checked for empty input. A non-numeric entry in either box
-            ' makes CInt throw.
-            If form.TextBox1.Text <> String.Empty Then
+            ' The editor lets OK through only when both boxes parse. A pasted root below 1 or
+            ' negative number would make CalculateSolution throw, so the value set is then kept.
+            If form.TextBox1.Text <> String.Empty AndAlso CInt(form.TextBox1.Text) > 0 AndAlso CInt(form.TextBox2.Text) >= 0 Then
                 _valueSet.Root = CInt(form.TextBox1.Text)
                 _valueSet.NumericValue = CInt(form.TextBox2.Text)
                 _valueSet.CalculateSolution()
