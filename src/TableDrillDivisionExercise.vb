@@ -131,8 +131,7 @@ Public Class TableDrillDivisionExercise
     End Function
 
     ''' <summary>
-    ''' FlexTable, hints and the exercise number get their own copies. MyValuesTable is still shared
-    ''' with the original.
+    ''' FlexTable, values table, hints and the exercise number get their own copies.
     ''' </summary>
     Public Overrides Function Clone() As Object
         ' Do a shallow copy first
@@ -140,6 +139,7 @@ Public Class TableDrillDivisionExercise
         ' Now do a deep copy
         copy.MyFlexTable = CType(MyFlexTable.Clone, ZallaLor.MathResourceStudio5.Components.FlexTable)
         copy.MyHintsCollection = CType(MyHintsCollection.Clone, ZallaLor.MathResourceStudio5.MySystem.Hints)
+        copy.MyValuesTable = CType(MyValuesTable.Clone, ValuesTable)
         copy.ExerciseNumber = CType(ExerciseNumber.Clone, ZallaLor.MathResourceStudio5.Components.XLabel)
         Return copy
     End Function
