@@ -107,6 +107,7 @@ Public Class TableDrillMultiplicationExercise
         ' Deep clones.
         Item.MyFlexTable = CType(MyFlexTable.Clone, Components.FlexTable)
         Item.MyHintsCollection = CType(MyHintsCollection.Clone, MySystem.Hints)
+        Item.MyValuesTable = CType(MyValuesTable.Clone, MyMath.ValuesTable)
         Item.ExerciseNumber = CType(ExerciseNumber.Clone, XLabel)
 
         Return Item
