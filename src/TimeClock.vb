@@ -174,7 +174,10 @@ Public Class AnalogClock
     Public Sub Refresh()
 
         ' Face indexes outside 0 to 3 fall back to the standard face. A new metafile is loaded
-        ' on every call.
+        ' on every call, and the previous one is disposed first.
+        If _clockFaceImage IsNot Nothing Then
+            _clockFaceImage.Dispose()
+        End If
         Select Case ClockFace
             Case 0
                 ClockFaceImage = Utilities.GetMetaImageFromAssembly("clockstandard.wmf")
@@ -321,7 +324,7 @@ Public Class AnalogClock
         Dim textWidth As Integer = CInt(Utilities.GetStringWidth(Me.AmPM, Me.Font) * zoom)
         Dim textHeight As Integer = CInt(Utilities.GetStringHeight(Me.AmPM, Me.Font, textWidth) * zoom)
         ' Centres the text horizontally on the clock.
-        Dim textLeft As Integer = CInt((Me.Left + (Me.Diameter \ 2) - (textWidth \ 2)) * zoom - offsetLeft)
+        Dim textLeft As Integer = CInt((Me.Left + (Me.Diameter \ 2)) * zoom - (textWidth \ 2) - offsetLeft)
         ' Places the text top at 60% of the diameter, in the lower half of the face. With Top
         ' 0 and Diameter 160 that is 96 at zoom 1.
         Dim textTop As Integer = CInt((Me.Top + (Me.Diameter * 0.6)) * zoom - offsetTop)
