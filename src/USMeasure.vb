@@ -599,6 +599,9 @@ Public Class USMeasure
 		Dim remainder As Decimal
 		Dim dif As Decimal
 
+		' A category with one checked unit pairs that unit with itself; every value converts exactly.
+		If firstUnit = secondUnit Then Return value
+
 		' Matching uses abbreviations only, so a shared abbreviation such as pt uses the same
 		' factors in every category. When firstUnit matches but secondUnit has no case, dif stays
 		' at its default of 0.
@@ -1515,6 +1518,8 @@ Public Class USMeasure
 		Next
 		For Each item In itms
 			Me.Items.Add(CType(item.Clone, Exercise))
+			' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+			CType(Me.Items(Me.Items.Count - 1), USMeasureExercise).ValueSet = Me.ValueSets(Me.Items.Count - 1)
 		Next
 
 	End Sub
@@ -1680,12 +1685,13 @@ Public Class USMeasure
 		End Using
 	End Function
 	''' <summary>
-	''' ValueSets is cloned separately, so the copy does not share the value set list that
+	''' ValueSets and Measures are cloned separately, so the copy does not share the lists that
 	''' MemberwiseClone would otherwise share.
 	''' </summary>
 	Public Overrides Function Clone() As Object
 		Dim es As USMeasure = CType(Me.MemberwiseClone, USMeasure)
 		es._valueSets = CType(Me.ValueSets.Clone, TCollection(Of USMeasureValueSet))
+		es._measures = CType(Me.Measures.Clone, TCollection(Of MeasuresCategory))
 
 		Return DirectCast(Me.Clone(es), USMeasure)
 	End Function
