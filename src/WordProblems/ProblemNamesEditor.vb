@@ -264,6 +264,7 @@ Public Class ProblemNamesEditor
         m_blockGridEvents = True
         DataGridViewX1.Rows.Clear()
         ButtonItemSave.Enabled = False
+        m_documentChanged = False
         m_filePath = String.Empty
         Me.Text = "Problem Names"
         m_blockGridEvents = False
@@ -300,12 +301,13 @@ Public Class ProblemNamesEditor
         m_blockGridEvents = True
 
         ' A null result means the load failed. If the user declines the defaults, the grid keeps
-        ' its previous rows and file path.
-        _problemNames = ProblemUtilities.LoadNames(filePath)
+        ' its previous rows, list and file path.
+        Dim loadedNames As MyCollections.TCollection(Of ProblemName) = ProblemUtilities.LoadNames(filePath)
 
-        If _problemNames Is Nothing Then 'something bad happened
+        If loadedNames Is Nothing Then 'something bad happened
             FileCannotBeOpened()
         Else
+            _problemNames = loadedNames
             CollectionToGrid()
             m_documentChanged = False
             ButtonItemSave.Enabled = False
@@ -406,6 +408,7 @@ Public Class ProblemNamesEditor
         Utilities.PauseForEvents(100)
 
         If (SaveCollection(m_filePath) = True) Then
+            m_documentChanged = False
             Me.Text = "Problem Names:  " + m_filePath
             ' Only Save As records the path in the settings directly. OK records it as well.
             FormWorkspace.AppSettings.ProblemNamesFilePath = m_filePath
@@ -456,6 +459,7 @@ Public Class ProblemNamesEditor
                 .WriteEndDocument()
                 .Flush()
             End With
+            ButtonItemSave.Enabled = False
             Return True
         Catch ex As IOException
             Utilities.ShowWarningMessage("File could not be saved. Reason: " & ex.Message)
@@ -475,9 +479,6 @@ Public Class ProblemNamesEditor
                 fileWrite.Close()
                 fileWrite.Dispose()
             End If
-            ' This runs on every exit, including failure, so Save stays disabled until the next
-            ' grid change.
-            ButtonItemSave.Enabled = False
         End Try
     End Function
 
