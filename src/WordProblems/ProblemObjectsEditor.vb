@@ -152,6 +152,7 @@ Public Class ProblemObjectsEditor
         m_blockGridEvents = True
 
         Me.DataGridViewX1.Rows.Clear()
+        m_documentChanged = False
         Me.ButtonItemSave.Enabled = False
         m_filePath = String.Empty
         Me.Text = "Problem Objects"
@@ -377,6 +378,7 @@ Public Class ProblemObjectsEditor
             Me.Text = "Problem Objects:  " & m_filePath
             ' A successful Save As records the path at once, without waiting for OK.
             FormWorkspace.AppSettings.ProblemObjectsFilePath = m_filePath
+            m_documentChanged = False
             Return True
         Else
         End If
@@ -429,6 +431,8 @@ Public Class ProblemObjectsEditor
             xtw.WriteEndDocument()
             xtw.Flush()
 
+            Me.ButtonItemSave.Enabled = False
+
             Return True
 
         Catch ex As IO.IOException
@@ -449,8 +453,6 @@ Public Class ProblemObjectsEditor
                 filestr.Close()
                 filestr.Dispose()
             End If
-
-            Me.ButtonItemSave.Enabled = False
 
         End Try
 
