@@ -237,6 +237,7 @@ Public Class ProblemsAdditionTemplateEditor
         m_blockGridEvents = True
         Me.DataGridViewX1.Rows.Clear()
         Me.ButtonItemSave.Enabled = False
+        m_documentChanged = False
         ' An empty path makes the next Save go through SaveAs.
         m_filePath = String.Empty
         Me.Text = "Basic Addition Problem Templates"
@@ -417,6 +418,7 @@ Public Class ProblemsAdditionTemplateEditor
         If SaveCollection(m_filePath) Then
             Me.Text = "Basic Addition Problem Templates: " & m_filePath
             FormWorkspace.AppSettings.TemplatesAdditionFilePath = m_filePath
+            m_documentChanged = False
             Return True
         End If
 
@@ -462,6 +464,7 @@ Public Class ProblemsAdditionTemplateEditor
             w.WriteEndElement()
             w.WriteEndDocument()
             w.Flush()
+            Me.ButtonItemSave.Enabled = False
             Return True
         Catch ex As IOException
             Utilities.ShowWarningMessage("File could not be saved. Reason: " & ex.Message)
@@ -478,8 +481,6 @@ Public Class ProblemsAdditionTemplateEditor
                 fs.Close()
                 fs.Dispose()
             End If
-            ' Runs whether or not the write succeeded.
-            Me.ButtonItemSave.Enabled = False
         End Try
 
     End Function
