@@ -100,9 +100,8 @@ Public Class TableDrillAdditionExercise
     ''' <returns>TableDrillAdditionExercise Object</returns>
     ''' <remarks></remarks>
     Public Overrides Function Clone() As Object
-        ' MemberwiseClone copies the MyValuesTable reference, so the clone and this exercise share
-        ' one ValuesTable.
         Dim myClone As TableDrillAdditionExercise = CType(Me.MemberwiseClone, TableDrillAdditionExercise)
+        myClone.MyValuesTable = CType(Me.MyValuesTable.Clone, MyMath.ValuesTable)
         myClone.MyFlexTable = CType(Me.MyFlexTable.Clone, Components.FlexTable)
         myClone.MyHintsCollection = CType(Me.MyHintsCollection.Clone, MySystem.Hints)
         myClone.ExerciseNumber = CType(Me.ExerciseNumber.Clone, Components.XLabel)
