@@ -74,13 +74,13 @@ Public Class TableDrillSubtractionExercise
         End Using
     End Function
     ''' <summary>
-    ''' Only the flex table, hints and exercise number are copied. MyValuesTable is shared with the
-    ''' original.
+    ''' The flex table, values table, hints and exercise number are copied.
     ''' </summary>
     Public Overloads Overrides Function Clone() As Object
         Dim obj As TableDrillSubtractionExercise = DirectCast(Me.MemberwiseClone, TableDrillSubtractionExercise)
         obj.MyFlexTable = DirectCast(Me.MyFlexTable.Clone, Components.FlexTable)
         obj.MyHintsCollection = DirectCast(Me.MyHintsCollection.Clone, MySystem.Hints)
+        obj.MyValuesTable = DirectCast(Me.MyValuesTable.Clone, MyMath.ValuesTable)
         obj.ExerciseNumber = DirectCast(Me.ExerciseNumber.Clone, Components.XLabel)
         Return obj
     End Function
