@@ -425,6 +425,15 @@ Public Class Roots
         For Each exerciseItem In exerciseCollection
             Me.Items.Add(CType(exerciseItem.Clone(), Exercise))
         Next
+
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For i = 0 To Me.Items.Count - 1
+            CType(Me.Items.Item(i), Exercise).ExerciseIndex = CType(exerciseCollection.Item(i), Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
     End Sub
 
     Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
