@@ -402,6 +402,8 @@ Namespace Fractions
             Next
             For Each item As Exercise In nE
                 Me.Items.Add(CType(item.Clone(), Exercise))
+                ' Point the copy back at its reordered value set, so updates through ValueSets reach it.
+                CType(Me.Items(Me.Items.Count - 1), MixedToImproperExercise).ValueSet = ValueSets(Me.Items.Count - 1)
             Next
         End Sub
 

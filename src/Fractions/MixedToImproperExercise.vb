@@ -39,6 +39,18 @@ Public Class MixedToImproperExercise
         End Set
     End Property
 
+    ''' <summary>
+    ''' Lets the set point a shuffled copy back at its value set. MixedNumber is left as it is.
+    ''' </summary>
+    Friend Property ValueSet() As MixedToImproperValueSet
+        Get
+            Return _valueSet
+        End Get
+        Set(ByVal value As MixedToImproperValueSet)
+            _valueSet = value
+        End Set
+    End Property
+
 #End Region
 
     Public Sub New()
