@@ -511,6 +511,15 @@ Public Class PreAlgebraEquations1Side
             Items.Add(CType(shuffledItem.Clone, Exercise))
         Next
 
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For k As Integer = 0 To Items.Count - 1
+            CType(Items.Item(k), Exercise).ExerciseIndex = CType(newItems.Item(k), Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
+
     End Sub
 
     ''' <summary>
