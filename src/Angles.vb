@@ -391,6 +391,15 @@ Public Class Angles
 			Me.Items.Add(DirectCast(e.Clone, Items.Exercise))
 		Next
 
+		' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+		' Each keeps its old index, the key of its own answer bank entry.
+		Me.CreateExercises()
+		For e As Integer = 0 To Me.Items.Count - 1
+			DirectCast(Me.Items(e), Items.Exercise).ExerciseIndex = DirectCast(itemsh(e), Items.Exercise).ExerciseIndex
+		Next
+		Me.CreateStructure()
+		Me.RefreshStructure()
+
 	End Sub
 
 	''' <summary>
