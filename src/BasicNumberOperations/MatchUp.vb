@@ -545,6 +545,15 @@ Public Class MatchUp
 			Items.Add(CType(currentExercise.Clone, Exercise))
 		Next
 
+		' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+		' Each keeps its old index, the key of its own answer bank entry.
+		CreateExercises()
+		For i As Integer = 0 To Items.Count - 1
+			CType(Items(i), Exercise).ExerciseIndex = CType(exerciseCollection(i), Exercise).ExerciseIndex
+		Next
+		CreateStructure()
+		RefreshStructure()
+
 	End Sub
 
 	Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) _
