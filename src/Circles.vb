@@ -525,6 +525,15 @@ Public Class Circles
             Me.Items.Add(CType(exercise.Clone, Items.Exercise))
         Next
 
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        Me.CreateExercises()
+        For i As Int32 = 0 To Me.Items.Count - 1
+            CType(Me.Items(i), Items.Exercise).ExerciseIndex = CType(tempExercises(i), Items.Exercise).ExerciseIndex
+        Next
+        Me.CreateStructure()
+        Me.RefreshStructure()
+
     End Sub
 
 #End Region
