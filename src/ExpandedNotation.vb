@@ -563,6 +563,8 @@ Public Class ExpandedNotation
 
         For Each tempExercise In tempExercises
             Me.Items.Add(CType(tempExercise.Clone, Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            CType(Me.Items(Me.Items.Count - 1), ExpandedNotationExercise).ValueSet = Me.ValueSets(Me.Items.Count - 1)
         Next
     End Sub
 
