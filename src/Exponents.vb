@@ -383,6 +383,15 @@ Public Class Exponents
             Me.Items.Add(CType(objExercise.Clone, Items.Exercise))
         Next
 
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For i = 0 To Me.Items.Count - 1
+            CType(Me.Items(i), Items.Exercise).ExerciseIndex = CType(shuffledItems(i), Items.Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
+
     End Sub
 
     ''' <summary>
