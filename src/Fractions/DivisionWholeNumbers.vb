@@ -330,6 +330,15 @@ Namespace Fractions
 			For Each ex As Items.Exercise In newEList
 				Me.Items.Add(CType(ex.Clone(), Items.Exercise))
 			Next
+
+			' Exercises are rebuilt from the shuffled value sets so that each exercise shares its value
+			' set. Each keeps its old index, the key of its own answer bank entry.
+			CreateExercises()
+			For i As Integer = 0 To Me.Items.Count - 1
+				CType(Me.Items.Item(i), Items.Exercise).ExerciseIndex = CType(newEList.Item(i), Items.Exercise).ExerciseIndex
+			Next
+			CreateStructure()
+			RefreshStructure()
 		End Sub
 
 		Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
