@@ -277,6 +277,8 @@ Namespace Fractions
             Next exercise
             For Each item As Exercise In newItems
                 Items.Add(CType(item.Clone, Exercise))
+                ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+                CType(Items(Items.Count - 1), EquivalentFractionsExercise).ValueSet = ValueSets(Items.Count - 1)
             Next item
         End Sub
 
