@@ -399,6 +399,8 @@ Public Class FractionGrids
 
         For Each ex As Exercise In newExercises
             Me.Items.Add(CType(ex.Clone, Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            CType(Me.Items(Me.Items.Count - 1), FractionGridsExercise).ValueSet = ValueSets(Me.Items.Count - 1)
         Next
 
     End Sub
