@@ -347,6 +347,8 @@ Namespace Fractions
 
             For Each ex As Exercise In allExercises
                 Items.Add(CType(ex.Clone, Exercise))
+                ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+                CType(Items(Items.Count - 1), FractionRectanglesExercise).ValueSet = ValueSets(Items.Count - 1)
             Next
 
         End Sub
