@@ -387,6 +387,8 @@ Public Class FractionsDecimals
         Next
         For Each ex As Exercise In c
             Me.Items.Add(DirectCast(ex.Clone, Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            DirectCast(Me.Items(Me.Items.Count - 1), FractionsDecimalsExercise).ValueSet = Me.ValueSets(Me.Items.Count - 1)
         Next
     End Sub
 #End Region
