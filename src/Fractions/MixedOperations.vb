@@ -628,6 +628,8 @@ Namespace Fractions
 
             For Each exercise In exercises
                 Me.Items.Add(DirectCast(exercise.Clone, Items.Exercise))
+                ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+                DirectCast(Me.Items(Me.Items.Count - 1), MixedOperationsExercise).ValueSet = Me.ValueSets(Me.Items.Count - 1)
             Next
 
         End Sub
