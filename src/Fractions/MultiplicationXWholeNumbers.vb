@@ -636,6 +636,8 @@ Public Class MultiplicationXWholeNumbers
 
         For Each item1 As Exercise In newItems
             Items.Add(CType(item1.Clone(), Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            CType(Items(Items.Count - 1), MultiplicationXWholeNumbersExercise).ValueSet = ValueSets(Items.Count - 1)
         Next
 
     End Sub
