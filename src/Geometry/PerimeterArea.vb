@@ -674,6 +674,15 @@ Public Class PerimeterArea : Inherits DocData.ExerciseSet
             Items.Add(CType(Item.Clone, Items.Exercise))
         Next
 
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For ItemCount As Integer = 0 To Items.Count - 1
+            CType(Items(ItemCount), Items.Exercise).ExerciseIndex = CType(TempItems(ItemCount), Items.Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
+
     End Sub
 
 #Region "Loading / Saving"
