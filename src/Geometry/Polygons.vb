@@ -451,6 +451,8 @@ Namespace Geometry
 
             For Each currentExercise As Exercise In exerciseClones
                 Items.Add(CType(currentExercise.Clone(), Exercise))
+                ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+                CType(Items(Items.Count - 1), PolygonsExercise).ValueSet = ValueSets(Items.Count - 1)
             Next currentExercise
 
         End Sub
