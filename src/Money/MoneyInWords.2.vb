@@ -291,6 +291,8 @@ Partial Public Class MoneyInWords
 
         For Each item As Items.Exercise In ShuffledItems
             Me.Items.Add(DirectCast(item.Clone, Items.Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            DirectCast(Me.Items(Me.Items.Count - 1), MoneyInWordsExercise).ValueSet = Me.ValueSets(Me.Items.Count - 1)
         Next
     End Sub  ' Sub: Shuffle
 
