@@ -419,6 +419,15 @@ Public Class PercentBasic
         For Each C As Items.Exercise In ScrambledItems
             Me.Items.Add(CType(C.Clone, Items.Exercise))
         Next
+
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        Me.CreateExercises()
+        For X As Integer = 0 To Me.Items.Count - 1
+            CType(Me.Items.Item(X), Items.Exercise).ExerciseIndex = CType(ScrambledItems.Item(X), Items.Exercise).ExerciseIndex
+        Next
+        Me.CreateStructure()
+        Me.RefreshStructure()
     End Sub
 
     Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
