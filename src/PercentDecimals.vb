@@ -400,6 +400,8 @@ Public Class PercentDecimals
 
         For Each item As Exercise In newItems
             Items.Add(CType(item.Clone, Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            CType(Items(Items.Count - 1), PercentDecimalsExercise).ValueSet = ValueSets(Items.Count - 1)
         Next
 
     End Sub
