@@ -381,6 +381,8 @@ Public Class PlaceValue : Inherits ExerciseSet
         Next 'vs
         For Each itm As Exercise In itemCollection
             Items.Add(DirectCast(itm.Clone(), Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            DirectCast(Items(Items.Count - 1), PlaceValueExercise).ValueSet = ValueSets(Items.Count - 1)
         Next 'itm
     End Sub
 
