@@ -348,6 +348,15 @@ Public Class QuickFacts
         For Each item As Items.Item In tempItems
             Items.Add(CType(CType(item, Exercise).Clone(), Exercise))
         Next
+
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For i As Integer = 0 To Items.Count - 1
+            CType(Items(i), Exercise).ExerciseIndex = CType(tempItems(i), Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
     End Sub
 
 #End Region
