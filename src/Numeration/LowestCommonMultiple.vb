@@ -456,6 +456,15 @@ Public Class LowestCommonMultiple
         For Each exercise As Exercise In shuffledItems
             Me.Items.Add(CType(exercise.Clone(), Exercise))
         Next
+
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For count As Integer = 0 To Me.Items.Count - 1
+            CType(Me.Items(count), Exercise).ExerciseIndex = CType(shuffledItems(count), Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
     End Sub
 #End Region
 
