@@ -456,6 +456,15 @@ Namespace Numeration
         Items.Add(CType(currentExercise.Clone(), Exercise))
       Next
 
+      ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+      ' Each keeps its old index, the key of its own answer bank entry.
+      CreateExercises()
+      For i = 0 To Items.Count - 1
+        CType(Items(i), Exercise).ExerciseIndex = CType(clonedExercises(i), Exercise).ExerciseIndex
+      Next
+      CreateStructure()
+      RefreshStructure()
+
     End Sub
 
 #End Region
