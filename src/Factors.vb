@@ -297,6 +297,14 @@ Public Class Factors
         For Each ex As Items.Exercise In newItemsList
             Me.Items.Add(CType(ex.Clone, Items.Exercise))
         Next
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        Me.CreateExercises()
+        For i As Integer = 0 To Me.Items.Count - 1
+            CType(Me.Items.Item(i), Items.Exercise).ExerciseIndex = CType(newItemsList.Item(i), Items.Exercise).ExerciseIndex
+        Next
+        Me.CreateStructure()
+        Me.RefreshStructure()
     End Sub
 #End Region
 #Region " Read and Write "
