@@ -274,6 +274,14 @@ Public Class PrimeNumbers
         For Each exercise As Exercise In shuffledExercises
             Items.Add(DirectCast(exercise.Clone, Exercise))
         Next
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        CreateExercises()
+        For I As Integer = 0 To Items.Count - 1
+            DirectCast(Items(I), Exercise).ExerciseIndex = DirectCast(shuffledExercises(I), Exercise).ExerciseIndex
+        Next
+        CreateStructure()
+        RefreshStructure()
     End Sub
 #End Region
 #Region " Read/Write Section "
