@@ -678,6 +678,8 @@ Public Class NumberPatterns
 
         For Each shuffledExercise As Exercise In shuffledExerciseCollection
             Items.Add(CType(shuffledExercise.Clone, Exercise))
+            ' Point the copy back at its reordered value set, so edits and updates reach ValueSets.
+            CType(Items(Items.Count - 1), NumberPatternsExercise).ValueSet = ValueSets(Items.Count - 1)
         Next shuffledExercise
     End Sub
 
