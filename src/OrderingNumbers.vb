@@ -375,6 +375,14 @@ Public Class OrderingNumbers
         For Each exercise As Items.Exercise In scrambledItems
             Me.Items.Add(CType(exercise.Clone, Items.Exercise))
         Next
+        ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
+        ' Each keeps its old index, the key of its own answer bank entry.
+        Me.CreateExercises()
+        For i As Integer = 0 To Me.Items.Count - 1
+            CType(Me.Items(i), Items.Exercise).ExerciseIndex = CType(scrambledItems(i), Items.Exercise).ExerciseIndex
+        Next
+        Me.CreateStructure()
+        Me.RefreshStructure()
     End Sub
     Public Overrides Function WriteElement(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
         If writer Is Nothing Then Throw New System.ArgumentNullException("writer")
