@@ -323,8 +323,9 @@ Public Class AnswerBank
         Next
     End Sub
     ''' <summary>
-    ''' Refreshes the answer text in place without changing the order. Items whose index is out of
-    ''' range keep their old answer.
+    ''' Refreshes the answer text in place without changing the order. Each item takes the answer
+    ''' of the exercise with its ExerciseIndex, which after a shuffle is not its position; items
+    ''' with no such exercise keep their old answer.
     ''' </summary>
     Public Sub UpdateValues(ByVal exercises As Items.ItemCollection, ByVal isOrderable As Boolean)
         If exercises Is Nothing Then
@@ -338,11 +339,9 @@ Public Class AnswerBank
 
         For Each bankItem In Items
             i = i + 1
-            If bankItem.ExerciseIndex < exercises.Count Then
-                exercise = TryCast(exercises.Item(bankItem.ExerciseIndex), Items.Exercise)
-                If exercise IsNot Nothing Then
-                    bankItem.ChangeAnswer(exercise.AcquireFormattedSolution())
-                End If
+            exercise = exercises.OfType(Of Items.Exercise).FirstOrDefault(Function(x) x.ExerciseIndex = bankItem.ExerciseIndex)
+            If exercise IsNot Nothing Then
+                bankItem.ChangeAnswer(exercise.AcquireFormattedSolution())
             End If
         Next
     End Sub
@@ -616,11 +615,13 @@ Public Class AnswerBank
         iterator = Nothing
     End Sub
     ''' <summary>
-    ''' MemberwiseClone shares the Border, Padding and Font objects with the original. Only the item
-    ''' collection is replaced by clones of each item.
+    ''' MemberwiseClone shares the Font object with the original. Border, Padding and the item
+    ''' collection are replaced by clones.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
         Dim tempABank As AnswerBank = CType(MemberwiseClone(), AnswerBank)
+        If _border IsNot Nothing Then tempABank._border = CType(_border.Clone, Properties.Common.BorderProperties)
+        If _padding IsNot Nothing Then tempABank._padding = CType(_padding.Clone, Properties.Common.PaddingProperties)
         Dim itemCollection As Items.ItemCollection = New Items.ItemCollection()
         Dim tempItem As Items.AnswerBankItem
 
