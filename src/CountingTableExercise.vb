@@ -116,9 +116,9 @@ Public Class CountingTableExercise
 
     Public Overrides Function Clone() As Object
 
-        ' MyValuesTable is not cloned here, unlike the three fields below.
         Dim ob As CountingTableExercise = CType(MemberwiseClone(), CountingTableExercise)
         ob.MyFlexTable = CType(MyFlexTable.Clone(), Components.FlexTable)
+        ob.MyValuesTable = CType(MyValuesTable.Clone(), MyMath.ValuesTable)
         ob.MyHintsCollection = CType(MyHintsCollection.Clone(), MySystem.Hints)
         ob.ExerciseNumber = CType(ExerciseNumber.Clone(), Components.XLabel)
 
