@@ -178,9 +178,9 @@ Public Class TableDrillAdditionEditor
     Private Sub MyTextBox_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim hintTextBox As TableDrillTextBox = DirectCast(sender, TableDrillTextBox)
         Dim number As Integer
-        ' Text that is not an Integer is reset to 0 before the sums are recalculated, because
-        ' CalculateAnswers converts every header text with CInt.
-        If Not Integer.TryParse(hintTextBox.Text, number) Then hintTextBox.Text = CStr(0)
+        ' Outside cell 0, which keeps its sign, text that is not an Integer is reset to 0 before
+        ' the sums are recalculated, because CalculateAnswers converts every header text with CInt.
+        If hintTextBox IsNot tblLayout.Controls(0) AndAlso Not Integer.TryParse(hintTextBox.Text, number) Then hintTextBox.Text = CStr(0)
         CalculateAnswers()
     End Sub
 
