@@ -203,7 +203,11 @@ Public Class CountingPatternsValueSet
         ' Values and Hints are replaced with their own clones instead of the shared references
         ' that MemberwiseClone leaves.
         Dim iClone As CountingPatternsValueSet = CType(MemberwiseClone(), CountingPatternsValueSet)
-        iClone.Values = CType(Values.Clone(), MyCollections.TCollection(Of Integer))
+        ' TCollection.Clone keeps only ICloneable items, so the Integers are copied one by one.
+        iClone.Values = New MyCollections.TCollection(Of Integer)
+        For Each value As Integer In Values
+            iClone.Values.Add(value)
+        Next
         iClone.Hints = CType(Hints.Clone(), MySystem.Hints)
         Return iClone
     End Function
