@@ -59,7 +59,7 @@ Public Class USMeasureEditor
             TextBox1.SelectionLength = 0
             TextBox1.Focus()
             Return False
-        ElseIf TextBox1.Text.Trim.Substring(0, 1) = "-" Then
+        ElseIf val < 0 Then
             MsgBox("Value cannot be negative.", MsgBoxStyle.Exclamation, Application.ProductName)
             TextBox1.SelectionStart = 0
             TextBox1.SelectionLength = 0
