@@ -47,10 +47,8 @@ Public Class ExpandedNotationEditor
             Return False
         End If
 
-        Dim firstDigit As String = Me.TextBox1.Text.Trim.Substring(0, 1)
-
-        'Negative values are not allowed
-        If (firstDigit = "-") Then
+        'Negative values are not allowed; the parsed value is checked, as a pasted sign may trail
+        If number < 0 Then
             MsgBox("Value cannot be negative.", MsgBoxStyle.Exclamation, Application.ProductName)
             Me.TextBox1.SelectionStart = 0
             Me.TextBox1.SelectionLength = 0
