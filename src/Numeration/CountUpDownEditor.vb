@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 
 Namespace Numeration
 ''' <summary>
-''' Dialog for whole-number edits; only TextBox1 is parsed when OK closes it.
+''' Dialog for whole-number edits; TextBox1 and TextBox2 are parsed when OK closes it.
 ''' </summary>
 Public Class CountUpDownEditor
 
@@ -45,6 +45,12 @@ Public Class CountUpDownEditor
             TextBox1.SelectionStart = 0
             TextBox1.SelectionLength = 0
             TextBox1.Focus()
+            Return False
+        ElseIf Integer.TryParse(TextBox2.Text.Trim, i) = False Then
+            MsgBox("Not a valid number.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, Application.ProductName)
+            TextBox2.SelectionStart = 0
+            TextBox2.SelectionLength = 0
+            TextBox2.Focus()
             Return False
         Else
             Return True
