@@ -340,10 +340,9 @@ Public Class AdditionBoxValuesTable
         Public Function WriteXml(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter
             If writer IsNot Nothing Then
                 writer.WriteStartElement("cell")
-                ' CStr and CDec use the current culture, so decimal values round-trip only where
-                ' the decimal separator is the same. CStr on a Boolean gives True or False, which
-                ' CBool reads back.
-                writer.WriteAttributeString("value", CStr(Me.Value))
+                ' The value is written with the invariant culture so it reads back the same under
+                ' any culture. CStr on a Boolean gives True or False, which CBool reads back.
+                writer.WriteAttributeString("value", Me.Value.ToString(Globalization.CultureInfo.InvariantCulture))
                 writer.WriteAttributeString("answer", CStr(Me.Answer))
                 writer.WriteEndElement()
             End If
@@ -355,7 +354,11 @@ Public Class AdditionBoxValuesTable
                 ' Attributes are read by position, value then answer, so their order must match
                 ' WriteXml.
                 iteratorCurrent.Current.MoveToFirstAttribute()
-                Me.Value = CDec(iteratorCurrent.Current.Value)
+                ' Files saved before used the current culture, which is tried when the invariant
+                ' form does not parse.
+                If Not Decimal.TryParse(iteratorCurrent.Current.Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Me.Value) Then
+                    Me.Value = CDec(iteratorCurrent.Current.Value)
+                End If
                 iteratorCurrent.Current.MoveToNextAttribute()
                 Me.Answer = CBool(iteratorCurrent.Current.Value)
                 iteratorCurrent.Current.MoveToParent()
