@@ -131,8 +131,8 @@ Public Class TimePassagesExercise
 
         ' Load existing values into the editor form.
         myEditor.GroupBox1.Text = ExerciseNumber.Text
-        ' NumericUpDown throws when given a value outside its range: hours 0 to 23, minutes 0 to
-        ' 60.
+        ' NumericUpDown throws when given a value outside its range: hours 0 to 23, start minutes
+        ' 0 to 59, elapsed minutes 0 to 60.
         myEditor.NumericUpDown1.Value = m_valueSet.CurrentHours
         myEditor.NumericUpDown2.Value = m_valueSet.CurrentMinutes
         myEditor.NumericUpDown3.Value = m_valueSet.NextHours
