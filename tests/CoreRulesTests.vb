@@ -147,6 +147,30 @@ Public Class CoreRulesUtilitiesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DivisionTable_DividendBelowDivisor_LeavesTheDividendAsRemainder()
+        ' Three columns, two rows: row 0 holds the dividends 3 and 17, column 0 the divisor 5.
+        Dim table As New ValuesTable()
+        table.Build(OperationsEnumeration.Division, 3, 2)
+        table.Cells(1).Value = 3
+        table.Cells(2).Value = 17
+        table.Cells(3).Value = 5
+        table.DivideValues()
+        Assert.Equal({0, 3}, {table.Cells(4).Value, table.Cells(4).Remainder})
+        Assert.Equal({3, 2}, {table.Cells(5).Value, table.Cells(5).Remainder})
+    End Sub
+
+    <Fact>
+    Public Sub WordProblemText_ObjectsAgreeWithOneOnlyForASingleThing()
+        StringUtilities.ProcessCurrentlyActiveNumberWordSet()
+        ' A placeholder at the very start is counted, so the last one is checked against "1".
+        Assert.Equal("apples are red. 1 apple is green.",
+                     WordProblems.ProblemUtilities.InsertObjects("<obj> are red. 1 <obj> are green.", "apple", "apples", WordProblems.NumberFormatType.AllNumbersAsNumerals))
+        ' "one hundred" and "twenty-one" are plural.
+        Assert.Equal("one hundred apples were in the basket. Now there are one hundred apples. twenty-one are red.",
+                     WordProblems.ProblemUtilities.InsertObjects("one hundred <obj> were in the basket. Now there are one hundred <obj>. twenty-one are red.", "apple", "apples", WordProblems.NumberFormatType.AllNumbersAsWords))
+    End Sub
+
 End Class
 
 ''' <summary>

@@ -52,6 +52,16 @@ Public Class WorksheetTests
         Return Decimal.Parse(Regex.Match(place, "\(([0-9.]+)\)$").Groups(1).Value, CultureInfo.InvariantCulture)
     End Function
 
+    ''' <summary>Whether a field of the object, in its class or a base class, holds the value itself.</summary>
+    Private Shared Function HoldsObject(ByVal owner As Object, ByVal value As Object) As Boolean
+        Dim t As Type = owner.GetType()
+        While t IsNot Nothing
+            If t.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly).Any(Function(f) f.GetValue(owner) Is value) Then Return True
+            t = t.BaseType
+        End While
+        Return False
+    End Function
+
     Private Shared Function PowerOfTen(ByVal power As Integer) As Decimal
         Return CDec(Math.Pow(10, power))
     End Function
@@ -435,6 +445,161 @@ Public Class WorksheetTests
                 Assert.Same(CallByName(drills, "ValueSets", CallType.Get)(i), field.GetValue(drills.Items(i)))
             Next
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ShuffledExercisesEditTheSavedValueSetsAndKeepTheirBankEntries()
+        For Each listName As String In {"Percent of Numbers - Advanced", "Percent of Numbers - Basic", "Percent and Decimals", "Roots", "Rounding Numbers",
+                                        "Place Value", "Expanded Notation", "Exponents", "Match-Ups", "Quick Facts", "Money in Words",
+                                        "Mixed Numbers and Improper Fractions", "Fractions and Decimals", "Fraction Identification - Rectangles",
+                                        "Fraction Identification - Grids", "Multiplication with Whole Numbers", "Division with Whole Numbers",
+                                        "Equivalent Fractions", "Mixed Operations with Fractions", "Angles", "Circles", "Polygons", "Measuring Lines",
+                                        "Measuring Rectangles", "Perimeter and Area", "Telling Time", "Time Passages", "Metric Conversion",
+                                        "Metric Weights and Measures", "US Weights and Measures", "Pre-Algebra Equations (One Side)",
+                                        "Lowest Common Multiple", "Greatest Common Factor", "Count Up and Down", "Counting Patterns", "Multiples",
+                                        "Factors", "Prime Numbers", "Number Patterns", "Ordering Numbers"}
+            Dim exerciseSet = Generate(Of DocData.ExerciseSet)(listName, Sub(s) s.NumberOfExercises = 6)
+            ' Laid out, as on the page, then shuffled.
+            exerciseSet.Refresh()
+            exerciseSet.Shuffle()
+            Dim valueSets = CType(If(exerciseSet.GetType().GetProperty("ValueSets")?.GetValue(exerciseSet),
+                                     exerciseSet.GetType().GetField("_valueSets", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(exerciseSet)), IList)
+            ' An edit or an update reaches the value set that is saved ...
+            For i As Integer = 0 To exerciseSet.Items.Count - 1
+                Assert.True(HoldsObject(exerciseSet.Items(i), valueSets(i)), listName)
+            Next
+            ' ... and after an update the answer bank entry of each exercise shows its answer.
+            exerciseSet.ExerciseSetUpdate()
+            For Each exercise As ExerciseItem In exerciseSet.Items
+                Dim entry = exerciseSet.AnswerBank.Items.Cast(Of Items.AnswerBankItem).FirstOrDefault(Function(b) b.ExerciseIndex = exercise.ExerciseIndex)
+                If entry IsNot Nothing Then Assert.Equal(exercise.AcquireFormattedSolution(), entry.FormattedValue)
+            Next
+        Next
+    End Sub
+
+#End Region
+
+#Region "Issue 34: mends"
+
+    <Fact>
+    Public Sub USMeasure_ConvertsTablespoonsToGallonsAt256PerGallon()
+        ' 256 tbsp make a gallon; two checked units give the pair tbsp to gal.
+        For Each remainders As USMeasureRemaindersEnumeration In {USMeasureRemaindersEnumeration.Remainders, USMeasureRemaindersEnumeration.DecimalRemainders}
+            Dim exerciseSet = Generate(Of USMeasure)("US Weights and Measures", Sub(s)
+                s.Measures(3).Checked = False : s.Measures(4).Checked = True
+                For Each unit As MeasuresUnit In s.Measures(4).Units : unit.Checked = (unit.Abbreviation = "tbsp" OrElse unit.Abbreviation = "gal") : Next
+                s.NumberOfExercises = 10 : s.ConversionDirection = USMeasureConversionDirectionEnumeration.SmallLarge : s.RemainderOptions = remainders
+                s.RangeLow = 300 : s.RangeHigh = 999
+            End Sub)
+            Dim answers = WorksheetTests.Answers(exerciseSet)
+            For i As Integer = 0 To 9
+                Dim tbsp As Decimal = exerciseSet.ValueSets(i).OriginalUnit.Value
+                Dim parts As String() = answers(i).Split(" "c)
+                Assert.Equal("gal", parts(1))
+                If remainders = USMeasureRemaindersEnumeration.DecimalRemainders Then
+                    Assert.Equal(Math.Round(tbsp / 256D, 4, MidpointRounding.AwayFromZero), Parse(parts(0)))
+                Else
+                    ' "1 gal 44 tbsp": whole gallons, then the tablespoons left over.
+                    Dim left As Decimal = If(parts.Length = 4, Parse(parts(2)), 0D)
+                    Assert.InRange(left, 0D, 255D)
+                    Assert.Equal(tbsp, Parse(parts(0)) * 256D + left)
+                End If
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub USMeasure_NoRemaindersKeepsTheValueOfAUnitPairedWithItself()
+        Dim exerciseSet = Generate(Of USMeasure)("US Weights and Measures", Sub(s)
+            For Each unit As MeasuresUnit In s.Measures(3).Units : unit.Checked = (unit.Abbreviation = "in") : Next
+            s.NumberOfExercises = 5 : s.ConversionDirection = USMeasureConversionDirectionEnumeration.SmallLarge
+            s.RemainderOptions = USMeasureRemaindersEnumeration.NoRemainders : s.RangeLow = 10 : s.RangeHigh = 99
+        End Sub)
+        For Each v As USMeasureValueSet In exerciseSet.ValueSets
+            Assert.InRange(v.OriginalUnit.Value, 10D, 99D)
+            Assert.Equal(v.OriginalUnit.Value, v.ConvertedUnit.Value)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MoneyInWords_ConjunctionHundredsOnRoundHundreds()
+        Dim exerciseSet = Generate(Of Money.MoneyInWords)("Money in Words", Sub(s) s.ConjunctionHundreds = True)
+        Dim words As New List(Of String)
+        For Each amount As Decimal In {300D, 100000D, 305D}
+            exerciseSet.ValueSets(0).Number = amount
+            exerciseSet.ExerciseSetUpdate()
+            words.Add(CType(exerciseSet.Items(0), ExerciseItem).AcquireFormattedSolution())
+        Next
+        Assert.Equal({"three hundred dollars zero cents", "one hundred thousand dollars zero cents", "three hundred and five dollars zero cents"}, words)
+    End Sub
+
+    <Fact>
+    Public Sub MakeSum_FirstAddendRangeAboveTheSumNeverGivesANegativeAnswer()
+        Dim exerciseSet = Generate(Of MakeSum)("Make Sum", Sub(s)
+                                                                s.NumberOfExercises = 10
+                                                                s.FirstAddend.RangeHigh = 50
+                                                                s.Sum.RangeLow = 20
+                                                            End Sub)
+        exerciseSet.Refresh()
+        For Each e As MakeSumExercise In exerciseSet.Items
+            Dim first As Decimal = e.NumberGroup.Numbers(0).DecimalValue
+            Dim sum As Decimal = e.NumberGroup.Numbers(1).DecimalValue
+            Assert.Equal(20D, sum)
+            Assert.InRange(first, 1D, sum)
+            Assert.Equal(sum - first, Parse(e.AcquireFormattedSolution()))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CountingPatterns_CopiedTablesKeepTheirHintsAfterAnEdit()
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim valueSetField As FieldInfo = GetType(Numeration.CountingPatternsExercise).GetField("m_valueSet", flags)
+        Dim tableField As FieldInfo = GetType(Numeration.CountingPatternsExercise).GetField("m_table", flags)
+        ' A copy, as paste and undo make it, then what Edit does on OK, for every table.
+        Dim patterns = CType(Generate(Of Numeration.CountingPatterns)("Counting Patterns", Sub(s) s.Hints = HintsEnumeration.Fifty).Clone(), Numeration.CountingPatterns)
+        For Each e As Numeration.CountingPatternsExercise In patterns.Items
+            CType(valueSetField.GetValue(e), Numeration.CountingPatternsValueSet).CalculateSolution()
+        Next
+        patterns.Refresh()
+        For Each e As Numeration.CountingPatternsExercise In patterns.Items
+            Dim hints = CType(valueSetField.GetValue(e), Numeration.CountingPatternsValueSet).Hints
+            Dim cells = CType(GetType(Numeration.CountingPatternsTable).GetField("_cells", flags).GetValue(tableField.GetValue(e)), IEnumerable).Cast(Of Object)()
+            ' A cell with a hint is drawn on the worksheet, the others only on the key.
+            Assert.Equal(hints.Items.Select(Function(h) Not h.Active), cells.Select(Function(c) CBool(c.GetType().GetProperty("Answer").GetValue(c))))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SecretTrails_FourByFourTrailsVisitEachCellOnce()
+        ' The answer key sums the trail, so a cell visited twice is counted twice.
+        Dim getTrail As MethodInfo = GetType(Puzzles.SecretTrails).GetMethod("GetTrailArray4x4", BindingFlags.NonPublic Or BindingFlags.Static)
+        For i As Integer = 1 To 1000
+            Dim trail = CType(getTrail.Invoke(Nothing, Nothing), Integer())
+            Assert.Equal(trail.Length, trail.Distinct().Count())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MultiplicationBox_DefaultRangeGivesNoDuplicates()
+        Dim boxes = Generate(Of Puzzles.MultiplicationBox)("Multiplication Box", Sub(s) s.NumberOfExercises = 6)
+        Assert.Equal(6, boxes.ValueSets.Count)
+        Assert.Equal(0, boxes.DuplicateCount)
+    End Sub
+
+    <Fact>
+    Public Sub TableDrillMultiplication_ACopyDoesNotChangeTheOriginalsTable()
+        Dim original As TableDrillMultiplication = Generate(Of TableDrillMultiplication)("Table Drill Multiplication")
+        Dim copy As TableDrillMultiplication = CType(original.Clone(), TableDrillMultiplication)
+        Dim originalTable As ValuesTable = CType(original.Items(0), TableDrillMultiplicationExercise).MyValuesTable
+        Dim key As Integer = originalTable.Cells(1).Value
+        Dim answer As Integer = originalTable.Cells(originalTable.Columns + 1).Value
+
+        Dim copied As TableDrillMultiplicationExercise = CType(copy.Items(0), TableDrillMultiplicationExercise)
+        copied.MyValuesTable.Cells(1).Value = key + 1
+        copied.CalculateSolution()
+
+        Assert.Equal(key, originalTable.Cells(1).Value)
+        Assert.Equal(answer, originalTable.Cells(originalTable.Columns + 1).Value)
     End Sub
 
 #End Region
