@@ -394,9 +394,7 @@ Public Class Angles
 		' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
 		' Each keeps its old index, the key of its own answer bank entry.
 		Me.CreateExercises()
-		For e As Integer = 0 To Me.Items.Count - 1
-			DirectCast(Me.Items(e), Items.Exercise).ExerciseIndex = DirectCast(itemsh(e), Items.Exercise).ExerciseIndex
-		Next
+		Me.KeepExerciseIndexes(itemsh)
 		Me.CreateStructure()
 		Me.RefreshStructure()
 

@@ -528,9 +528,7 @@ Public Class Circles
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         Me.CreateExercises()
-        For i As Int32 = 0 To Me.Items.Count - 1
-            CType(Me.Items(i), Items.Exercise).ExerciseIndex = CType(tempExercises(i), Items.Exercise).ExerciseIndex
-        Next
+        Me.KeepExerciseIndexes(tempExercises)
         Me.CreateStructure()
         Me.RefreshStructure()
 

@@ -386,9 +386,7 @@ Public Class Exponents
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For i = 0 To Me.Items.Count - 1
-            CType(Me.Items(i), Items.Exercise).ExerciseIndex = CType(shuffledItems(i), Items.Exercise).ExerciseIndex
-        Next
+        Me.KeepExerciseIndexes(shuffledItems)
         CreateStructure()
         RefreshStructure()
 

@@ -280,9 +280,7 @@ Public Class Multiples
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For i As Integer = 0 To Me.Items.Count - 1
-            DirectCast(Me.Items(i), MyItems.Exercise).ExerciseIndex = DirectCast(itemList(i), MyItems.Exercise).ExerciseIndex
-        Next
+        Me.KeepExerciseIndexes(itemList)
         CreateStructure()
         RefreshStructure()
 

@@ -378,9 +378,7 @@ Public Class OrderingNumbers
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         Me.CreateExercises()
-        For i As Integer = 0 To Me.Items.Count - 1
-            CType(Me.Items(i), Items.Exercise).ExerciseIndex = CType(scrambledItems(i), Items.Exercise).ExerciseIndex
-        Next
+        Me.KeepExerciseIndexes(scrambledItems)
         Me.CreateStructure()
         Me.RefreshStructure()
     End Sub

@@ -536,9 +536,7 @@ Public Class PercentAdvanced
         ' Exercises are rebuilt from the shuffled value sets so that each exercise shares its value
         ' set. Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For index As Integer = 0 To Items.Count - 1
-            CType(Items(index), Items.Exercise).ExerciseIndex = CType(scrambledExercises(index), Items.Exercise).ExerciseIndex
-        Next
+        KeepExerciseIndexes(scrambledExercises)
         CreateStructure()
         RefreshStructure()
     End Sub

@@ -423,9 +423,7 @@ Public Class PercentBasic
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         Me.CreateExercises()
-        For X As Integer = 0 To Me.Items.Count - 1
-            CType(Me.Items.Item(X), Items.Exercise).ExerciseIndex = CType(ScrambledItems.Item(X), Items.Exercise).ExerciseIndex
-        Next
+        Me.KeepExerciseIndexes(ScrambledItems)
         Me.CreateStructure()
         Me.RefreshStructure()
     End Sub

@@ -277,9 +277,7 @@ Public Class PrimeNumbers
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For I As Integer = 0 To Items.Count - 1
-            DirectCast(Items(I), Exercise).ExerciseIndex = DirectCast(shuffledExercises(I), Exercise).ExerciseIndex
-        Next
+        KeepExerciseIndexes(shuffledExercises)
         CreateStructure()
         RefreshStructure()
     End Sub

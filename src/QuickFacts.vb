@@ -352,9 +352,7 @@ Public Class QuickFacts
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For i As Integer = 0 To Items.Count - 1
-            CType(Items(i), Exercise).ExerciseIndex = CType(tempItems(i), Exercise).ExerciseIndex
-        Next
+        KeepExerciseIndexes(tempItems)
         CreateStructure()
         RefreshStructure()
     End Sub

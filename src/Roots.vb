@@ -429,9 +429,7 @@ Public Class Roots
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For i = 0 To Me.Items.Count - 1
-            CType(Me.Items.Item(i), Exercise).ExerciseIndex = CType(exerciseCollection.Item(i), Exercise).ExerciseIndex
-        Next
+        Me.KeepExerciseIndexes(exerciseCollection)
         CreateStructure()
         RefreshStructure()
     End Sub

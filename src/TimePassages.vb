@@ -612,9 +612,7 @@ Public Class TimePassages
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For i = 0 To Items.Count - 1
-            CType(Items(i), Exercise).ExerciseIndex = CType(tmpExercises(i), Exercise).ExerciseIndex
-        Next i
+        KeepExerciseIndexes(tmpExercises)
         CreateStructure()
         RefreshStructure()
 

@@ -514,9 +514,7 @@ Public Class PreAlgebraEquations1Side
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For k As Integer = 0 To Items.Count - 1
-            CType(Items.Item(k), Exercise).ExerciseIndex = CType(newItems.Item(k), Exercise).ExerciseIndex
-        Next
+        KeepExerciseIndexes(newItems)
         CreateStructure()
         RefreshStructure()
 

@@ -548,9 +548,7 @@ Public Class MatchUp
 		' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
 		' Each keeps its old index, the key of its own answer bank entry.
 		CreateExercises()
-		For i As Integer = 0 To Items.Count - 1
-			CType(Items(i), Exercise).ExerciseIndex = CType(exerciseCollection(i), Exercise).ExerciseIndex
-		Next
+		KeepExerciseIndexes(exerciseCollection)
 		CreateStructure()
 		RefreshStructure()
 

@@ -365,6 +365,16 @@ Public MustInherit Class ExerciseSet
     End Sub
 
     ''' <summary>
+    ''' After a Shuffle has rebuilt the exercises on the reordered value sets, gives each the
+    ''' ExerciseIndex of its shuffled copy: the index keys its answer bank entry, which Shuffle keeps.
+    ''' </summary>
+    Protected Sub KeepExerciseIndexes(ByVal shuffledExercises As IList)
+        For i As Integer = 0 To Items.Count - 1
+            CType(Items(i), Exercise).ExerciseIndex = CType(shuffledExercises(i), Exercise).ExerciseIndex
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Ids that are not listed fall through and return False, the Boolean default.
     ''' </summary>
     Public Overrides Function EditItem(ByVal propertyId As PropertyIdEnumeration) As Boolean

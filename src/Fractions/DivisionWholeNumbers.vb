@@ -334,9 +334,7 @@ Namespace Fractions
 			' Exercises are rebuilt from the shuffled value sets so that each exercise shares its value
 			' set. Each keeps its old index, the key of its own answer bank entry.
 			CreateExercises()
-			For i As Integer = 0 To Me.Items.Count - 1
-				CType(Me.Items.Item(i), Items.Exercise).ExerciseIndex = CType(newEList.Item(i), Items.Exercise).ExerciseIndex
-			Next
+			Me.KeepExerciseIndexes(newEList)
 			CreateStructure()
 			RefreshStructure()
 		End Sub

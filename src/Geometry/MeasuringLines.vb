@@ -256,9 +256,7 @@ Public Class MeasuringLines
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         Me.CreateExercises()
-        For i As Integer = 0 To Me.Items.Count - 1
-            CType(Me.Items(i), Exercise).ExerciseIndex = CType(scrambledEx(i), Exercise).ExerciseIndex
-        Next i
+        Me.KeepExerciseIndexes(scrambledEx)
         Me.CreateStructure()
         Me.RefreshStructure()
 

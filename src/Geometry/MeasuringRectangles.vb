@@ -464,9 +464,7 @@ Namespace Geometry
             ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
             ' Each keeps its old index, the key of its own answer bank entry.
             Me.CreateExercises()
-            For i = 0 To Me.Items.Count - 1
-                CType(Me.Items.Item(i), Exercise).ExerciseIndex = CType(exercises.Item(i), Exercise).ExerciseIndex
-            Next
+            Me.KeepExerciseIndexes(exercises)
             Me.CreateStructure()
             Me.RefreshStructure()
 

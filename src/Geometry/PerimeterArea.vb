@@ -677,9 +677,7 @@ Public Class PerimeterArea : Inherits DocData.ExerciseSet
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For ItemCount As Integer = 0 To Items.Count - 1
-            CType(Items(ItemCount), Items.Exercise).ExerciseIndex = CType(TempItems(ItemCount), Items.Exercise).ExerciseIndex
-        Next
+        KeepExerciseIndexes(TempItems)
         CreateStructure()
         RefreshStructure()
 

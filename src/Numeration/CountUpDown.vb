@@ -446,9 +446,7 @@ Namespace Numeration
             ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
             ' Each keeps its old index, the key of its own answer bank entry.
             CreateExercises()
-            For i As Integer = 0 To Items.Count - 1
-                DirectCast(Items(i), Exercise).ExerciseIndex = DirectCast(itemCopies(i), Exercise).ExerciseIndex
-            Next
+            KeepExerciseIndexes(itemCopies)
             CreateStructure()
             RefreshStructure()
         End Sub

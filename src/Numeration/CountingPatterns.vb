@@ -459,9 +459,7 @@ Namespace Numeration
       ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
       ' Each keeps its old index, the key of its own answer bank entry.
       CreateExercises()
-      For i = 0 To Items.Count - 1
-        CType(Items(i), Exercise).ExerciseIndex = CType(clonedExercises(i), Exercise).ExerciseIndex
-      Next
+      KeepExerciseIndexes(clonedExercises)
       CreateStructure()
       RefreshStructure()
 

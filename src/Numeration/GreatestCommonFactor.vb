@@ -410,9 +410,7 @@ Namespace Numeration
 			' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
 			' Each keeps its old index, the key of its own answer bank entry.
 			CreateExercises()
-			For x = 0 To Items.Count - 1
-				CType(Items(x), Items.Exercise).ExerciseIndex = CType(tempExercise(x), Items.Exercise).ExerciseIndex
-			Next
+			KeepExerciseIndexes(tempExercise)
 			CreateStructure()
 			RefreshStructure()
 

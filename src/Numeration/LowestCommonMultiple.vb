@@ -460,9 +460,7 @@ Public Class LowestCommonMultiple
         ' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
         ' Each keeps its old index, the key of its own answer bank entry.
         CreateExercises()
-        For count As Integer = 0 To Me.Items.Count - 1
-            CType(Me.Items(count), Exercise).ExerciseIndex = CType(shuffledItems(count), Exercise).ExerciseIndex
-        Next
+        Me.KeepExerciseIndexes(shuffledItems)
         CreateStructure()
         RefreshStructure()
     End Sub
