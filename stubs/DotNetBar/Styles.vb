@@ -1,6 +1,7 @@
 ' A small stand-in for DevComponents DotNetBar, written from this program's callers.
-' Style objects and the item collections. The style settings are only kept; apart from a panel's
-' background colour they change nothing on screen.
+' Style objects and the item collections. The style settings are only kept; apart from the
+' background colour of a ribbon bar, item panel or item container and the colours and padding of a
+' tile they change nothing on screen.
 
 Imports System.Collections.ObjectModel
 Imports System.Drawing
