@@ -152,12 +152,11 @@ Namespace Keyoti.RapidSpell
                 If word.StartPosition <= caret AndAlso caret <= word.EndPosition Then
                     Dim items As New List(Of ToolStripItem)()
                     For Each suggestion As String In _checker.Suggest(word.GetWord())
-                        Dim replacement As String = suggestion
                         items.Add(New ToolStripMenuItem(suggestion, Nothing,
                             Sub(sender, e)
                                 box.SelectionStart = word.StartPosition
                                 box.SelectionLength = word.GetWord().Length
-                                box.SelectedText = replacement
+                                box.SelectedText = suggestion
                             End Sub))
                     Next
                     If items.Count = 0 Then Return Nothing

@@ -220,8 +220,7 @@ Namespace Keyoti.Thesaurus.Windows
                 For Each synonym As String In term.Synonyms
                     If seen.Contains(synonym) OrElse String.Equals(synonym, found(0), StringComparison.OrdinalIgnoreCase) Then Continue For
                     seen.Add(synonym)
-                    Dim replacement As String = synonym
-                    items.Add(New ToolStripMenuItem(synonym, Nothing, Sub(sender, e) ReplaceWord(box, start, length, replacement)))
+                    items.Add(New ToolStripMenuItem(synonym, Nothing, Sub(sender, e) ReplaceWord(box, start, length, synonym)))
                     If items.Count = 15 Then Exit For
                 Next
                 If items.Count = 15 Then Exit For
