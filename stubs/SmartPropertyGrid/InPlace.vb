@@ -525,7 +525,7 @@ Namespace VisualHint.SmartPropertyGrid
 
         ''' <summary>Shows the control under the row and returns when the drop-down closes.</summary>
         Public Sub DropDownControl(ByVal control As Control) Implements IWindowsFormsEditorService.DropDownControl
-            Dim anchor As Control = If(Me.Anchor, CType(_grid, Control))
+            Dim anchor As Control = If(Me.Anchor, _grid)
             Dim host As New ToolStripControlHost(control) With {.Margin = Padding.Empty, .Padding = Padding.Empty, .AutoSize = False, .Size = control.Size}
             ' The editor keeps its own font; the drop-down's larger menu font would scale it past its size.
             _dropDown = New DropDown With {.Padding = Padding.Empty, .AutoClose = True, .Font = control.Font}
