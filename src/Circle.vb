@@ -161,17 +161,17 @@ Public Class Circle
                 lineX1 = left
                 ' The line runs horizontally through the vertical centre. Integer division rounds
                 ' down, so height 161 gives top + 80.
-                lineY1 = CType(top + (height \ 2), Integer)
-                lineX2 = CType(left + width, Integer)
-                lineY2 = CType(top + (height \ 2), Integer)
+                lineY1 = top + (height \ 2)
+                lineX2 = left + width
+                lineY2 = top + (height \ 2)
                 If width > labelMaxWidth Then labelMaxWidth = width
             Case CirclesDisplayedValuesEnumeration.Radius
                 lineX1 = left
-                lineY1 = CType(top + (height \ 2), Integer)
+                lineY1 = top + (height \ 2)
                 ' The radius runs from the left edge to the centre, so its label is centred over
                 ' the left half.
-                lineX2 = CType(left + (width \ 2), Integer)
-                lineY2 = CType(top + (height \ 2), Integer)
+                lineX2 = left + (width \ 2)
+                lineY2 = top + (height \ 2)
                 If (width \ 2) > labelMaxWidth Then labelMaxWidth = (width \ 2)
         End Select
         graphics.DrawLine(pen, lineX1, lineY1, lineX2, lineY2)

@@ -44,16 +44,16 @@ Public Class CircleNumbersEditor
         ' disallow anything but numerals, control keys, decimal separators and minus signs
 
         ' allow digits
-        If CBool(Char.IsNumber(e.KeyChar)) Then
+        If Char.IsNumber(e.KeyChar) Then
             e.Handled = False
             ' allow control keys
-        ElseIf CBool(Char.IsControl(e.KeyChar)) Then
+        ElseIf Char.IsControl(e.KeyChar) Then
             e.Handled = False
             ' allow decimal separators
-        ElseIf CBool(Utilities.IsDecimalSeparator(e.KeyChar)) Then
+        ElseIf Utilities.IsDecimalSeparator(e.KeyChar) Then
             e.Handled = False
             ' allow hyphens
-        ElseIf CBool(e.KeyChar = "-") Then
+        ElseIf e.KeyChar = "-" Then
             e.Handled = False
         Else
             ' eat it

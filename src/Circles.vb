@@ -56,7 +56,7 @@ Public Class Circles
             Return _rangeHigh
         End Get
         Set(ByVal Value As Int32)
-            _rangeHigh = CInt(Value)
+            _rangeHigh = Value
         End Set
     End Property
 
@@ -68,7 +68,7 @@ Public Class Circles
             Return _rangeLow
         End Get
         Set(ByVal Value As Int32)
-            _rangeLow = CInt(Value)
+            _rangeLow = Value
         End Set
     End Property
 
@@ -93,7 +93,7 @@ Public Class Circles
             Return _decimals
         End Get
         Set(ByVal Value As String)
-            _decimals = CStr(Value)
+            _decimals = Value
         End Set
     End Property
 
@@ -108,7 +108,7 @@ Public Class Circles
             Return _circleDisplaySize
         End Get
         Set(ByVal Value As Int32)
-            _circleDisplaySize = CInt(Value)
+            _circleDisplaySize = Value
         End Set
     End Property
 
