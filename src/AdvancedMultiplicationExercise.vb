@@ -172,7 +172,7 @@ Public Class AdvancedMultiplicationExercise
         TotalH = TotalH + (Labels("answer").Height + 2)
         ' The answer line's Width is its stroke thickness, which adds to the height below the
         ' answer.
-        TotalH = TotalH + CInt(Lines("answerLine").Width)
+        TotalH = TotalH + Lines("answerLine").Width
 
         InnerHeight = TotalH
     End Sub

@@ -63,7 +63,7 @@ Public MustInherit Class AdvancedOperations
         prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         prop.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyRadioButtonLook
         ' Gives one row per radio option.
-        prop.Property.HeightMultiplier = CInt(prop.Property.Value.GetDisplayedValues.Length)
+        prop.Property.HeightMultiplier = prop.Property.Value.GetDisplayedValues.Length
         ' Changing orientation triggers a full rebuild, while the answer line toggle only
         ' refreshes the document.
         prop.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetUpdate

@@ -225,7 +225,7 @@ Public Class ExpandedNotationValueSet
     ' A decimal modulo its own whole part leaves only the fraction: 5673.26 Mod 5673 is 0.26. With
     ' a zero whole part Mod would divide by zero, so the value itself is the fraction then.
     If wholeNo > 0 Then
-      points = CType(value Mod wholeNo, Decimal)
+      points = value Mod wholeNo
     Else
       points = value
     End If
@@ -320,19 +320,19 @@ Public Class ExpandedNotationValueSet
         Else
           concatenate = " "
         End If
-        Return Places(place) & concatenate & IntegerValueToWords(CType(value Mod 10, Long))
+        Return Places(place) & concatenate & IntegerValueToWords(value Mod 10)
       Case 100 To 999
         ' Each range splits into a leading group and a remainder: 1205 gives "one thousand " plus
         ' "two hundred five ".
-        Return IntegerValueToWords(CType(value \ 100, Long)) & "hundred " & IntegerValueToWords(value Mod 100)
+        Return IntegerValueToWords(value \ 100) & "hundred " & IntegerValueToWords(value Mod 100)
       Case 1000 To 999999
-        Return IntegerValueToWords(CType(value \ 1000, Long)) & "thousand " & IntegerValueToWords(value Mod 1000)
+        Return IntegerValueToWords(value \ 1000) & "thousand " & IntegerValueToWords(value Mod 1000)
       Case 1000000 To 999999999
-        Return IntegerValueToWords(CType(value \ 1000000, Long)) & "million " & IntegerValueToWords(value Mod 1000000)
+        Return IntegerValueToWords(value \ 1000000) & "million " & IntegerValueToWords(value Mod 1000000)
       Case 1000000000 To 999999999999
-        Return IntegerValueToWords(CType(value \ 1000000000, Long)) & "billion " & IntegerValueToWords(value Mod 1000000000)
+        Return IntegerValueToWords(value \ 1000000000) & "billion " & IntegerValueToWords(value Mod 1000000000)
       Case 1000000000000 To 999999999999999
-        Return IntegerValueToWords(CType(value \ 1000000000000, Long)) & "trillion " & IntegerValueToWords(value Mod 1000000000000)
+        Return IntegerValueToWords(value \ 1000000000000) & "trillion " & IntegerValueToWords(value Mod 1000000000000)
       ' Negative values and values beyond the trillions come back as digits.
       Case Else
         Return CStr(value)
