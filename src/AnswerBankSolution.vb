@@ -60,9 +60,7 @@ Public Class CompareAnswerBankSolution
         ElseIf Not x Is Nothing And y Is Nothing Then
             Return -1
         Else
-            Dim exs = CType(x, AnswerBankSolution)
-            Dim eys = CType(y, AnswerBankSolution)
-            Return Decimal.Compare(exs.DecimalValue, eys.DecimalValue)
+            Return Decimal.Compare(x.DecimalValue, y.DecimalValue)
         End If
     End Function
 

@@ -23,7 +23,6 @@ Public Class DecimalPlace
     ''' Both properties are value types, so the copy is fully independent.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim Cln As DecimalPlace = DirectCast(MyBase.MemberwiseClone, DecimalPlace)
-        Return Cln
+        Return MyBase.MemberwiseClone
     End Function
 End Class

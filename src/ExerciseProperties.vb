@@ -26,8 +26,7 @@ Public Class MultiplicandProperties
     ''' immutable String.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim cle As MultiplicandProperties = DirectCast(MemberwiseClone(), MultiplicandProperties)
-        Return cle
+        Return MemberwiseClone()
     End Function
 
 #End Region
@@ -205,8 +204,7 @@ Public Class MultiplierProperties
     ''' immutable String.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim cle As MultiplierProperties = DirectCast(MemberwiseClone(), MultiplierProperties)
-        Return cle
+        Return MemberwiseClone()
     End Function
 
 #End Region
