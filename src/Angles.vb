@@ -349,52 +349,52 @@ Public Class Angles
 	Public Sub SetAnswerLines()
 
 		Dim e As Items.Exercise
-		Dim s As Boolean = MyBase.AnswerLine
+		Dim showAnswerLine As Boolean = MyBase.AnswerLine
 		Dim w As Integer
-		Dim lw As Integer = 0
+		Dim widest As Integer = 0
 
 		For Each e In Me.Items
 			w = e.AcquireAnswerLabelWidth
-			If w > lw Then
-				lw = w
+			If w > widest Then
+				widest = w
 			End If
 		Next
 
 		For Each e In Me.Items
-			e.AnswerLineWidth = lw
-			e.SetAnswerLineVisibility(s)
+			e.AnswerLineWidth = widest
+			e.SetAnswerLineVisibility(showAnswerLine)
 		Next
 
 	End Sub
 
 	Public Overrides Sub Shuffle()
 
-		Dim vssl As New MyCollections.TCollection(Of AnglesValueSet)
-		Dim itemsh As New Items.ItemCollection
+		Dim shuffledValueSets As New MyCollections.TCollection(Of AnglesValueSet)
+		Dim shuffledItems As New Items.ItemCollection
 
 		' Copies are taken before clearing, because the permutation indexes the old order.
-		Dim sl As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(Me.ValueSets.Count)
+		Dim shuffledIndices As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(Me.ValueSets.Count)
 
 		For e As Integer = 0 To Me.ValueSets.Count - 1
-			vssl.Add(DirectCast(Me.ValueSets(sl(e)).Clone, AnglesValueSet))
-			itemsh.Add(DirectCast(Me.Items(sl(e)).Clone, Items.Exercise))
+			shuffledValueSets.Add(DirectCast(Me.ValueSets(shuffledIndices(e)).Clone, AnglesValueSet))
+			shuffledItems.Add(DirectCast(Me.Items(shuffledIndices(e)).Clone, Items.Exercise))
 		Next
 
 		Me.ValueSets.Clear()
 		Me.Items.Clear()
 
-		For Each vs As AnglesValueSet In vssl
+		For Each vs As AnglesValueSet In shuffledValueSets
 			Me.ValueSets.Add(DirectCast(vs.Clone, AnglesValueSet))
 		Next
 
-		For Each e As Items.Exercise In itemsh
+		For Each e As Items.Exercise In shuffledItems
 			Me.Items.Add(DirectCast(e.Clone, Items.Exercise))
 		Next
 
 		' Exercises are rebuilt on the shuffled value sets so that each shares its value set.
 		' Each keeps its old index, the key of its own answer bank entry.
 		Me.CreateExercises()
-		Me.KeepExerciseIndexes(itemsh)
+		Me.KeepExerciseIndexes(shuffledItems)
 		Me.CreateStructure()
 		Me.RefreshStructure()
 
