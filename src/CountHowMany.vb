@@ -90,32 +90,32 @@ Public Class CountHowMany
 		End If
 
 		Dim eGeneral As PropertyEnumerator = Nothing
-		Dim ePe As PropertyEnumerator = Nothing
+		Dim prop As PropertyEnumerator = Nothing
 
 		eGeneral = MyBase.GetInitialProperties(propGrid)
 		'ImageEditor
-		ePe = propGrid.AppendProperty(eGeneral, PropertyType.Text, "Edit Image Collection", Me, "ImageEditor", "")
-		ePe.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
-		ePe.Property.Tag = Enumerations.PropertyTagEnumeration.DocumentRefresh
-		ePe.Property.Comment = "Opens the image collection editor."
+		prop = propGrid.AppendProperty(eGeneral, PropertyType.Text, "Edit Image Collection", Me, "ImageEditor", "")
+		prop.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
+		prop.Property.Tag = Enumerations.PropertyTagEnumeration.DocumentRefresh
+		prop.Property.Comment = "Opens the image collection editor."
 		'Image Size
-		ePe = propGrid.AppendProperty(eGeneral, PropertyType.List, "Image Size", Me, "ImageSize", "")
-		ePe.Property.Feel = propGrid.GetRegisteredFeel("list")
-		ePe.Property.Comment = "Sets the size of the selected images."
-		ePe.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetUpdate
+		prop = propGrid.AppendProperty(eGeneral, PropertyType.List, "Image Size", Me, "ImageSize", "")
+		prop.Property.Feel = propGrid.GetRegisteredFeel("list")
+		prop.Property.Comment = "Sets the size of the selected images."
+		prop.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetUpdate
 		'Range High
 		Dim messagePart1 As String = (1).ToString("N0", Globalization.CultureInfo.CurrentCulture)
 		Dim messagePart2 As String = " to "
 		Dim message As String
 		Dim maxValue As Integer = 100
 		message = messagePart1 & messagePart2 & maxValue.ToString("N0", Globalization.CultureInfo.CurrentCulture)
-		ePe = propGrid.AppendProperty(eGeneral, PropertyType.List, "Range High", Me, "RangeHigh", "")
-		ePe.Property.Comment = "Sets the high end of the value range. Valid values: " & message
-		ePe.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
+		prop = propGrid.AppendProperty(eGeneral, PropertyType.List, "Range High", Me, "RangeHigh", "")
+		prop.Property.Comment = "Sets the high end of the value range. Valid values: " & message
+		prop.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
 		'Range Low
-		ePe = propGrid.AppendProperty(eGeneral, PropertyType.List, "Range Low", Me, "RangeLow", "")
-		ePe.Property.Comment = "Sets the low end of the value range. Valid values: " & message
-		ePe.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
+		prop = propGrid.AppendProperty(eGeneral, PropertyType.List, "Range Low", Me, "RangeLow", "")
+		prop.Property.Comment = "Sets the low end of the value range. Valid values: " & message
+		prop.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
 
 		MyBase.GetFinalProperties(propGrid)
 
