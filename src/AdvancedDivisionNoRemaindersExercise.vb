@@ -76,9 +76,9 @@ Public Class AdvancedDivisionNoRemaindersExercise
         Labels.Add(defLbl, "answer")
 
         '---division line---
-        Dim defMCML As New XLine
-        defMCML.Style = "division"
-        Lines.Add(defMCML, "divider")
+        Dim defLine As New XLine
+        defLine.Style = "division"
+        Lines.Add(defLine, "divider")
     End Sub
 
     ''' <summary>
@@ -107,8 +107,8 @@ Public Class AdvancedDivisionNoRemaindersExercise
         Labels.Add(defLbl, "answer")
 
         '---answer line---
-        Dim defMCML As New XLine
-        Lines.Add(defMCML, "answerLine")
+        Dim defLine As New XLine
+        Lines.Add(defLine, "answerLine")
     End Sub
 
     ''' <summary>
@@ -118,7 +118,7 @@ Public Class AdvancedDivisionNoRemaindersExercise
     ''' </summary>
     Public Overrides Sub RefreshStructureFormat(ByVal font As Font, ByVal color As System.Drawing.Color, ByVal keyColor As Color)
         Dim defLbl As XLabel
-        Dim defMCML As XLine
+        Dim defLine As XLine
 
         Dim numberCount As Integer = 0
 
@@ -166,8 +166,8 @@ Public Class AdvancedDivisionNoRemaindersExercise
         defLbl.CalculateDimensions()
 
         '---all lines---
-        For Each defMCML In Lines
-            defMCML.Color = color
+        For Each defLine In Lines
+            defLine.Color = color
         Next
 
     End Sub
