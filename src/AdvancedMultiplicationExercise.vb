@@ -248,23 +248,23 @@ Public Class AdvancedMultiplicationExercise
     End Sub
 
     Private Sub SetLocationTopVertical(ByVal top As Integer)
-        Dim DistMark As Integer = top
-        Dim PrevDistMark As Integer
+        Dim nextTop As Integer = top
+        Dim lastNumberTop As Integer
 
         For Each L1 As XLabel In Labels
             Select Case L1.Key
                 Case "number"
-                    L1.Top = DistMark
-                    PrevDistMark = DistMark
-                    DistMark = DistMark + L1.Height
+                    L1.Top = nextTop
+                    lastNumberTop = nextTop
+                    nextTop = nextTop + L1.Height
                 Case "operand"
-                    ' The operand label was added after all numbers, so PrevDistMark holds the
+                    ' The operand label was added after all numbers, so lastNumberTop holds the
                     ' top of the last number and the sign lands on that row.
-                    L1.Top = PrevDistMark
+                    L1.Top = lastNumberTop
                 Case "answer"
-                    ' The loop reaches the answer only after every number, so DistMark is then
+                    ' The loop reaches the answer only after every number, so nextTop is then
                     ' the bottom of the last number.
-                    L1.Top = DistMark + 2
+                    L1.Top = nextTop + 2
             End Select
         Next
 
@@ -363,9 +363,9 @@ Public Class AdvancedMultiplicationExercise
     End Function
 
     Public Overrides Function Clone() As Object
-        Dim cle As AdvancedMultiplicationExercise = DirectCast(MemberwiseClone(), AdvancedMultiplicationExercise)
-        cle = DirectCast(MyBase.Clone(cle), AdvancedMultiplicationExercise)
-        Return cle
+        Dim copy As AdvancedMultiplicationExercise = DirectCast(MemberwiseClone(), AdvancedMultiplicationExercise)
+        copy = DirectCast(MyBase.Clone(copy), AdvancedMultiplicationExercise)
+        Return copy
     End Function
 
 #End Region
