@@ -203,7 +203,7 @@ Public MustInherit Class BasicOperations
                 ' does not regenerate it. Any exercise without an entry falls back to hiding the
                 ' answer.
                 If HiddenValues.Count > counter Then
-                    bobe.HiddenValue = CType(HiddenValues(counter), Integer)
+                    bobe.HiddenValue = HiddenValues(counter)
                 Else
                     bobe.HiddenValue = CType(HiddenValueEnumeration.Answer, Integer)
                 End If
