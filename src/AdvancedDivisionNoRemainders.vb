@@ -284,9 +284,9 @@ Public Class AdvancedDivisionNoRemainders
   ''' </summary>
   Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
     If Not item Is Nothing AndAlso item.ItemType = ItemTypeEnumeration.Exercise Then
-      Dim advancedAdditionExercise As AdvancedDivisionNoRemaindersExercise = TryCast(item, AdvancedDivisionNoRemaindersExercise)
-      If Not advancedAdditionExercise Is Nothing AndAlso advancedAdditionExercise.Edit Then
-        AnswerBank.ChangeAnswerBank(advancedAdditionExercise.ExerciseIndex, advancedAdditionExercise.NumberGroup.Solution.FormattedValue)
+      Dim exercise As AdvancedDivisionNoRemaindersExercise = TryCast(item, AdvancedDivisionNoRemaindersExercise)
+      If Not exercise Is Nothing AndAlso exercise.Edit Then
+        AnswerBank.ChangeAnswerBank(exercise.ExerciseIndex, exercise.NumberGroup.Solution.FormattedValue)
         Return True
       End If
     End If
