@@ -53,13 +53,13 @@ Public MustInherit Class AdvancedOperations
 
     Public Function GetSecondaryProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid) As VisualHint.SmartPropertyGrid.PropertyEnumerator
         If propGrid Is Nothing Then Throw New ArgumentNullException("propGrid")
-        Dim insProp As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
+        Dim catGeneral As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
         Dim prop As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
 
         ' The properties go in reverse order of asking user for properties. 
-        insProp = GetInitialProperties(propGrid)
+        catGeneral = GetInitialProperties(propGrid)
 
-        prop = propGrid.AppendProperty(insProp, 3, "Exercise Orientation", Me, "Orientation", "")
+        prop = propGrid.AppendProperty(catGeneral, 3, "Exercise Orientation", Me, "Orientation", "")
         prop.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         prop.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyRadioButtonLook
         ' Gives one row per radio option.
@@ -69,13 +69,13 @@ Public MustInherit Class AdvancedOperations
         prop.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetUpdate
         prop.Property.Comment = "Sets the exercise orientation."
 
-        prop = propGrid.AppendProperty(insProp, 2, "Answer Lines", Me, "AnswerLine", "")
+        prop = propGrid.AppendProperty(catGeneral, 2, "Answer Lines", Me, "AnswerLine", "")
         prop.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         prop.Property.Value.Look = New VisualHint.SmartPropertyGrid.PropertyCheckboxLook
         prop.Property.Tag = Enumerations.PropertyTagEnumeration.DocumentRefresh
         prop.Property.Comment = "Determines whether an answer line is provided for each exercise."
 
-        Return insProp
+        Return catGeneral
     End Function
 
     Public Sub CreateStructure()

@@ -177,17 +177,17 @@ Public Class ExpandedNotation
         Dim lowRange As String = 1.ToString("N0", Globalization.CultureInfo.CurrentCulture)
         Dim sep As String = " to "
         Dim highRange As String = 9999999999999L.ToString("N0", Globalization.CultureInfo.CurrentCulture)
-        Dim rangRange As String = lowRange & sep & highRange
+        Dim validValues As String = lowRange & sep & highRange
 
 
         'RangeHigh Property
         prop = propGrid.AppendProperty(currentCategory, 1, "Range High", Me, "RangeHigh", "")
-        prop.Property.Comment = "Sets the high end of the value range. Valid values: " & rangRange
+        prop.Property.Comment = "Sets the high end of the value range. Valid values: " & validValues
         prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
         'RangeLow Property
         prop = propGrid.AppendProperty(currentCategory, 1, "Range Low", Me, "RangeLow", "")
-        prop.Property.Comment = "Sets the low end of the value range. Valid values: " & rangRange
+        prop.Property.Comment = "Sets the low end of the value range. Valid values: " & validValues
         prop.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
         'Distribution Property
