@@ -173,11 +173,11 @@ Public Class ShoppingProblemsValueSet
         Dim total As Decimal = ShoppingUtilities.CalculateTotalItemsCost(Items)
         Dim answer As Decimal = total
 
-        Dim x As String = ShoppingUtilities.GetItemsString(Items)
-        Dim n As String = "Someone"
+        Dim itemsText As String = ShoppingUtilities.GetItemsString(Items)
+        Dim shopperName As String = "Someone"
         Dim pronoun As String = "they"
         If ProblemName IsNot Nothing Then
-            n = ProblemName.Name
+            shopperName = ProblemName.Name
             If Not String.IsNullOrEmpty(ProblemName.SubjectivePronoun) Then pronoun = ProblemName.SubjectivePronoun
         End If
         Dim tax As String = ShoppingUtilities.ToPercentString(SalesTaxRate)
@@ -200,33 +200,33 @@ Public Class ShoppingProblemsValueSet
 
         Select Case ProblemIndex
             Case 1001
-                ProblemText = "If " & n & " wanted to buy " & x & ", how much would it cost?"
+                ProblemText = "If " & shopperName & " wanted to buy " & itemsText & ", how much would it cost?"
             Case 1002
-                ProblemText = n & " wants to purchase " & x & ". How much will it cost?"
+                ProblemText = shopperName & " wants to purchase " & itemsText & ". How much will it cost?"
             Case 1003
-                ProblemText = "If " & n & " buys " & x & " and pays with " & paid & ", how much change will " & pronoun & " get?"
+                ProblemText = "If " & shopperName & " buys " & itemsText & " and pays with " & paid & ", how much change will " & pronoun & " get?"
             Case 1004
-                ProblemText = n & " purchases " & x & " and pays with " & paid & ". How much change will " & pronoun & " get?"
+                ProblemText = shopperName & " purchases " & itemsText & " and pays with " & paid & ". How much change will " & pronoun & " get?"
             Case 1005
-                ProblemText = "What is the total cost of " & x & " with " & tax & " sales tax?"
+                ProblemText = "What is the total cost of " & itemsText & " with " & tax & " sales tax?"
             Case 1006
-                ProblemText = "If " & n & " wanted to buy " & x & ", how much would it cost with " & tax & " sales tax?"
+                ProblemText = "If " & shopperName & " wanted to buy " & itemsText & ", how much would it cost with " & tax & " sales tax?"
             Case 1007
-                ProblemText = n & " purchases " & x & ". How much will it cost with " & tax & " sales tax?"
+                ProblemText = shopperName & " purchases " & itemsText & ". How much will it cost with " & tax & " sales tax?"
             Case 1008
-                ProblemText = "What is the total cost of " & x & " with " & discount & " off?"
+                ProblemText = "What is the total cost of " & itemsText & " with " & discount & " off?"
             Case 1009
-                ProblemText = "If " & n & " wanted to buy " & x & ", how much would it cost with " & discount & " off?"
+                ProblemText = "If " & shopperName & " wanted to buy " & itemsText & ", how much would it cost with " & discount & " off?"
             Case 1010
-                ProblemText = n & " purchases " & x & ". How much will it cost with " & discount & " off?"
+                ProblemText = shopperName & " purchases " & itemsText & ". How much will it cost with " & discount & " off?"
             Case 1011
-                ProblemText = "What is the total cost of " & x & " with " & discount & " off and " & tax & " sales tax?"
+                ProblemText = "What is the total cost of " & itemsText & " with " & discount & " off and " & tax & " sales tax?"
             Case 1012
-                ProblemText = "If " & n & " wanted to buy " & x & ", how much would it cost with " & discount & " off and " & tax & " sales tax?"
+                ProblemText = "If " & shopperName & " wanted to buy " & itemsText & ", how much would it cost with " & discount & " off and " & tax & " sales tax?"
             Case 1013
-                ProblemText = n & " purchases " & x & ". How much will it cost with " & discount & " off and " & tax & " sales tax?"
+                ProblemText = shopperName & " purchases " & itemsText & ". How much will it cost with " & discount & " off and " & tax & " sales tax?"
             Case Else
-                ProblemText = "What is the total cost of " & x & "?"
+                ProblemText = "What is the total cost of " & itemsText & "?"
         End Select
 
         If ProblemTemplate <> String.Empty Then
@@ -235,7 +235,7 @@ Public Class ShoppingProblemsValueSet
             For Each item As ShoppingItem In Items
                 ProblemText = New Regex("<si>").Replace(ProblemText, item.ItemString, 1)
             Next
-            ProblemText = StringUtilities.CapitalizeText(Regex.Replace(ProblemText, "<n[mf]?>", n))
+            ProblemText = StringUtilities.CapitalizeText(Regex.Replace(ProblemText, "<n[mf]?>", shopperName))
             Select Case SolveFor
                 Case ShoppingProblemTemplate.SolveForType.TotalCost
                     answer = total
