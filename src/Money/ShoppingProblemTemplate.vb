@@ -24,9 +24,7 @@ Public Class ShoppingProblemTemplate
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
-        Dim temp As ShoppingProblemTemplate = CType(Me.MemberwiseClone, ShoppingProblemTemplate)
-
-        Return temp
+        Return Me.MemberwiseClone()
 
     End Function
 
