@@ -354,7 +354,7 @@ Public Class FractionGrids
         Dim w As Integer
         Dim ex As Exercise
 
-        Dim owna As Boolean = AnswerLine
+        Dim showAnswerLine As Boolean = AnswerLine
         Dim al As Integer
 
         For Each ex In Me.Items
@@ -364,7 +364,7 @@ Public Class FractionGrids
 
         For Each ex In Me.Items
             ex.AnswerLineWidth = al
-            ex.SetAnswerLineVisibility(owna)
+            ex.SetAnswerLineVisibility(showAnswerLine)
         Next
 
     End Sub

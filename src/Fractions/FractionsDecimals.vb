@@ -200,7 +200,7 @@ Public Class FractionsDecimals
     Public Overrides Sub GenerateNewData()
         Dim denom As Integer()
         Dim randomDenominator As Integer
-        Dim newcore As Boolean
+        Dim isDuplicate As Boolean
         Dim newfraction As Fraction
         Dim numer As Integer
         Dim cardinal As Integer
@@ -246,19 +246,19 @@ Public Class FractionsDecimals
 
                 newfraction = New Fraction(numer, randomDenominator, cardinal)
 
-                ' For the first exercise this loop is empty and newcore keeps its initial False,
+                ' For the first exercise this loop is empty and isDuplicate keeps its initial False,
                 ' so the fraction is added directly.
                 For n As Integer = 0 To i - 1
                     'compare fractions
                     If newfraction = myFractions(n) Then
-                        newcore = True
+                        isDuplicate = True
                         Exit For
                     Else
-                        newcore = False
+                        isDuplicate = False
                     End If
                 Next
 
-                If newcore = False Then
+                If isDuplicate = False Then
                     'found a new fraction, add fraction to collection
                     myFractions.Add(newfraction)
                     Exit Do

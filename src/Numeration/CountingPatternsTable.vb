@@ -751,7 +751,7 @@ Public Class CountingPatternsTable
             If myStringFormat Is Nothing Then
                 Throw New ArgumentNullException("stringFormat")
             End If
-            Dim playerBrush As New SolidBrush(Me.Color)
+            Dim myBrush As New SolidBrush(Me.Color)
             Dim myKeyBrush As New SolidBrush(Me.KeyColor)
             ' The font is rebuilt at the zoomed size for each draw and disposed at the end. Font
             ' must already be set by Refresh, or this line throws.
@@ -775,12 +775,12 @@ Public Class CountingPatternsTable
                     graphics.DrawString(Me.Text, myFont, myKeyBrush, rectangle, stringFormat)
                 End If
             Else
-                graphics.DrawString(Me.Text, myFont, playerBrush, rectangle, stringFormat)
+                graphics.DrawString(Me.Text, myFont, myBrush, rectangle, stringFormat)
             End If
             If Me.Picture.Image IsNot Nothing Then
                 Me.Picture.Draw(graphics, zoom, offsetLeft, offsetTop)
             End If
-            playerBrush.Dispose()
+            myBrush.Dispose()
             myKeyBrush.Dispose()
             myFont.Dispose()
             stringFormat.Dispose()
