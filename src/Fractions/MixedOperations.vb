@@ -508,9 +508,9 @@ Namespace Fractions
 
             Me.Items.Clear()
             For i As Integer = 0 To Me.ValueSets.Count - 1
-                Dim mergex As New MixedOperationsExercise(Me.ValueSets(i))
-                mergex.ExerciseIndex = i
-                Me.Items.Add(mergex)
+                Dim newExercise As New MixedOperationsExercise(Me.ValueSets(i))
+                newExercise.ExerciseIndex = i
+                Me.Items.Add(newExercise)
             Next
 
         End Sub
@@ -697,7 +697,7 @@ Namespace Fractions
             ' ======================================================================================
             Dim exerciseset As XPathNodeIterator
             Dim subtree As XPathNodeIterator
-            Dim merger As MixedOperationsValueSet
+            Dim valueSet As MixedOperationsValueSet
 
             ' ======================================================================================
             ' Get to the EXERCISE
@@ -714,11 +714,11 @@ Namespace Fractions
                 ' elements are passed to ReadXml. Sets are appended to whatever ValueSets already
                 ' holds.
                 Do While exerciseset.MoveNext
-                    merger = New MixedOperationsValueSet
+                    valueSet = New MixedOperationsValueSet
                     subtree = exerciseset.Current.SelectChildren(XPathNodeType.Element)
 
-                    merger.ReadXml(subtree)
-                    Me.ValueSets.Add(merger)
+                    valueSet.ReadXml(subtree)
+                    Me.ValueSets.Add(valueSet)
                 Loop
 
             End If
