@@ -253,14 +253,14 @@ Public Class Fraction
                 ' stays improper. Example: 1 14/4 reduces to 7/2, then becomes cardinal 1 + 3 = 4
                 ' with numerator 1, giving 4 1/2.
                 If (num >= den) Then
-                    cardNum = cardNum + CType(num \ den, Int32) ' Find the Cardinal Number
-                    num = CType(num Mod den, Int32) ' Find the remainder
+                    cardNum = cardNum + num \ den ' Find the Cardinal Number
+                    num = num Mod den ' Find the remainder
                 End If
             End If
 
             Me._numerator = num
             Me._denominator = den
-            Me._cardinalNumber = CType(cardNum, Int32)
+            Me._cardinalNumber = cardNum
 
         End If
 
@@ -346,8 +346,8 @@ Public Class Fraction
         ' denominator throws DivideByZeroException here. Example: 11/4 becomes 2 3/4, and any
         ' existing cardinal number is added to.
         If (num >= den) AndAlso (num <> 0) Then
-            cardNum = cardNum + CType(num \ den, Int32) ' Find the Cardinal Number
-            num = CType(num Mod den, Int32) ' Find the remainder
+            cardNum = cardNum + num \ den ' Find the Cardinal Number
+            num = num Mod den ' Find the remainder
         End If
 
         Me._numerator = num
@@ -432,7 +432,7 @@ Public Class Fraction
             If (den2 = 0) Then
                 Return 1
             Else
-                den1 = CType(den1 Mod den2, Int32)
+                den1 = den1 Mod den2
             End If
 
             'exit loop if den1 = 0, otherwise loop again
@@ -659,8 +659,8 @@ Public Class Fraction
             LCD = newImproperFraction1.Denominator
         End If
 
-        Dim intTempNumerator1 As Int32 = CType((LCD \ newImproperFraction1.Denominator) * newImproperFraction1.Numerator, Int32)
-        Dim intTempNumerator2 As Int32 = CType((LCD \ newImproperFraction2.Denominator) * newImproperFraction2.Numerator, Int32)
+        Dim intTempNumerator1 As Int32 = (LCD \ newImproperFraction1.Denominator) * newImproperFraction1.Numerator
+        Dim intTempNumerator2 As Int32 = (LCD \ newImproperFraction2.Denominator) * newImproperFraction2.Numerator
 
         Return New Fraction((intTempNumerator1 - intTempNumerator2), LCD, 0)
     End Operator
@@ -685,8 +685,8 @@ Public Class Fraction
             LCD = newImproperFraction1.Denominator
         End If
 
-        Dim intTempNumerator1 As Int32 = CType((LCD \ newImproperFraction1.Denominator) * newImproperFraction1.Numerator, Int32)
-        Dim intTempNumerator2 As Int32 = CType((LCD \ newImproperFraction2.Denominator) * newImproperFraction2.Numerator, Int32)
+        Dim intTempNumerator1 As Int32 = (LCD \ newImproperFraction1.Denominator) * newImproperFraction1.Numerator
+        Dim intTempNumerator2 As Int32 = (LCD \ newImproperFraction2.Denominator) * newImproperFraction2.Numerator
 
         Return New Fraction((intTempNumerator1 - intTempNumerator2), LCD, 0)
 
@@ -703,8 +703,8 @@ Public Class Fraction
         Dim denominator2 As Int32 = fraction2._denominator
         If denominator2 = 0 Then denominator2 = 1
 
-        Dim intTempImproperFraction1 As Int32 = CType((fraction1._cardinalNumber * denominator1) + fraction1._numerator, Int32)
-        Dim intTempImproperFraction2 As Int32 = CType((fraction2._cardinalNumber * denominator2) + fraction2._numerator, Int32)
+        Dim intTempImproperFraction1 As Int32 = (fraction1._cardinalNumber * denominator1) + fraction1._numerator
+        Dim intTempImproperFraction2 As Int32 = (fraction2._cardinalNumber * denominator2) + fraction2._numerator
 
         ' Both operands are made improper, and the result has cardinal 0 and is not reduced: 1 1/2
         ' × 2/3 = 3/2 × 2/3 = 6/6.
@@ -726,10 +726,10 @@ Public Class Fraction
         Dim denominator2 As Int32 = fraction2._denominator
         If denominator2 = 0 Then denominator2 = 1
 
-        Dim intTempImproperFraction1 As Int32 = CType((fraction1._cardinalNumber * denominator1) _
-            + fraction1._numerator, Int32)
-        Dim intTempImproperFraction2 As Int32 = CType((fraction2._cardinalNumber * denominator2) _
-            + fraction2._numerator, Int32)
+        Dim intTempImproperFraction1 As Int32 = (fraction1._cardinalNumber * denominator1) _
+            + fraction1._numerator
+        Dim intTempImproperFraction2 As Int32 = (fraction2._cardinalNumber * denominator2) _
+            + fraction2._numerator
 
         Return New Fraction( _
             intTempImproperFraction1 * intTempImproperFraction2, _
@@ -747,8 +747,8 @@ Public Class Fraction
         Dim denominator2 As Int32 = fraction2._denominator
         If denominator2 = 0 Then denominator2 = 1
 
-        Dim intTempImproperFraction1 As Int32 = CType((fraction1._cardinalNumber * denominator1) + fraction1._numerator, Int32)
-        Dim intTempImproperFraction2 As Int32 = CType((fraction2._cardinalNumber * denominator2) + fraction2._numerator, Int32)
+        Dim intTempImproperFraction1 As Int32 = (fraction1._cardinalNumber * denominator1) + fraction1._numerator
+        Dim intTempImproperFraction2 As Int32 = (fraction2._cardinalNumber * denominator2) + fraction2._numerator
 
         ' Multiplies by the reciprocal: 1 1/2 ÷ 2/3 = (3 × 3)/(2 × 2) = 9/4. A divisor whose value
         ' is zero gives a zero denominator here instead of an exception.
@@ -770,10 +770,10 @@ Public Class Fraction
         Dim denominator2 As Int32 = fraction2._denominator
         If denominator2 = 0 Then denominator2 = 1
 
-        Dim intTempImproperFraction1 As Int32 = CType((fraction1._cardinalNumber _
-            * denominator1) + fraction1._numerator, Int32)
-        Dim intTempImproperFraction2 As Int32 = CType((fraction2._cardinalNumber _
-            * denominator2) + fraction2._numerator, Int32)
+        Dim intTempImproperFraction1 As Int32 = (fraction1._cardinalNumber _
+            * denominator1) + fraction1._numerator
+        Dim intTempImproperFraction2 As Int32 = (fraction2._cardinalNumber _
+            * denominator2) + fraction2._numerator
 
         Return New Fraction(intTempImproperFraction1 * denominator2, _
             denominator1 * intTempImproperFraction2, 0)
@@ -840,8 +840,8 @@ Public Class Fraction
                 If fractionCopy2._denominator = 0 Then fractionCopy2._denominator = 1
                 intGCD = fractionCopy1._denominator * fractionCopy2._denominator
 
-                intTempNumerator1 = CType((intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator, Int32)
-                intTempNumerator2 = CType((intGCD \ fractionCopy2._denominator) * fractionCopy2._numerator, Int32)
+                intTempNumerator1 = (intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator
+                intTempNumerator2 = (intGCD \ fractionCopy2._denominator) * fractionCopy2._numerator
             Else
                 intTempNumerator1 = fractionCopy1._numerator
                 intTempNumerator2 = fractionCopy2._numerator
@@ -884,8 +884,8 @@ Public Class Fraction
                 If fractionCopy2._denominator = 0 Then fractionCopy2._denominator = 1
                 intGCD = fractionCopy1._denominator * fractionCopy2._denominator
 
-                intTempNumerator1 = CType((intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator, Int32)
-                intTempNumerator2 = CType((intGCD \ fractionCopy2._denominator) * fractionCopy2._numerator, Int32)
+                intTempNumerator1 = (intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator
+                intTempNumerator2 = (intGCD \ fractionCopy2._denominator) * fractionCopy2._numerator
             Else
                 intTempNumerator1 = fractionCopy1._numerator
                 intTempNumerator2 = fractionCopy2._numerator
@@ -929,8 +929,8 @@ Public Class Fraction
                 If fractionCopy2._denominator = 0 Then fractionCopy2._denominator = 1
                 intGCD = fractionCopy1._denominator * fractionCopy2._denominator
 
-                intTempNumerator1 = CType((intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator, Int32)
-                intTempNumerator2 = CType((intGCD \ fractionCopy2._denominator) * fractionCopy2._numerator, Int32)
+                intTempNumerator1 = (intGCD \ fractionCopy1._denominator) * fractionCopy1._numerator
+                intTempNumerator2 = (intGCD \ fractionCopy2._denominator) * fractionCopy2._numerator
             Else
                 intTempNumerator1 = fractionCopy1._numerator
                 intTempNumerator2 = fractionCopy2._numerator
