@@ -1361,7 +1361,7 @@ Namespace Algebra
 
             ' The first plus the third of three consecutive integers is 2n + 2. Example: n 8 gives
             ' 18.
-            mySum = CType((myNum1) + (myNum1 + 2), Integer)
+            mySum = (myNum1) + (myNum1 + 2)
             Me.ProblemText = "The sum of the first and third of three consecutive numbers is " + CType(mySum, String) + ". Find the numbers."
             Me.ProblemSolution = CType(myNum1, String) + ", " + CType(myNum1 + 1, String) + ", " + CType(myNum1 + 2, String)
         End Sub
@@ -1381,7 +1381,7 @@ Namespace Algebra
             myNum1 = Me.GeneratedValue1
             myMultiple = myRandom.Next(2, 11)
             ' Example: n 5 and multiple 3 give (5 + 2) + 15 = 22.
-            mySum = CType((myNum1 + 2) + (myNum1 * myMultiple), Integer)
+            mySum = (myNum1 + 2) + (myNum1 * myMultiple)
 
             Select Case myMultiple
                 Case 2
@@ -1414,7 +1414,7 @@ Namespace Algebra
             If Not MyMath.Utilities.IsEven(myNum1) Then myNum1 = myNum1 + 1
             myMultiple = myRandom.Next(2, 11)
             ' Example: n 6 and multiple 4 give 24 - 8 = 16, with the answer "6, 8".
-            myAnswer = CType((myNum1 * myMultiple) - (myNum1 + 2), Integer)
+            myAnswer = (myNum1 * myMultiple) - (myNum1 + 2)
 
             Select Case myMultiple
                 Case 2
@@ -1447,7 +1447,7 @@ Namespace Algebra
             If MyMath.Utilities.IsEven(myNum1) Then myNum1 = myNum1 + 1
             myMultiple = myRandom.Next(2, 11)
             ' Example: n 7 and multiple 3 give 27 - 7 = 20, with the answer "7, 9".
-            myAnswer = CType(((myNum1 + 2) * myMultiple) - myNum1, Integer)
+            myAnswer = ((myNum1 + 2) * myMultiple) - myNum1
 
             Select Case myMultiple
                 Case 2
@@ -1482,7 +1482,7 @@ Namespace Algebra
             myNum1 = Me.GeneratedValue1
             If Not MyMath.Utilities.IsEven(myNum1) Then myNum1 = myNum1 + 1
             myMultiple = myRandom.Next(2, 11)
-            myAnswer = CType((myMultiple * myNum1) - (myNum1 + 4), Integer)
+            myAnswer = (myMultiple * myNum1) - (myNum1 + 4)
             myNumSecond = myAnswer - (myNum1 + 2)
             myNumMore = StringUtilities.CapFirstChar(Trim(StringUtilities.NumberToWords(myNumSecond)))
 
@@ -1522,7 +1522,7 @@ Namespace Algebra
 
             ' Example: smaller 4, gap 3, 2 times the larger and 5 times the smaller give 14 + 20 =
             ' 34, with the answer "4, 7".
-            myAnswer = CType((myLargerMultiple * (myNum1 + myColl1)) + (mySmallerMultiple * myNum1), Integer)
+            myAnswer = (myLargerMultiple * (myNum1 + myColl1)) + (mySmallerMultiple * myNum1)
 
             Select Case myLargerMultiple
                 Case 2
