@@ -175,14 +175,13 @@ Public Class NumberProblemsExercise
         Dim o As NumberProblemsExercise
         ' MemberwiseClone shares the reference fields, so each one is replaced below. This keeps
         ' moving or recolouring the copy from changing the original.
-        Dim me1 As NumberProblemsExercise = Me.MemberwiseClone
-        o = CType(me1, NumberProblemsExercise)
+        o = CType(Me.MemberwiseClone, NumberProblemsExercise)
         o.m_valueSet = CType(m_valueSet.Clone, NumberProblemsValueSet)
         o.m_labels = CType(m_labels.Clone, XLabelCollection)
         o.m_answerLine = CType(m_answerLine.Clone, XLine)
         o.ExerciseNumber = CType(Me.ExerciseNumber.Clone, XLabel)
 
-        Return CType(o, Object)
+        Return o
     End Function
 #End Region
 #Region "Drawing Code"

@@ -367,7 +367,7 @@ Namespace Fractions
             Dim sub1 As EquivalentFractions = CType(MemberwiseClone(), EquivalentFractions)
             With sub1
                 ._valueSets = CType(ValueSets.Clone, TCollection(Of EquivalentFractionsValueSet))
-                sub1 = CType(MyBase.Clone(CType(sub1, EquivalentFractions)), EquivalentFractions)
+                sub1 = CType(MyBase.Clone(sub1), EquivalentFractions)
             End With
             Return sub1
         End Function
