@@ -259,7 +259,7 @@ Public Class EquationsDefinedVariableExpression
             End If
 
             mp.Expression = ParseValue
-            Dim mpValueAsString As String = CStr(mp.ValueAsString)
+            Dim mpValueAsString As String = mp.ValueAsString
             Dim mpValueAsDecimal As Decimal
             ' A result that does not parse as a current-culture decimal is treated like a parser
             ' error. On every failure path, Answer is left as it was.

@@ -410,7 +410,7 @@ Public Class EquationsExpression
             End If
 
             parser.Expression = ParseValue
-            Dim sD As String = CStr(parser.ValueAsString)
+            Dim sD As String = parser.ValueAsString
             ' On any failure the method returns False before Answer is rebuilt, so Answer keeps
             ' its earlier content.
             If Not Decimal.TryParse(sD, d) Then

@@ -134,7 +134,7 @@ Public Class NumberProblems
 			' Whatever is assigned, the stored text stays empty. This grid row exists to carry the
 			' edit button.
 			Value = String.Empty
-			_selectProblems = CStr(Value)
+			_selectProblems = Value
 		End Set
 	End Property
 
