@@ -478,8 +478,7 @@ Namespace Algebra
         Private Shared Function GetDecimalValue(ByVal value As Integer, ByVal decimalPlace As Integer) As String
             Dim multiplier As New Decimal((0.1) ^ decimalPlace)
             Dim number As Decimal = Decimal.Multiply(value, multiplier)
-            Dim string1 As String = Utilities.FormatNumber(number, decimalPlace, False)
-            Return string1
+            Return Utilities.FormatNumber(number, decimalPlace, False)
         End Function
 
         Private Sub CreateExercises()

@@ -667,8 +667,7 @@ NextTry:
             ' stays whole.
             Dim factor As New Decimal(Math.Pow(0.1, CDbl(decimalPlace)))
             Dim d As Decimal = value * factor
-            Dim s As String = Utilities.FormatNumber(d, decimalPlace, False)
-            Return s
+            Return Utilities.FormatNumber(d, decimalPlace, False)
         End Function
 
 #End Region

@@ -159,9 +159,7 @@ Public Class WagesExercise
     End Function
     Public Overrides Function AcquireFormattedSolution() As String
 
-        Dim formattedSolution As String = m_valueSet.Solution
-
-        Return formattedSolution
+        Return m_valueSet.Solution
 
     End Function
     Public Overrides Sub SetAnswerLineVisibility(ByVal visible As Boolean)

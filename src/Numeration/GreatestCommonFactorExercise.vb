@@ -395,9 +395,7 @@ Namespace Numeration
         End Function
 
         Public Overrides Function AcquireFormattedSolution() As String
-            Dim s As String
-            s = m_valueSet.Solution()
-            Return s
+            Return m_valueSet.Solution()
         End Function
         ''' <summary>
         ''' Shows or hides the answer line and all rule lines together.
