@@ -741,11 +741,11 @@ Namespace ConsumerMath
         ''' <returns>CompoundInterestValueSet object.</returns>
         ''' <remarks></remarks>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim dvo As CompoundInterestValueSet
+            Dim copy As CompoundInterestValueSet
             ' Every field is a value type or a String, so the shallow copy shares no state that
             ' one object could change through the other.
-            dvo = CType(Me.MemberwiseClone, CompoundInterestValueSet)
-            Return dvo
+            copy = CType(Me.MemberwiseClone, CompoundInterestValueSet)
+            Return copy
         End Function
 
 #End Region

@@ -142,12 +142,12 @@ Namespace Fractions
         Public Function Clone() As Object Implements ICloneable.Clone
             ' The fractions are cloned so that editing the copy leaves the original unchanged; all
             ' three must be set.
-            Dim dwne As DivisionWholeNumbersValueSet = CType(Me.MemberwiseClone(), DivisionWholeNumbersValueSet)
+            Dim copy As DivisionWholeNumbersValueSet = CType(Me.MemberwiseClone(), DivisionWholeNumbersValueSet)
 
-            dwne.Fraction1 = CType(Me.Fraction1.Clone(), Fraction)
-            dwne.Fraction2 = CType(Me.Fraction2.Clone(), Fraction)
-            dwne.Solution = CType(Me.Solution.Clone(), Fraction)
-            Return dwne
+            copy.Fraction1 = CType(Me.Fraction1.Clone(), Fraction)
+            copy.Fraction2 = CType(Me.Fraction2.Clone(), Fraction)
+            copy.Solution = CType(Me.Solution.Clone(), Fraction)
+            Return copy
         End Function
     End Class
 
