@@ -179,19 +179,19 @@ Partial Public Class MoneyInWords
 
         ' *** RANGE *** '
         Dim Low As String = 1.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
-        Dim Message As String = " to "
+        Dim RangeSeparator As String = " to "
         Dim High As String = 9999999999999L.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
-        Dim Payload As String = Low & Message & High
+        Dim ValidRange As String = Low & RangeSeparator & High
 
         ' *** RANGE HIGH *** '
         MyProp = propGrid.AppendProperty(StartingProp, 1, "Range High", Me, "RangeHigh", "")
-        MyProp.Property.Comment = "Sets the high end of the value range. Valid values: " & Payload
+        MyProp.Property.Comment = "Sets the high end of the value range. Valid values: " & ValidRange
         ' Range changes need new values, so this tag is the one that regenerates data.
         MyProp.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
 
         ' *** RANGE LOW *** '
         MyProp = propGrid.AppendProperty(StartingProp, 1, "Range Low", Me, "RangeLow", "")
-        MyProp.Property.Comment = "Sets the low end of the value range. Valid values: " & Payload
+        MyProp.Property.Comment = "Sets the low end of the value range. Valid values: " & ValidRange
         MyProp.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
 
         ' *** DISTRIBUTION *** '
