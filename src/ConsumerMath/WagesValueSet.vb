@@ -212,18 +212,18 @@ Public Class WagesValueSet
     ''' ----------------------------------------------------------------------------
     Public Sub CreateQuestion()
         ' Declarations.
-        Dim q As String = String.Empty
+        Dim grossPayString As String = String.Empty
         ' Worked example: rate 12.50, 8 hours and DeductionRate 15 give gross 100.00, deductions
         ' 15.00 and net 85.00.
-        Dim n As String
-        Dim h As String
-        Dim t As String = String.Empty
+        Dim hoursWorkedString As String
+        Dim hourlyRateString As String
+        Dim netPayString As String = String.Empty
         Dim deductionsPercent As String
         Dim deductions As String
 
         ' Initialization.
-        n = String.Empty
-        h = String.Empty
+        hoursWorkedString = String.Empty
+        hourlyRateString = String.Empty
         deductionsPercent = String.Empty
         deductions = String.Empty
 
@@ -236,17 +236,17 @@ Public Class WagesValueSet
         m_netPay = m_grossPay - m_deductions
 
         ' Format answer.
-        h = FormatCurrency(HourlyRate, 2)
+        hourlyRateString = FormatCurrency(HourlyRate, 2)
         ' Hours appear as whole numbers. CInt rounds halves to even (7.5 gives "eight hours"),
         ' while pay uses the exact value. Only 1 to 9 become words; 0 gives " hours" and larger
         ' values stay digits, e.g. "40 hours".
-        n = SmallNumToWord(CInt(HoursWorked)) + " " + TimePlurality(CInt(HoursWorked))
+        hoursWorkedString = SmallNumToWord(CInt(HoursWorked)) + " " + TimePlurality(CInt(HoursWorked))
         ' Uses the default Decimal text in the current culture, e.g. 7.5 gives "7.5%" under en-US.
         deductionsPercent = DeductionRate & "%"
         deductions = FormatCurrency(m_deductions, 2)
         ' FormatCurrency uses the current culture's currency symbol and separators.
-        q = FormatCurrency(m_grossPay, 2)
-        t = FormatCurrency(m_netPay, 2)
+        grossPayString = FormatCurrency(m_grossPay, 2)
+        netPayString = FormatCurrency(m_netPay, 2)
 
         ' Build the problem text.
         ProblemText = ProblemTemplate
@@ -257,18 +257,18 @@ Public Class WagesValueSet
         ProblemText = Regex.Replace(ProblemText, "<nf>", GetRandomFemaleName)
         ' Arguments are positional: gross, net, rate, hours, percent, deductions, then template.
         ' Swapping two of them silently swaps their tokens.
-        ProblemText = WagesUtilities.GetProblemText(q, t, h, n, deductionsPercent, deductions, ProblemText)
+        ProblemText = WagesUtilities.GetProblemText(grossPayString, netPayString, hourlyRateString, hoursWorkedString, deductionsPercent, deductions, ProblemText)
 
         ' Set solution.
         Select Case SolveFor
             Case SolveForColumn.GrossPay
-                Solution = q
+                Solution = grossPayString
             Case SolveForColumn.NetPay
-                Solution = t
+                Solution = netPayString
             Case SolveForColumn.HourlyRate
-                Solution = h
+                Solution = hourlyRateString
             Case SolveForColumn.HoursWorked
-                Solution = n
+                Solution = hoursWorkedString
             Case SolveForColumn.DeductionRate
                 Solution = deductionsPercent
             Case SolveForColumn.Deductions
