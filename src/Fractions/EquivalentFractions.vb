@@ -364,12 +364,12 @@ Namespace Fractions
         Public Overrides Function Clone() As Object
             ' MemberwiseClone copies the _valueSets reference, so it is replaced by a cloned
             ' collection before the base class finishes the copy.
-            Dim sub1 As EquivalentFractions = CType(MemberwiseClone(), EquivalentFractions)
-            With sub1
+            Dim clonedSet As EquivalentFractions = CType(MemberwiseClone(), EquivalentFractions)
+            With clonedSet
                 ._valueSets = CType(ValueSets.Clone, TCollection(Of EquivalentFractionsValueSet))
-                sub1 = CType(MyBase.Clone(sub1), EquivalentFractions)
+                clonedSet = CType(MyBase.Clone(clonedSet), EquivalentFractions)
             End With
-            Return sub1
+            Return clonedSet
         End Function
 
     End Class
