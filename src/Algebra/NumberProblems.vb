@@ -706,10 +706,10 @@ Public Class NumberProblems
 
 		' On OK, the problem list is replaced by the dialog's and the whole set is regenerated.
 		' Cancelling changes nothing.
-		Using projectionsDialog As New ProblemSelector(Problems)
-			result = projectionsDialog.ShowDialog()
+		Using selectorDialog As New ProblemSelector(Problems)
+			result = selectorDialog.ShowDialog()
 			If result = System.Windows.Forms.DialogResult.OK Then
-				_problems = projectionsDialog.Problems
+				_problems = selectorDialog.Problems
 				Me.ExerciseSetGenerate()
 				Return True
 			End If
