@@ -410,11 +410,11 @@ Namespace Fractions
 		End Function
 
 		Public Overrides Function Clone() As Object
-			Dim docData As DivisionWholeNumbers = CType(Me.MemberwiseClone(), DivisionWholeNumbers)
+			Dim copy As DivisionWholeNumbers = CType(Me.MemberwiseClone(), DivisionWholeNumbers)
 			' MemberwiseClone shares the collection, so the copy gets its own clone of ValueSets.
-			docData._valueSets = CType(Me.ValueSets.Clone, MyCollections.TCollection(Of DivisionWholeNumbersValueSet))
-			docData = CType(Clone(docData), DivisionWholeNumbers)
-			Return docData
+			copy._valueSets = CType(Me.ValueSets.Clone, MyCollections.TCollection(Of DivisionWholeNumbersValueSet))
+			copy = CType(Clone(copy), DivisionWholeNumbers)
+			Return copy
 		End Function
 	End Class
 End Namespace

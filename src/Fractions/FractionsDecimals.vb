@@ -494,15 +494,15 @@ Public Class FractionsDecimals
     End Function
 
     Public Overrides Function Clone() As Object
-        Dim e As FractionsDecimals = CType(Me.MemberwiseClone, FractionsDecimals)
+        Dim copy As FractionsDecimals = CType(Me.MemberwiseClone, FractionsDecimals)
 
         ' MemberwiseClone copies references, so without this the copy would share the value set
         ' collection. Other reference fields, such as myFractions, stay shared.
-        e._valueSets = CType(Me.ValueSets.Clone, TCollection(Of FractionsDecimalsValueSet))
+        copy._valueSets = CType(Me.ValueSets.Clone, TCollection(Of FractionsDecimalsValueSet))
 
-        e = CType(Clone(e), FractionsDecimals)
+        copy = CType(Clone(copy), FractionsDecimals)
 
-        Return e
+        Return copy
     End Function
 End Class
 End Namespace
