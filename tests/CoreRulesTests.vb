@@ -8,7 +8,7 @@ Imports ZallaLor.MathResourceStudio5.Enumerations
 Imports ZallaLor.MathResourceStudio5.MyMath
 
 ''' <summary>
-''' The MyMath.Utilities rules the worksheets draw their numbers from (issue 4).
+''' The MyMath.Utilities rules the worksheets draw their numbers from.
 ''' </summary>
 Public Class CoreRulesUtilitiesTests
     Inherits ProgramTest
@@ -174,8 +174,8 @@ Public Class CoreRulesUtilitiesTests
 End Class
 
 ''' <summary>
-''' Enumeration values in documents (issue 3), My.Resources (issue 8), and the spelling and
-''' expression replacements through the program's own code (issue 7).
+''' Enumeration values in documents, My.Resources, and the spell check and expression solving
+''' through the program's own code.
 ''' </summary>
 Public Class CoreRulesProgramTests
     Inherits ProgramTest

@@ -118,7 +118,7 @@ Public Class EngineTests
 
 #End Region
 
-#Region "Issue 10: pagination"
+#Region "Pagination"
 
     <Fact>
     Public Sub OneColumnSetsContinueOnTheNextPageWithoutSplittingRows()
@@ -204,7 +204,7 @@ Public Class EngineTests
 
 #End Region
 
-#Region "Issue 10: header and footer"
+#Region "Header and footer"
 
     <Fact>
     Public Sub HeaderTagsAreReplacedPerPageAndBandsShowFromTheirStartPage()
@@ -240,7 +240,7 @@ Public Class EngineTests
 
 #End Region
 
-#Region "Issue 10: licence banner"
+#Region "Licence banner"
 
     <Fact>
     Public Sub PrintingInTheEvaluationEditionBannersOnlySetsWhoseClassRequiresIt()
@@ -268,7 +268,7 @@ Public Class EngineTests
 
 #End Region
 
-#Region "Issue 6: property sheet"
+#Region "Property sheet"
 
     Private Shared Function FindRow(ByVal rows As PropertyEnumerator, ByVal label As String) As [Property]
         Dim e As PropertyEnumerator = rows.GetSiblingEnumerator()
@@ -312,7 +312,7 @@ Public Class EngineTests
 
 #End Region
 
-#Region "Issue 17: copied elements"
+#Region "Copied elements"
 
     <Fact>
     Public Sub DeletingAPastedCopyLeavesTheOriginalDrawable()
@@ -342,7 +342,7 @@ Public Class EngineTests
 
 #End Region
 
-#Region "Issue 32: mends"
+#Region "Rows and fonts"
 
     <Fact>
     Public Sub ZeroExercisesPerRowGivesEachExerciseItsOwnRow()

@@ -8,7 +8,7 @@ Imports ZallaLor.MathResourceStudio5.DocData
 Imports ZallaLor.MathResourceStudio5.WordProblems
 
 ''' <summary>
-''' Documents and data files read back what was written (issue 14): a document holding every
+''' Documents and data files read back what was written: a document holding every
 ''' worksheet type, saved and reopened as the workspace does it, and an editor's data file read by
 ''' its worksheet.
 ''' </summary>
@@ -140,7 +140,7 @@ Public Class PersistenceTests
 #End Region
 
     ''' <summary>
-    ''' Issue 14: a document with one set of each of the 106 types and the six design elements,
+    ''' A document with one set of each of the 106 types and the six design elements,
     ''' saved and reopened, shows the same elements, exercises, answers, answer banks and pages.
     ''' </summary>
     <Fact>
@@ -192,7 +192,7 @@ Public Class PersistenceTests
     End Sub
 
     ''' <summary>
-    ''' Issue 14: the word-problem objects editor's saved file, once it is the objects file in the
+    ''' The word-problem objects editor's saved file, once it is the objects file in the
     ''' settings, is what a new addition word-problem set draws its objects from.
     ''' </summary>
     <Fact>

@@ -4,8 +4,8 @@ Imports ZallaLor.MathResourceStudio5.Money
 Imports ZallaLor.MathResourceStudio5.MyCollections
 
 ''' <summary>
-''' Issue 14, item 6: the shopping set uses the templates its editor saves.
-''' Issue 17, item 5: a template naming more items than are active names items only.
+''' The shopping set uses the templates its editor saves, and a template naming more items than
+''' are active names items only.
 ''' </summary>
 Public Class ShoppingTemplatesTests
     Inherits ProgramTest

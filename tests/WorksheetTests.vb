@@ -7,7 +7,7 @@ Imports ZallaLor.MathResourceStudio5.MyMath
 Imports ExerciseItem = ZallaLor.MathResourceStudio5.Items.Exercise
 
 ''' <summary>
-''' The worksheet types of issues 12 and 13, each created by class name from SetReferences and
+''' The worksheet types, each created by class name from SetReferences and
 ''' generated as UDocument.AddSetElement does, checked against the rule the type states.
 ''' </summary>
 Public Class WorksheetTests
@@ -68,7 +68,7 @@ Public Class WorksheetTests
 
 #End Region
 
-#Region "Issue 12: basic operations"
+#Region "Basic operations"
 
     ''' <summary>Both values within their ranges and the answer shown as expected.</summary>
     Private Shared Sub AssertFact(ByVal f As Decimal(), ByVal low1 As Decimal, ByVal high1 As Decimal, ByVal low2 As Decimal, ByVal high2 As Decimal, ByVal answer As Decimal)
@@ -134,7 +134,7 @@ Public Class WorksheetTests
 
 #End Region
 
-#Region "Issue 12: fact families, scientific notation, before/after/between"
+#Region "Fact families, scientific notation, before/after/between"
 
     <Fact>
     Public Sub FactFamilies_ShowTheFourFactsOfASumOrAProduct()
@@ -201,7 +201,7 @@ Public Class WorksheetTests
 
 #End Region
 
-#Region "Issue 13: rounding, place value, make a sum"
+#Region "Rounding, place value, make a sum"
 
     <Fact>
     Public Sub RoundingNumbers_RoundsToAnActivePlaceCommonlyOrToEven()
@@ -271,7 +271,7 @@ Public Class WorksheetTests
 
 #End Region
 
-#Region "Issue 13: measures and money"
+#Region "Measures and money"
 
     <Fact>
     Public Sub MetricMeasure_MultipliesByTenPerLevelAndDropsTrailingZeros()
@@ -372,7 +372,7 @@ Public Class WorksheetTests
 
 #End Region
 
-#Region "Issue 32: mends"
+#Region "Operations, layout and shuffling"
 
     <Fact>
     Public Sub AdvancedDivision_CurrencyAnswersAreRoundedToCents()
@@ -479,7 +479,7 @@ Public Class WorksheetTests
 
 #End Region
 
-#Region "Issue 34: mends"
+#Region "Measures, money, puzzles and copies"
 
     <Fact>
     Public Sub USMeasure_ConvertsTablespoonsToGallonsAt256PerGallon()
