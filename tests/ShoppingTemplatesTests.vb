@@ -20,7 +20,7 @@ Public Class ShoppingTemplatesTests
             Assert.True(CBool(GetType(ShoppingTemplateEditor).GetMethod("SaveCollection", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, New Object() {path})))
         End Using
 
-        Dim saved As String = FormWorkspace.AppSettings.TemplatesShoppingFilePath
+        Dim oldPath As String = FormWorkspace.AppSettings.TemplatesShoppingFilePath
         Try
             ' As the editor's Save As and OK leave it.
             FormWorkspace.AppSettings.TemplatesShoppingFilePath = path
@@ -42,7 +42,7 @@ Public Class ShoppingTemplatesTests
                 Assert.Equal(items.Sum(Function(i) i.UnitPrice * i.Quantity).ToString("C", CultureInfo.CurrentCulture), v.ProblemSolution)
             Next
         Finally
-            FormWorkspace.AppSettings.TemplatesShoppingFilePath = saved
+            FormWorkspace.AppSettings.TemplatesShoppingFilePath = oldPath
             IO.File.Delete(path)
         End Try
     End Sub
