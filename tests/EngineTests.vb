@@ -12,7 +12,7 @@ Imports ZallaLor.MathResourceStudio5.Enumerations
 Public Class EngineTests
     Inherits ProgramTest
 
-    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
+    Private Const AnyAccess As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
 
 #Region "Helpers"
 
@@ -283,7 +283,7 @@ Public Class EngineTests
 
     ''' <summary>What the row's in-place editor does on Enter with the typed text (Friend in the stand-in).</summary>
     Private Shared Function TypeIntoRow(ByVal grid As PropertyGrid, ByVal row As [Property], ByVal text As String) As Boolean
-        Return CBool(GetType(PropertyGrid).GetMethod("CommitText", Hidden).Invoke(grid, New Object() {row, text}))
+        Return CBool(GetType(PropertyGrid).GetMethod("CommitText", AnyAccess).Invoke(grid, New Object() {row, text}))
     End Function
 
     <Fact>

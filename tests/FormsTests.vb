@@ -11,7 +11,7 @@ Imports ZallaLor.MathResourceStudio5.MyMath
 Public Class FormsTests
     Inherits ProgramTest
 
-    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+    Private Const AnyAccess As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
     ''' <summary>It needs an open document; MainWindowRunsADocumentThroughItsCommands covers it.</summary>
     Private Const PrintDialogName As String = "ZallaLor.MathResourceStudio5.FormPrintDialog"
@@ -42,13 +42,13 @@ Public Class FormsTests
 
     ''' <summary>Clicks a DotNetBar item through the strip item that shows it, as a user's click does.</summary>
     Private Shared Sub ClickItem(ByVal item As BaseItem)
-        Dim view As ToolStripItem = CType(GetType(BaseItem).GetProperty("View", Hidden).GetValue(item), ToolStripItem)
+        Dim view As ToolStripItem = CType(GetType(BaseItem).GetProperty("View", AnyAccess).GetValue(item), ToolStripItem)
         Assert.True(view.Visible AndAlso view.Enabled, item.Name & " cannot be clicked")
         Dim host As ToolStripControlHost = TryCast(view, ToolStripControlHost)
         If host Is Nothing Then
             view.PerformClick()
         Else
-            GetType(Control).GetMethod("OnClick", Hidden).Invoke(host.Control, {System.EventArgs.Empty})
+            GetType(Control).GetMethod("OnClick", AnyAccess).Invoke(host.Control, {System.EventArgs.Empty})
         End If
         Pump()
     End Sub
@@ -76,7 +76,7 @@ Public Class FormsTests
     Private Shared Sub Collect(ByVal owner As Object, ByVal found As List(Of Object), ByVal depth As Integer)
         Dim t As Type = owner.GetType()
         While t IsNot Nothing
-            For Each field As FieldInfo In t.GetFields(Hidden Or BindingFlags.DeclaredOnly)
+            For Each field As FieldInfo In t.GetFields(AnyAccess Or BindingFlags.DeclaredOnly)
                 Dim value As Object = field.GetValue(owner)
                 If value Is Nothing OrElse value.GetType().IsPrimitive OrElse TypeOf value Is String Then Continue For
                 found.Add(value)
@@ -125,7 +125,7 @@ Public Class FormsTests
         For Each t As Type In forms.Where(Function(f) f.FullName <> PrintDialogName)
             Try
                 ' The constructor the program calls: the one taking the set's data where there is one.
-                Dim ctor As ConstructorInfo = t.GetConstructors(Hidden).OrderBy(Function(c) c.GetParameters().Length).Last()
+                Dim ctor As ConstructorInfo = t.GetConstructors(AnyAccess).OrderBy(Function(c) c.GetParameters().Length).Last()
                 Dim opened As Control = CType(ctor.Invoke(ctor.GetParameters().Select(Function(p) Argument(p.ParameterType, found)).ToArray()), Control)
                 Dim window As Form = TryCast(opened, Form)
                 If window Is Nothing Then

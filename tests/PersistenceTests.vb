@@ -15,14 +15,14 @@ Imports ZallaLor.MathResourceStudio5.WordProblems
 Public Class PersistenceTests
     Inherits ProgramTest
 
-    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
+    Private Const AnyAccess As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
 
 #Region "Helpers"
 
     ''' <summary>Calls a Friend or Private member (of a type, when target is a Type).</summary>
     Private Shared Function CallHidden(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Dim t As Type = If(TypeOf target Is Type, DirectCast(target, Type), target.GetType())
-        Return t.GetMethod(name, Hidden).Invoke(If(TypeOf target Is Type, Nothing, target), args)
+        Return t.GetMethod(name, AnyAccess).Invoke(If(TypeOf target Is Type, Nothing, target), args)
     End Function
 
     Private Shared Function ProgramType(ByVal name As String) As Type
@@ -149,14 +149,14 @@ Public Class PersistenceTests
         ' AppSettings.ReadProperties fills at start-up.
         CallHidden(ProgramType("StringUtilities"), "ProcessCurrentlyActiveNumberWordSet")
         Dim doc As UDocument = NewDocument()
-        Dim setReferences As Object = GetType(FormWorkspace).GetProperty("SetReferences", Hidden).GetValue(Nothing)
+        Dim setReferences As Object = GetType(FormWorkspace).GetProperty("SetReferences", AnyAccess).GetValue(Nothing)
         Dim classNames As New List(Of String)
-        For Each reference As Object In CType(setReferences.GetType().GetProperty("Items", Hidden).GetValue(setReferences), IEnumerable)
-            Dim className As String = CStr(reference.GetType().GetProperty("ClassName", Hidden).GetValue(reference))
+        For Each reference As Object In CType(setReferences.GetType().GetProperty("Items", AnyAccess).GetValue(setReferences), IEnumerable)
+            Dim className As String = CStr(reference.GetType().GetProperty("ClassName", AnyAccess).GetValue(reference))
             ' Without its images folder beside the program, Counting Money asks through two
             ' warnings (MessageBox) before falling back to its built-in coins.
             If className = "Money.CountingMoney" AndAlso Not Directory.Exists(Path.Combine(Application.StartupPath, "images", "money", "USD")) Then Continue For
-            doc.AddSetElement(CStr(reference.GetType().GetProperty("ListName", Hidden).GetValue(reference)), True)
+            doc.AddSetElement(CStr(reference.GetType().GetProperty("ListName", AnyAccess).GetValue(reference)), True)
             classNames.Add(className)
         Next
         For Each designName As String In {"Horizontal Line", "Text Block", "Title", "Vertical Space", "Number Line", "Fraction Line"}
