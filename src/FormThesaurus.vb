@@ -39,7 +39,7 @@ Public Class FormThesaurus
     Private Sub ButtonSearchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonSearch.Click
 
         '*** Initialize
-        Dim myMeaninglessText As Integer
+        Dim myMeaningStart As Integer
         ' This local hides the field of the same name, so the field is reached through Me.myTerms.
         Dim myTerms As ArrayList = Nothing
         Dim myMeaning As String = String.Empty
@@ -60,9 +60,9 @@ Public Class FormThesaurus
             If myTerm.Value.IndexOf("]", StringComparison.OrdinalIgnoreCase) > -1 Then
                 ' Skip the "]" and the one character after it, so "[a] big" gives index 2 + 2 = 4
                 ' and the meaning "big".
-                myMeaninglessText = myTerm.Value.IndexOf("]", StringComparison.OrdinalIgnoreCase) + 2
-                If myMeaninglessText < myTerm.Value.Length Then
-                    myMeaning = myTerm.Value.Substring(myMeaninglessText) & " (" & myTerm.WordType.ToLower(CultureInfo.CurrentCulture) & ")"
+                myMeaningStart = myTerm.Value.IndexOf("]", StringComparison.OrdinalIgnoreCase) + 2
+                If myMeaningStart < myTerm.Value.Length Then
+                    myMeaning = myTerm.Value.Substring(myMeaningStart) & " (" & myTerm.WordType.ToLower(CultureInfo.CurrentCulture) & ")"
                 Else
                     myMeaning = "(" & myTerm.WordType.ToLower(CultureInfo.CurrentCulture) & ")"
                 End If
