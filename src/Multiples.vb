@@ -158,16 +158,16 @@ Public Class Multiples
                 Next
 
                 If Not myIntegerAlreadyExists Then
-                    Dim mmm As New MultiplesValueSet()
-                    mmm.NumericValue = myInteger
-                    ValueSets.Add(mmm)
+                    Dim newValueSet As New MultiplesValueSet()
+                    newValueSet.NumericValue = myInteger
+                    ValueSets.Add(newValueSet)
                     Exit Do
                 Else
                     'just use it if too many tries to find unique
                     If myCounter = 1000 Then
-                        Dim mmm As New MultiplesValueSet()
-                        mmm.NumericValue = myInteger
-                        ValueSets.Add(mmm)
+                        Dim newValueSet As New MultiplesValueSet()
+                        newValueSet.NumericValue = myInteger
+                        ValueSets.Add(newValueSet)
                         DuplicateCount += 1
                     End If
                 End If
