@@ -184,8 +184,7 @@ Public Class FactorsExercise
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
-        Dim sqrt As String = _valueSet.Solution
-        Return sqrt
+        Return _valueSet.Solution
     End Function
 
     Public Overrides Sub SetAnswerLineVisibility(ByVal visible As Boolean)

@@ -214,8 +214,7 @@ Public Class MultiplesExercise
 
 
     Public Overrides Function AcquireFormattedSolution() As String
-        Dim solution As String = _valueSet.Solution
-        Return solution
+        Return _valueSet.Solution
     End Function
 
 

@@ -22,8 +22,7 @@ Public Class MultiplesValueSet
 
     ' solve the problem and assign the value to the solution
     Public Sub CalculateSolution()
-        Dim s As String = Utilities.GetMultiples(NumericValue, NumberOfMultiples)
-        Solution = s
+        Solution = Utilities.GetMultiples(NumericValue, NumberOfMultiples)
     End Sub
 
 
