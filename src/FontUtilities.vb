@@ -286,8 +286,7 @@ Friend Module FontUtilities
     ''' </summary>
     Friend Function GetTextStyleColor() As System.Drawing.Color
         Dim colorTable As Office2007ColorTable = CType(GlobalManager.Renderer, Office2007Renderer).ColorTable
-        Dim currentColor As Color = colorTable.CheckBoxItem.Default.Text
-        Return currentColor
+        Return colorTable.CheckBoxItem.Default.Text
     End Function
 #End Region
 

@@ -74,14 +74,12 @@ Public Class FormImageResize
     ''' </summary>
     Private Function GetProportionedWidth(ByVal newHeight As Integer, ByVal originalHeight As Integer, ByVal originalWidth As Integer) As Integer
         Dim heightPct As Single = newHeight / originalHeight
-        Dim width As Integer = CInt(originalWidth * heightPct)
-        Return width
+        Return CInt(originalWidth * heightPct)
     End Function
 
     Private Function GetProportionedHeight(ByVal newWidth As Integer, ByVal originalWidth As Integer, ByVal originalHeight As Integer) As Integer
         Dim widthPct As Single = newWidth / originalWidth
-        Dim height As Integer = CInt(originalHeight * widthPct)
-        Return height
+        Return CInt(originalHeight * widthPct)
     End Function
 
 End Class

@@ -126,8 +126,7 @@ Public Class MeanMedianModeValueSet
 
     Private Function FindTheRange(ByVal values As MyCollections.TCollection(Of Decimal)) As Decimal
         ' Last minus first of the ordered list.
-        Dim myResult As Decimal = Decimal.Subtract(values(values.Count - 1), values(0))
-        Return myResult
+        Return Decimal.Subtract(values(values.Count - 1), values(0))
     End Function
 
     Private Function FindTheMode(ByVal values As MyCollections.TCollection(Of Decimal)) As String
