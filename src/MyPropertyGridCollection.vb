@@ -349,8 +349,7 @@ Public Class MyPropertyGridCollection
                 End If
         End Select
         If Integer.TryParse(e.Value, currentIncrement) Then
-            Dim newIncrement As Integer = currentIncrement + increment
-            e.Value = CStr(newIncrement)
+            e.Value = CStr(currentIncrement + increment)
         End If
         MyBase.OnPropertyUpDown(e)
     End Sub
