@@ -942,8 +942,7 @@ Partial Public Class FormWorkspace
         If doc Is Nothing Then
             Return
         End If
-        Dim answer As DialogResult = Utilities.ShowWarningMessageYesNo("New exercise values will be generated for all exercise sets in the document and any custom edits will be lost." & vbCrLf & vbCrLf & "Do you want to continue?")
-        If answer = Windows.Forms.DialogResult.Yes Then
+        If Utilities.ShowWarningMessageYesNo("New exercise values will be generated for all exercise sets in the document and any custom edits will be lost." & vbCrLf & vbCrLf & "Do you want to continue?") = Windows.Forms.DialogResult.Yes Then
             doc.GenerateSets()
             UpdateAllButtons()
         End If
