@@ -153,13 +153,13 @@ Public Class MetricMeasure
 
         ' Answer lines only need a document refresh, so this property is tagged DocumentRefresh.
         ' The other settings are tagged ExerciseSetGenerate.
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.Boolean, PropDataType), "Answer Lines", Me, "AnswerLine", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.Boolean, "Answer Lines", Me, "AnswerLine", String.Empty)
         p.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         p.Property.Value.Look = New PropertyCheckboxLook
         p.Property.Tag = PropertyTagEnumeration.DocumentRefresh
         p.Property.Comment = "Determines whether an answer line is provided for each exercise."
 
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.Strings, PropDataType), "Units of Measure", Me, "SelectMeasures", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.Strings, "Units of Measure", Me, "SelectMeasures", String.Empty)
         p.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         p.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
         p.Property.Comment = "Selects the active metric units."
@@ -169,15 +169,15 @@ Public Class MetricMeasure
         Dim strValidValues As String = 1.ToString("N0", CultureInfo.CurrentCulture) _
             & " to " & 9999999.ToString("N0", CultureInfo.CurrentCulture)
 
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.Int64, PropDataType), "Range High", Me, "RangeHigh", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.Int64, "Range High", Me, "RangeHigh", String.Empty)
         p.Property.Comment = "Sets the high end of the value range. Valid values: " & strValidValues
         p.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.Int64, PropDataType), "Range Low", Me, "RangeLow", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.Int64, "Range Low", Me, "RangeLow", String.Empty)
         p.Property.Comment = "Sets the low end of the value range. Valid values: " & strValidValues
         p.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.ListIndex, PropDataType), "Distribution", Me, "Distribution", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.ListIndex, "Distribution", Me, "Distribution", String.Empty)
         p.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         p.Property.Value.Look = New PropertyRadioButtonLook
         ' Each radio option gets its own row, so the height follows the number of displayed
@@ -190,20 +190,20 @@ Public Class MetricMeasure
         p.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
         p.Property.Comment = "Sets the number of decimal places in each number."
 
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.Boolean, PropDataType), "Round", Me, "Round", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.Boolean, "Round", Me, "Round", String.Empty)
         p.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         p.Property.Value.Look = New PropertyCheckboxLook
         p.Property.Comment = "Determines whether numbers are rounded down to highest value. Example: 289 becomes 200."
         p.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
 
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.ListIndex, PropDataType), "Conversion Direction", Me, "ConversionDirection", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.ListIndex, "Conversion Direction", Me, "ConversionDirection", String.Empty)
         p.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         p.Property.Value.Look = New PropertyRadioButtonLook
         p.Property.HeightMultiplier = p.Property.Value.GetDisplayedValues.Length()
         p.Property.Tag = PropertyTagEnumeration.ExerciseSetGenerate
         p.Property.Comment = "Sets the direction of the conversion."
 
-        p = propGrid.AppendProperty(enumer, CType(PropDataType.ListIndex, PropDataType), "Liter Symbol Format", Me, "LiterFormat", String.Empty)
+        p = propGrid.AppendProperty(enumer, PropDataType.ListIndex, "Liter Symbol Format", Me, "LiterFormat", String.Empty)
         p.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         p.Property.Value.Look = New PropertyRadioButtonLook
         p.Property.HeightMultiplier = p.Property.Value.GetDisplayedValues.Length()
