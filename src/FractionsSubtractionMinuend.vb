@@ -353,7 +353,7 @@ Public Class FractionsCardinalNumberProperties
         propEnum.Property.Value.Look = New PropertyRadioButtonLook
         ' One row height is given per displayed choice so every radio button is visible. With
         ' three labels the multiplier is 3.
-        propEnum.Property.HeightMultiplier = CType(propEnum.Property.Value.GetDisplayedValues, Array).Length
+        propEnum.Property.HeightMultiplier = propEnum.Property.Value.GetDisplayedValues.Length
         propEnum.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
         propEnum.Property.Comment = "Determines whether cardinal number values are displayed as mixed numbers or improper fractions."
 

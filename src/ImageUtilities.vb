@@ -162,7 +162,7 @@ Module ImageUtilities
             If Not image Is Nothing Then
                 stream = New MemoryStream
                 Try
-                    image.Save(DirectCast(stream, Stream), Imaging.ImageFormat.Png)
+                    image.Save(stream, Imaging.ImageFormat.Png)
                 Catch ex As ArgumentException
                     Return String.Empty
                 Catch ex As ExternalException

@@ -124,7 +124,7 @@ Public Class MyMultiplicandProperties
         'Distribution
         enumX = propGrid.AppendProperty(enumMain, 3, "Distribution", Me, "Distribution", "")
         enumX.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
-        enumX.Property.Value.Look = CType(New PropertyRadioButtonLook, PropertyLook)
+        enumX.Property.Value.Look = New PropertyRadioButtonLook
         ' One row per displayed value, so each radio button gets its own line (two for Normal and
         ' Balanced).
         enumX.Property.HeightMultiplier = enumX.Property.Value.GetDisplayedValues.Length
@@ -143,7 +143,7 @@ Public Class MyMultiplicandProperties
         'Round
         enumX = propGrid.AppendProperty(enumMain, 2, "Round", Me, "Round", "")
         enumX.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
-        enumX.Property.Value.Look = CType(New PropertyCheckboxLook, PropertyLook)
+        enumX.Property.Value.Look = New PropertyCheckboxLook
         enumX.Property.Comment = "Determines whether numbers are rounded down to highest value. Example: 289 becomes 200."
         enumX.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetUpdate
     End Sub
