@@ -369,7 +369,7 @@ Public Class FormDocumentHeaderFooter
             Case "Italic"
                 Return FontStyle.Italic
             Case "Bold, Italic"
-                Return CType(FontStyle.Bold Or FontStyle.Italic, FontStyle)
+                Return FontStyle.Bold Or FontStyle.Italic
             Case Else
                 Return FontStyle.Regular
         End Select
