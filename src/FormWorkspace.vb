@@ -1259,7 +1259,7 @@ Partial Public Class FormWorkspace
     ''' the exercise sets of this edition; then generate-all and shuffle-all the given number of
     ''' times and, if ticked, the answer banks shown. Without Documents ticked the work goes into
     ''' the active document (a new one if none is open); without Sections into its active section.
-    ''' The delay is read as seconds and waited after each element.
+    ''' The delay is read as seconds and waited after each element, generate-all and shuffle-all.
     ''' </summary>
     Private Sub RunTesting()
         Dim documents, sections, designElements, exerciseSets, generateAll, shuffleAll, delay As Integer
