@@ -582,14 +582,14 @@ Public Class FormPictureEditor
                     End Try
                     ' Use the header.
                     Dim metaFileHeader As System.Drawing.Imaging.MetafileHeader = metaFile.GetMetafileHeader
-                    Dim metafileSourceHeight As Integer = metaFileHeader.Bounds.Width
-                    Dim metafileSourceWidth As Integer = metaFileHeader.Bounds.Height
+                    Dim metafileSourceWidth As Integer = metaFileHeader.Bounds.Width
+                    Dim metafileSourceHeight As Integer = metaFileHeader.Bounds.Height
                     imageWidth = metaFileHeader.Bounds.Width
                     imageHeight = metaFileHeader.Bounds.Height
                     metaFileImage = New Drawing.Bitmap(imageWidth, imageHeight, Drawing.Imaging.PixelFormat.Format32bppRgb)
                     Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(metaFileImage)
                     g.Clear(System.Drawing.Color.White)
-                    Dim metaFileCopyRect As New Rectangle(0, 0, metafileSourceHeight, metafileSourceWidth)
+                    Dim metaFileCopyRect As New Rectangle(0, 0, metafileSourceWidth, metafileSourceHeight)
                     Dim targetCopyRect As New Rectangle(0, 0, imageWidth, imageHeight)
                     g.CompositingQuality = Drawing.Drawing2D.CompositingQuality.HighQuality
                     g.SmoothingMode = Drawing.Drawing2D.SmoothingMode.HighQuality
