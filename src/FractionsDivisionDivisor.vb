@@ -19,7 +19,7 @@ Public Class FractionsDivisionDivisor
         ' the clone's ranges independent of the original's.
         fdd = CType(MemberwiseClone(), FractionsDivisionDivisor)
         If _cardinalNumbers IsNot Nothing Then
-            fdd._cardinalNumbers = CType(CType(_cardinalNumbers, ICloneable).Clone(), FractionsCardinalNumberProperties)
+            fdd._cardinalNumbers = CType(_cardinalNumbers.Clone(), FractionsCardinalNumberProperties)
         End If
 
         Return fdd
@@ -154,7 +154,7 @@ Public Class FractionsDivisionDividend
         ' Shallow copy, then CardinalNumbers is copied separately so it is not shared.
         fdd2 = CType(MemberwiseClone(), FractionsDivisionDividend)
         If _cardinalNumbers IsNot Nothing Then
-            fdd2._cardinalNumbers = CType(CType(_cardinalNumbers, ICloneable).Clone(), FractionsCardinalNumberProperties)
+            fdd2._cardinalNumbers = CType(_cardinalNumbers.Clone(), FractionsCardinalNumberProperties)
         End If
 
         Return fdd2
