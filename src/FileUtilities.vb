@@ -34,7 +34,7 @@ Module FileUtilities
     ' The product folder lives under the roaming application data folder, in ValriTec\Math
     ' Resource Studio 5.
     productPath = applicationDataPath & "\ValriTec\Math Resource Studio 5"
-    Dim errorMessage As String = DirectoryExists(productPath)
+    Dim errorMessage As String = CreateDirectoryIfMissing(productPath)
     If errorMessage <> String.Empty Then
       Utilities.ShowWarningMessage("Failed to create the Math Resource Studio 5 product folder in application data folder. Reason: " & errorMessage)
       Return String.Empty
@@ -43,11 +43,11 @@ Module FileUtilities
   End Function
 
   ''' <summary>
-  ''' Despite the name, this creates the folder when it is missing. It returns an empty string when
+  ''' Creates the folder when it is missing. It returns an empty string when
   ''' the folder exists or was created, and otherwise the exception message. Callers treat any
   ''' non-empty result as failure. Exceptions not listed here are not caught.
   ''' </summary>
-  Public Function DirectoryExists(ByVal directoryPath As String) As String
+  Public Function CreateDirectoryIfMissing(ByVal directoryPath As String) As String
     Dim errorMessage As String = String.Empty
     If IO.Directory.Exists(directoryPath) = True Then
       Return errorMessage
@@ -87,7 +87,7 @@ Module FileUtilities
       Catch retryArgumentExecption As ArgumentException
       End Try
     End Try
-    ' The folder is created here directly rather than through DirectoryExists, so each failure
+    ' The folder is created here directly rather than through CreateDirectoryIfMissing, so each failure
     ' shows its own warning and returns empty.
     valriTecPath = documentsFolder & "\ValriTec"
     If IO.Directory.Exists(valriTecPath) = False Then
@@ -132,7 +132,7 @@ Module FileUtilities
       End If
       directoryPath = docsPath & "\" & "Quick Documents"
     End If
-    Dim errorMessage As String = DirectoryExists(directoryPath)
+    Dim errorMessage As String = CreateDirectoryIfMissing(directoryPath)
     If errorMessage <> String.Empty Then
       Utilities.ShowWarningMessage("Failed to create the Quick Documents folder. Reason: " & errorMessage)
       Return String.Empty
