@@ -420,7 +420,7 @@ Module FileUtilities
   ''' the major version. A function that ends without Return yields the Integer default of 0.
   ''' Exceptions from GetFileVersionInfo are not caught here.
   ''' </summary>
-  Public Function IsCompatibleDocumentFile(ByVal filePath As String) As Integer
+  Public Function AcquireCompatibleDocumentVersion(ByVal filePath As String) As Integer
     Dim fileVersionInformation As FileVersionInfo = Nothing
     Try
       fileVersionInformation = GetFileVersionInfo(filePath)

@@ -177,7 +177,7 @@ Partial Public Class FormWorkspace
             Return
         End If
 
-        If FileUtilities.IsCompatibleDocumentFile(filePath) = 0 Then
+        If FileUtilities.AcquireCompatibleDocumentVersion(filePath) = 0 Then
             Utilities.ShowWarningMessage(My.Resources.MessageDocumentFileCannotBeOpened & " " & filePath)
             Return
         End If
