@@ -44,12 +44,9 @@ Public Class NumberWord
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
-        Dim newOustandingWord As NumberWord
         ' A shallow copy is enough because the only field is a String, which is immutable, so the
         ' copy and the original share nothing that can change.
-        newOustandingWord = DirectCast(Me.MemberwiseClone(), NumberWord)
-
-        Return newOustandingWord
+        Return DirectCast(Me.MemberwiseClone(), NumberWord)
 
     End Function
 

@@ -204,8 +204,7 @@ Public Class OrderingNumbersValueSet : Implements ICloneable
     ''' original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim up As OrderingNumbersValueSet = DirectCast(MyBase.MemberwiseClone(), OrderingNumbersValueSet)
-        Return up
+        Return DirectCast(MyBase.MemberwiseClone(), OrderingNumbersValueSet)
     End Function
 
 #End Region 'ICloneable

@@ -30,8 +30,7 @@ Public Class PatternItem : Implements ICloneable
     ''' the original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim ws As PatternItem = DirectCast(Me.MemberwiseClone, PatternItem)
-        Return ws
+        Return DirectCast(Me.MemberwiseClone, PatternItem)
     End Function
 
 #End Region

@@ -20,8 +20,7 @@ Public Class TableDrillSubtractionMinuend
 
 #Region " Public "
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim value As TableDrillSubtractionMinuend = CType(Me.MemberwiseClone, TableDrillSubtractionMinuend)
-        Return value
+        Return CType(Me.MemberwiseClone, TableDrillSubtractionMinuend)
     End Function
     ''' <summary>
     ''' The validator limits the value to -999 to 999. RangeLow above RangeHigh is accepted here,

@@ -20,8 +20,7 @@ Public Class TableDrillSubtractionSubtrahend
 
 #Region " Public "
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim value As TableDrillSubtractionSubtrahend = CType(Me.MemberwiseClone, TableDrillSubtractionSubtrahend)
-        Return value
+        Return CType(Me.MemberwiseClone, TableDrillSubtractionSubtrahend)
     End Function
     ''' <summary>
     ''' The validator limits the value to -999 to 999. RangeLow above RangeHigh is accepted here,
