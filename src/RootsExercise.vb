@@ -217,8 +217,7 @@ Public Class RootsExercise
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
-        Dim symbol As String = _valueSet.Solution
-        Return symbol
+        Return _valueSet.Solution
     End Function
 
     Public Overrides Sub SetAnswerLineVisibility(ByVal visible As Boolean)
