@@ -231,11 +231,11 @@ Public Class TableDrillSubtraction
     ''' copies, and the result is then passed to MyBase.Clone.
     ''' </summary>
     Public Overrides Function Clone() As Object
-        Dim thisArg As TableDrillSubtraction = DirectCast(Me.MemberwiseClone, TableDrillSubtraction)
-        thisArg.Minuend = DirectCast(Minuend.Clone(), TableDrillSubtractionMinuend)
-        thisArg.Subtrahend = DirectCast(Subtrahend.Clone(), TableDrillSubtractionSubtrahend)
-        thisArg = DirectCast(MyBase.Clone(thisArg), TableDrillSubtraction)
-        Return thisArg
+        Dim copy As TableDrillSubtraction = DirectCast(Me.MemberwiseClone, TableDrillSubtraction)
+        copy.Minuend = DirectCast(Minuend.Clone(), TableDrillSubtractionMinuend)
+        copy.Subtrahend = DirectCast(Subtrahend.Clone(), TableDrillSubtractionSubtrahend)
+        copy = DirectCast(MyBase.Clone(copy), TableDrillSubtraction)
+        Return copy
     End Function
 #End Region
 
