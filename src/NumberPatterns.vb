@@ -220,7 +220,6 @@ Public Class NumberPatterns
                                ByVal isDecimals As Boolean)
         Dim op As String = String.Empty
         Dim xr As Integer 'var change
-        Dim g_isDecimals As Boolean
         Dim i As Integer 'var change
         Dim operator_Renamed As Integer
         Dim o As Single       'var change
@@ -233,13 +232,12 @@ Public Class NumberPatterns
         Dim v As Single       'var change
         Dim solutionVar1 As Single     'var change
         operator_Renamed = MyRandom.Next(4)
-        g_isDecimals = isDecimals
         ' Each of the four rules takes eight equal steps from the start term. The ascending rules
         ' stay at or below 109 (69 + 8 x 5).
         If operator_Renamed = 0 Then
             xr = MyRandom.Next(70)
             i = MyRandom.Next(4) + 2
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & i * 0.1 & ")"
             Else
                 op = "(+ " & i & ")"
@@ -260,7 +258,7 @@ Public Class NumberPatterns
         ElseIf operator_Renamed = 1 Then
             xr = MyRandom.Next(30)
             i = MyRandom.Next(4) + 6
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & i * 0.1 & ")"
             Else
                 op = "(+ " & i & ")"
@@ -280,7 +278,7 @@ Public Class NumberPatterns
             ' 5.
             xr = MyRandom.Next(40) + 45
             i = MyRandom.Next(4) + 2
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(- " & i * 0.1 & ")"
             Else
                 op = "(- " & i & ")"
@@ -299,7 +297,7 @@ Public Class NumberPatterns
             ' 3.
             xr = MyRandom.Next(25) + 75
             i = MyRandom.Next(4) + 6
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(- " & i * 0.1 & ")"
             Else
                 op = "(- " & i & ")"
@@ -316,7 +314,7 @@ Public Class NumberPatterns
         End If
         ' Terms are built as integers and only then scaled to tenths, so a decimal pattern is the
         ' integer pattern divided by ten. For example, 10, 13, 16 becomes 1, 1.3, 1.6.
-        If g_isDecimals Then
+        If isDecimals Then
             o = o * 0.1
             p = p * 0.1
             q = q * 0.1
@@ -337,7 +335,6 @@ Public Class NumberPatterns
         Dim op As String = String.Empty
         Dim v1 As Integer       'var change
         Dim v2 As Integer       'var change
-        Dim g_isDecimals As Boolean
         Dim e As Single
         Dim f As Single
         Dim g As Single
@@ -352,14 +349,13 @@ Public Class NumberPatterns
 
         ' Twelve rule families, each chosen with equal chance.
         p = MyRandom.Next(12)
-        g_isDecimals = isDecimals
         If p = 0 Then
             q = MyRandom.Next(60) + 10
             v1 = MyRandom.Next(7) + 2
             ' v2 is 1 to v1, so each +v1/-v2 pair never falls. For example, q = 10, v1 = 4 and v2
             ' = 2 give 10, 14, 12, 17, 15, 21, 19, 26, 24.
             v2 = MyRandom.Next(v1) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & v1 * 0.1 & " - " & v2 * 0.1 & " + " & (v1 + 1) * 0.1 & " - " & v2 * 0.1 & " + " & (v1 + 2) * 0.1 & "...)"
             Else
                 op = "(+ " & v1 & " - " & v2 & " + " & (v1 + 1) & " - " & v2 & " + " & (v1 + 2) & " - " & v2 & "...)"
@@ -379,7 +375,7 @@ Public Class NumberPatterns
             q = MyRandom.Next(50) + 40
             v1 = MyRandom.Next(7) + 2
             v2 = MyRandom.Next(v1) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(- " & v1 * 0.1 & " + " & v2 * 0.1 & " - " & (v1 + 1) * 0.1 & " + " & v2 * 0.1 & " - " & (v1 + 2) * 0.1 & "...)"
             Else
                 op = "(- " & v1 & " + " & v2 & " - " & (v1 + 1) & " + " & v2 & " - " & (v1 + 2) & " + " & v2 & "...)"
@@ -399,7 +395,7 @@ Public Class NumberPatterns
             ' v2 is 1 to v1 - 1, strictly below v1, so the sequence rises overall. For v1 = 2,
             ' Next(1) returns 0, which gives v2 = 1.
             v2 = MyRandom.Next(v1 - 1) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & v1 * 0.1 & " - " & v2 * 0.1 & " + " & v1 * 0.1 & " - " & v2 * 0.1 & " + " & v1 * 0.1 & "...)"
             Else
                 op = "(+ " & v1 & " - " & v2 & " + " & v1 & " - " & v2 & " + " & v1 & " - " & v2 & "...)"
@@ -419,7 +415,7 @@ Public Class NumberPatterns
             ' v2 is always above v1, so each drop is more than recovered. With q at least 5 and v1
             ' at most 5, the first drop ends at 0 or more.
             v2 = MyRandom.Next(5) + v1 + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(- " & v1 * 0.1 & " + " & v2 * 0.1 & " - " & v1 * 0.1 & " + " & v2 * 0.1 & " - " & v1 * 0.1 & "...)"
             Else
                 op = "(- " & v1 & " + " & v2 & " - " & v1 & " + " & v2 & " - " & v1 & " + " & v2 & "...)"
@@ -436,7 +432,7 @@ Public Class NumberPatterns
         ElseIf p = 4 Then
             q = MyRandom.Next(4) + 1
             v1 = MyRandom.Next(3) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(x 2 + " & v1 * 0.1 & " x 2 + " & v1 * 0.1 & " x 2 + " & v1 * 0.1 & "...)"
             Else
                 op = "(x 2 + " & v1 & " x 2 + " & v1 & " x 2 + " & v1 & "...)"
@@ -456,7 +452,7 @@ Public Class NumberPatterns
             ' v1 is 1 to q - 1, so doubling and then subtracting always ends above the previous
             ' term. q = 2 forces v1 = 1.
             v1 = MyRandom.Next(q - 1) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(x 2 - " & v1 * 0.1 & " x 2 - " & v1 * 0.1 & " x 2 - " & v1 * 0.1 & "...)"
             Else
                 op = "(x 2 - " & v1 & " x 2 - " & v1 & " x 2 - " & v1 & "...)"
@@ -473,7 +469,7 @@ Public Class NumberPatterns
         ElseIf p = 6 Then
             q = MyRandom.Next(50)
             v1 = MyRandom.Next(4) + 7
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & v1 * 0.1 & " + " & (v1 - 1) * 0.1 & " + " & (v1 - 2) * 0.1 & " + " & (v1 - 3) * 0.1 & "...)"
             Else
                 op = "(+ " & v1 & " + " & (v1 - 1) & " + " & (v1 - 2) & " + " & (v1 - 3) & "...)"
@@ -492,7 +488,7 @@ Public Class NumberPatterns
         ElseIf p = 7 Then
             q = MyRandom.Next(30)
             v1 = MyRandom.Next(6) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & v1 * 0.1 & " + " & (v1 + 2) * 0.1 & " + " & (v1 + 4) * 0.1 & " + " & (v1 + 6) * 0.1 & " + " _
                 & (v1 + 8) * 0.1 & "...)"
             Else
@@ -513,7 +509,7 @@ Public Class NumberPatterns
             ' the last term at least 10.
             q = MyRandom.Next(10) + 90
             v1 = MyRandom.Next(3) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(- " & v1 * 0.1 & " - " & (v1 + 2) * 0.1 & " - " & (v1 + 4) * 0.1 & " - " & (v1 + 6) * 0.1 & " - " _
                 & (v1 + 8) * 0.1 & "...)"
             Else
@@ -532,7 +528,7 @@ Public Class NumberPatterns
         ElseIf p = 9 Then
             q = MyRandom.Next(50)
             v1 = MyRandom.Next(5) + 2
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & v1 * 0.1 & " + " & (v1 + 1) * 0.1 & " + " & (v1 + 2) * 0.1 & " + " & (v1 + 3) * 0.1 & "...)"
             Else
                 op = "(+ " & v1 & " + " & (v1 + 1) & " + " & (v1 + 2) & " + " & (v1 + 3) & "...)"
@@ -550,7 +546,7 @@ Public Class NumberPatterns
             q = MyRandom.Next(60) + 10
             v1 = MyRandom.Next(7) + 2
             v2 = MyRandom.Next(v1) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(+ " & v1 * 0.1 & " + " & v2 * 0.1 & " + " & (v1 + 1) * 0.1 & " + " & v2 * 0.1 & " + " & (v1 + 2) * 0.1 & "...)"
             Else
                 op = "(+ " & v1 & " + " & v2 & " + " & (v1 + 1) & " + " & v2 & " + " & (v1 + 2) & " + " & v2 & "...)"
@@ -570,7 +566,7 @@ Public Class NumberPatterns
             q = MyRandom.Next(50) + 50
             v1 = MyRandom.Next(4) + 2
             v2 = MyRandom.Next(v1) + 1
-            If g_isDecimals Then
+            If isDecimals Then
                 op = "(- " & v1 * 0.1 & " - " & v2 * 0.1 & " - " & (v1 + 1) * 0.1 & " - " & v2 * 0.1 & " - " & (v1 + 2) * 0.1 & "...)"
             Else
                 op = "(- " & v1 & " - " & v2 & " - " & (v1 + 1) & " - " & v2 & " - " & (v1 + 2) & " - " & v2 & "...)"
@@ -587,7 +583,7 @@ Public Class NumberPatterns
         End If
 
         ' Same integer-then-tenths scaling as the easy patterns.
-        If g_isDecimals Then
+        If isDecimals Then
             e = e * 0.1
             f = f * 0.1
             g = g * 0.1
