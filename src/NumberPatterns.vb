@@ -133,25 +133,25 @@ Public Class NumberPatterns
         Dim alreadyExisted As Boolean
         Dim exerciseLoopCount As Integer
         Dim duplicateLoopCount As Integer
-        Dim g_isDecimals As Boolean
+        Dim isDecimals As Boolean
         Dim isMix_Decimals As Boolean
-        Dim g_difficulty As Boolean
+        Dim isDifficult As Boolean
         Dim isMix_Difficulty As Boolean
         Dim pattern As String = String.Empty
         Dim solution As String = String.Empty
         Select Case Decimals
             Case NumberPatternsDecimalsEnumeration.NoDecimals
-                g_isDecimals = False
+                isDecimals = False
             Case NumberPatternsDecimalsEnumeration.Decimals
-                g_isDecimals = True
+                isDecimals = True
             Case NumberPatternsDecimalsEnumeration.Mixed
                 isMix_Decimals = True
         End Select
         Select Case Difficulty
             Case NumberPatternsDifficultyEnumeration.Easy
-                g_difficulty = False
+                isDifficult = False
             Case NumberPatternsDifficultyEnumeration.Difficult
-                g_difficulty = True
+                isDifficult = True
             Case NumberPatternsDifficultyEnumeration.Mixed
                 isMix_Difficulty = True
         End Select
@@ -168,13 +168,13 @@ Public Class NumberPatterns
             Do
                 ' In mixed mode the choice is drawn again on every attempt, including retries
                 ' after a duplicate. Next(2) gives 0 or 1, which converts to False or True.
-                If isMix_Decimals = True Then g_isDecimals = MyRandom.Next(2)
-                If isMix_Difficulty Then g_difficulty = MyRandom.Next(2)
+                If isMix_Decimals = True Then isDecimals = MyRandom.Next(2)
+                If isMix_Difficulty Then isDifficult = MyRandom.Next(2)
 
-                If g_difficulty Then
-                    GetDifficultPattern(pattern, solution, g_isDecimals)
+                If isDifficult Then
+                    GetDifficultPattern(pattern, solution, isDecimals)
                 Else
-                    GetEasyPattern(pattern, solution, g_isDecimals)
+                    GetEasyPattern(pattern, solution, isDecimals)
                 End If
                 'Determines if the pattern already exists.
                 For i As Integer = 0 To exerciseLoopCount - 1
@@ -219,9 +219,9 @@ Public Class NumberPatterns
     Private Sub GetEasyPattern(ByRef pattern As String, ByRef solution As String, _
                                ByVal isDecimals As Boolean)
         Dim op As String = String.Empty
-        Dim xr As Integer 'var change
+        Dim start As Integer 'var change
         Dim i As Integer 'var change
-        Dim operator_Renamed As Integer
+        Dim rule As Integer
         Dim o As Single       'var change
         Dim p As Single       'var change
         Dim q As Single       'var change
@@ -231,11 +231,11 @@ Public Class NumberPatterns
         Dim u As Single       'var change
         Dim v As Single       'var change
         Dim solutionVar1 As Single     'var change
-        operator_Renamed = MyRandom.Next(4)
+        rule = MyRandom.Next(4)
         ' Each of the four rules takes eight equal steps from the start term. The ascending rules
         ' stay at or below 109 (69 + 8 x 5).
-        If operator_Renamed = 0 Then
-            xr = MyRandom.Next(70)
+        If rule = 0 Then
+            start = MyRandom.Next(70)
             i = MyRandom.Next(4) + 2
             If isDecimals Then
                 op = "(+ " & i * 0.1 & ")"
@@ -244,9 +244,9 @@ Public Class NumberPatterns
             End If
 
 
-            ' Example: xr = 10 and i = 3 give "10, 13, 16, 19, 22, 25, 28, " and the solution "31,
+            ' Example: start = 10 and i = 3 give "10, 13, 16, 19, 22, 25, 28, " and the solution "31,
             ' 34 (+ 3)".
-            o = xr
+            o = start
             p = o + i
             q = p + i
             r = q + i
@@ -255,8 +255,8 @@ Public Class NumberPatterns
             u = t + i
             v = u + i
             solutionVar1 = v + i
-        ElseIf operator_Renamed = 1 Then
-            xr = MyRandom.Next(30)
+        ElseIf rule = 1 Then
+            start = MyRandom.Next(30)
             i = MyRandom.Next(4) + 6
             If isDecimals Then
                 op = "(+ " & i * 0.1 & ")"
@@ -264,7 +264,7 @@ Public Class NumberPatterns
                 op = "(+ " & i & ")"
             End If
 
-            o = xr
+            o = start
             p = o + i
             q = p + i
             r = q + i
@@ -273,17 +273,17 @@ Public Class NumberPatterns
             u = t + i
             v = u + i
             solutionVar1 = v + i
-        ElseIf operator_Renamed = 2 Then
+        ElseIf rule = 2 Then
             ' A start of 45 to 84 with steps of 2 to 5 keeps the ninth term at least 45 - 8 x 5 =
             ' 5.
-            xr = MyRandom.Next(40) + 45
+            start = MyRandom.Next(40) + 45
             i = MyRandom.Next(4) + 2
             If isDecimals Then
                 op = "(- " & i * 0.1 & ")"
             Else
                 op = "(- " & i & ")"
             End If
-            o = xr
+            o = start
             p = o - i
             q = p - i
             r = q - i
@@ -292,17 +292,17 @@ Public Class NumberPatterns
             u = t - i
             v = u - i
             solutionVar1 = v - i
-        ElseIf operator_Renamed = 3 Then
+        ElseIf rule = 3 Then
             ' A start of 75 to 99 with steps of 6 to 9 keeps the ninth term at least 75 - 8 x 9 =
             ' 3.
-            xr = MyRandom.Next(25) + 75
+            start = MyRandom.Next(25) + 75
             i = MyRandom.Next(4) + 6
             If isDecimals Then
                 op = "(- " & i * 0.1 & ")"
             Else
                 op = "(- " & i & ")"
             End If
-            o = xr
+            o = start
             p = o - i
             q = p - i
             r = q - i
