@@ -16,9 +16,9 @@ Public Class PrimeNumbersEditor
         Const meth As Boolean = True
         ' Digits and control keys such as Backspace pass through. Pasted text bypasses this
         ' filter, so IsValidEdit parses again.
-        If meth = CBool(Char.IsNumber(e.KeyChar)) Then
+        If meth = Char.IsNumber(e.KeyChar) Then
             e.Handled = False
-        ElseIf meth = CBool(Char.IsControl(e.KeyChar)) Then
+        ElseIf meth = Char.IsControl(e.KeyChar) Then
             e.Handled = False
         Else
             e.Handled = True
