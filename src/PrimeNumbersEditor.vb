@@ -13,12 +13,12 @@ Public Class PrimeNumbersEditor
     End Sub
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
-        Const meth As Boolean = True
+        Const allowed As Boolean = True
         ' Digits and control keys such as Backspace pass through. Pasted text bypasses this
         ' filter, so IsValidEdit parses again.
-        If meth = Char.IsNumber(e.KeyChar) Then
+        If allowed = Char.IsNumber(e.KeyChar) Then
             e.Handled = False
-        ElseIf meth = Char.IsControl(e.KeyChar) Then
+        ElseIf allowed = Char.IsControl(e.KeyChar) Then
             e.Handled = False
         Else
             e.Handled = True
