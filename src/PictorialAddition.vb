@@ -251,29 +251,27 @@ Public Class PictorialAddition
 		Dim oDigitRange1 As TCollection(Of DigitRange)
 		Dim oDigitRange2 As TCollection(Of DigitRange)
 
-		' The names are reversed. lngRangeHighVal1/2 hold RangeLow and lngRangeLowVal1/2 hold
-		' RangeHigh, and every call below passes them as (low, high).
-		Dim lngRangeHighVal1 As Integer = Me.Addend1.RangeLow
-		Dim lngRangeHighVal2 As Integer = Me.Addend2.RangeLow
-		Dim lngRangeLowVal1 As Integer = Me.Addend1.RangeHigh
-		Dim lngRangeLowVal2 As Integer = Me.Addend2.RangeHigh
+		Dim rangeLow1 As Integer = Me.Addend1.RangeLow
+		Dim rangeLow2 As Integer = Me.Addend2.RangeLow
+		Dim rangeHigh1 As Integer = Me.Addend1.RangeHigh
+		Dim rangeHigh2 As Integer = Me.Addend2.RangeHigh
 		Dim lngLimitSumsMin As Integer = Me.LimitSums.MinimumSum
 		Dim lngLimitSumsMax As Integer = Me.LimitSums.MaximumSum
 
 		' check range values
-		lngRangeHighVal1 = NumberSet.CheckMinValue(lngRangeHighVal1, lngRangeLowVal1)
-		lngRangeHighVal2 = NumberSet.CheckMinValue(lngRangeHighVal2, lngRangeLowVal2)
+		rangeLow1 = NumberSet.CheckMinValue(rangeLow1, rangeHigh1)
+		rangeLow2 = NumberSet.CheckMinValue(rangeLow2, rangeHigh2)
 		lngLimitSumsMin = NumberSet.CheckMinValue(lngLimitSumsMin, lngLimitSumsMax)
 
 		' set digit ranges
-		oDigitRange1 = MyMath.Utilities.SetRanges(lngRangeHighVal1, lngRangeLowVal1)
-		oDigitRange2 = MyMath.Utilities.SetRanges(lngRangeHighVal2, lngRangeLowVal2)
+		oDigitRange1 = MyMath.Utilities.SetRanges(rangeLow1, rangeHigh1)
+		oDigitRange2 = MyMath.Utilities.SetRanges(rangeLow2, rangeHigh2)
 
 		' init
 		Dim cntI As Integer ' exercise count
 		Dim cntX As Integer ' attempt count
-		Dim lngTemp1 As Integer
-		Dim lngTemp2 As Integer
+		Dim value1 As Integer
+		Dim value2 As Integer
 		Dim additionSets As PictorialAdditionValueSet
 		Dim lngCount As Integer
 		Dim isDuplicate As Boolean
@@ -311,48 +309,48 @@ Public Class PictorialAddition
 			For cntX = 0 To 1000
 				If Me.LimitSums.Limit = False Then
 					' Not limited
-					lngTemp1 = CInt(MyMath.Utilities.GetRandomLong(lngRangeHighVal1, lngRangeLowVal1, DistributionEnumeration.Normal, oDigitRange1))
-					lngTemp2 = CInt(MyMath.Utilities.GetRandomLong(lngRangeHighVal2, lngRangeLowVal2, DistributionEnumeration.Normal, oDigitRange2))
+					value1 = CInt(MyMath.Utilities.GetRandomLong(rangeLow1, rangeHigh1, DistributionEnumeration.Normal, oDigitRange1))
+					value2 = CInt(MyMath.Utilities.GetRandomLong(rangeLow2, rangeHigh2, DistributionEnumeration.Normal, oDigitRange2))
 				Else
 					' limited range; use alternate correction method
 					Dim high1 As Integer
 					Dim high2 As Integer
 					Dim low1 As Integer
 					Dim low2 As Integer
-					Dim nope As Boolean
+					Dim pairFits As Boolean
 					Dim redo As Integer
 
 					' Each addend's bounds are capped at the maximum sum. Example: Range High
 					' 15 and maximum sum 10 give high1 = 10.
-					high1 = GetLimitedRangeValue(lngRangeLowVal1, lngLimitSumsMax)
-					high2 = GetLimitedRangeValue(lngRangeLowVal2, lngLimitSumsMax)
+					high1 = GetLimitedRangeValue(rangeHigh1, lngLimitSumsMax)
+					high2 = GetLimitedRangeValue(rangeHigh2, lngLimitSumsMax)
 
-					low1 = GetLimitedRangeValue(lngRangeHighVal1, lngLimitSumsMax)
-					low2 = GetLimitedRangeValue(lngRangeHighVal2, lngLimitSumsMax)
+					low1 = GetLimitedRangeValue(rangeLow1, lngLimitSumsMax)
+					low2 = GetLimitedRangeValue(rangeLow2, lngLimitSumsMax)
 
-					nope = False
+					pairFits = False
 
 					' Up to 101 draws are made within the capped bounds. The first pair whose
 					' sum lies between the minimum and maximum sums is kept.
 					For redo = 0 To 100
-						lngTemp1 = CInt(MyMath.Utilities.GetRandomLong(low1, high1, DistributionEnumeration.Normal, oDigitRange1))
-						lngTemp2 = CInt(MyMath.Utilities.GetRandomLong(low2, high2, DistributionEnumeration.Normal, oDigitRange1))
+						value1 = CInt(MyMath.Utilities.GetRandomLong(low1, high1, DistributionEnumeration.Normal, oDigitRange1))
+						value2 = CInt(MyMath.Utilities.GetRandomLong(low2, high2, DistributionEnumeration.Normal, oDigitRange1))
 
-						If (lngTemp1 + lngTemp2) <= lngLimitSumsMax And _
-						(lngTemp1 + lngTemp2) >= lngLimitSumsMin Then
-							nope = True
+						If (value1 + value2) <= lngLimitSumsMax And _
+						(value1 + value2) >= lngLimitSumsMin Then
+							pairFits = True
 							Exit For
 						End If
 					Next
 
-					If nope = False Then
+					If pairFits = False Then
 						' If no draw fits, a sum is drawn from the limits and split at random.
-						' lngTemp1 is drawn up to the sum and lngTemp2 is the rest, so the
+						' value1 is drawn up to the sum and value2 is the rest, so the
 						' pair always adds to the chosen sum.
 						Dim lngSum As Integer = MyRandom.Next(lngLimitSumsMin, lngLimitSumsMax + 1)
 
-						lngTemp1 = MyRandom.Next(lngSum + 1)
-						lngTemp2 = lngSum - lngTemp1
+						value1 = MyRandom.Next(lngSum + 1)
+						value2 = lngSum - value1
 					End If
 				End If
 
@@ -360,8 +358,8 @@ Public Class PictorialAddition
 				' exactly cntI of them existing. Order counts, so 3 + 4 and 4 + 3 differ, and
 				' the image is not compared.
 				For lngCount = 0 To cntI - 1
-					If lngTemp1 = CInt(Me.ValueSets(lngCount).Value1) AndAlso _
-					lngTemp2 = CInt(Me.ValueSets.Item(lngCount).Value2) Then
+					If value1 = CInt(Me.ValueSets(lngCount).Value1) AndAlso _
+					value2 = CInt(Me.ValueSets.Item(lngCount).Value2) Then
 						isDuplicate = True
 						Exit For
 					Else
@@ -371,18 +369,18 @@ Public Class PictorialAddition
 
 				If isDuplicate = False Then
 					additionSets = New PictorialAdditionValueSet
-					additionSets.Value1 = lngTemp1
-					additionSets.Value2 = lngTemp2
-					additionSets.Solution = lngTemp1 + lngTemp2
+					additionSets.Value1 = value1
+					additionSets.Value2 = value2
+					additionSets.Solution = value1 + value2
 					additionSets.MyImage = activeImages(intImageIndex).MyImage
 					Me.ValueSets.Add(additionSets)
 					Exit For
 				Else
 					If cntX = 1000 Then
 						additionSets = New PictorialAdditionValueSet
-						additionSets.Value1 = lngTemp1
-						additionSets.Value2 = lngTemp2
-						additionSets.Solution = lngTemp1 + lngTemp2
+						additionSets.Value1 = value1
+						additionSets.Value2 = value2
+						additionSets.Solution = value1 + value2
 						additionSets.MyImage = activeImages(intImageIndex).MyImage
 						Me.ValueSets.Add(additionSets)
 						Me.DuplicateCount += 1
