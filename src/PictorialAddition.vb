@@ -358,8 +358,8 @@ Public Class PictorialAddition
 				' exactly cntI of them existing. Order counts, so 3 + 4 and 4 + 3 differ, and
 				' the image is not compared.
 				For lngCount = 0 To cntI - 1
-					If value1 = CInt(Me.ValueSets(lngCount).Value1) AndAlso _
-					value2 = CInt(Me.ValueSets.Item(lngCount).Value2) Then
+					If value1 = Me.ValueSets(lngCount).Value1 AndAlso _
+					value2 = Me.ValueSets.Item(lngCount).Value2 Then
 						isDuplicate = True
 						Exit For
 					Else
@@ -398,9 +398,9 @@ Public Class PictorialAddition
 	Private Shared Function GetLimitedRangeValue(ByVal currentValue As Integer, ByVal limitedValue As Integer) As Integer
 		' Returns the smaller of the two values.
 		If currentValue > limitedValue Then
-			Return CInt(limitedValue)
+			Return limitedValue
 		Else
-			Return CInt(currentValue)
+			Return currentValue
 		End If
 	End Function
 
