@@ -70,11 +70,11 @@ Public Class OrderingNumbersValueSet : Implements ICloneable
     Public Sub CalculateSolution()
         Dim smallest As Decimal
         Dim largest As Decimal
-        Dim dim1 As Decimal
+        Dim number As Decimal
         Dim unordered As New TCollection(Of Decimal)
         For i As Integer = 0 To Numbers.Count - 1
-            dim1 = Numbers(i)
-            unordered.Add(dim1)
+            number = Numbers(i)
+            unordered.Add(number)
         Next 'i
         OrderedNumbers.Clear()
 
@@ -84,17 +84,17 @@ Public Class OrderingNumbersValueSet : Implements ICloneable
                 For i As Integer = 0 To Numbers.Count - 1
                     largest = Decimal.MinValue
                     For j As Integer = 0 To unordered.Count - 1
-                        dim1 = unordered(j)
-                        If dim1 > largest Then
-                            largest = dim1
+                        number = unordered(j)
+                        If number > largest Then
+                            largest = number
                         End If
                     Next 'j
                     OrderedNumbers.Add(largest)
                     ' Stops after the first match, so only one copy of a repeated value is
                     ' taken out per pass.
                     For k As Integer = 0 To unordered.Count - 1
-                        dim1 = unordered(k)
-                        If dim1 = largest Then
+                        number = unordered(k)
+                        If number = largest Then
                             unordered.Remove(largest)
                             Exit For
                         End If
@@ -104,15 +104,15 @@ Public Class OrderingNumbersValueSet : Implements ICloneable
                 For i As Integer = 0 To Numbers.Count - 1
                     smallest = Decimal.MaxValue
                     For j As Integer = 0 To unordered.Count - 1
-                        dim1 = unordered(j)
-                        If dim1 <= smallest Then
-                            smallest = dim1
+                        number = unordered(j)
+                        If number <= smallest Then
+                            smallest = number
                         End If
                     Next 'j
                     OrderedNumbers.Add(smallest)
                     For k As Integer = 0 To unordered.Count - 1
-                        dim1 = unordered(k)
-                        If dim1 = smallest Then
+                        number = unordered(k)
+                        If number = smallest Then
                             unordered.Remove(smallest)
                             Exit For
                         End If
@@ -125,10 +125,10 @@ Public Class OrderingNumbersValueSet : Implements ICloneable
     ''' Appends the values of target to Numbers and keeps any that are already there.
     ''' </summary>
     Public Sub Copy(ByVal target As TCollection(Of Decimal))
-        Dim dim1 As Decimal
+        Dim number As Decimal
         For i As Integer = 0 To target.Count - 1 Step 1
-            dim1 = target(i)
-            Numbers.Add(dim1)
+            number = target(i)
+            Numbers.Add(number)
         Next
     End Sub
 
