@@ -1481,16 +1481,16 @@ Public Class USMeasure
 		Dim labelWidth As Integer
 		Dim answerlabelWidth As Integer = 0
 		Dim show As Boolean = Me.AnswerLine
-		For Each saa As Exercise In Me.Items
-			labelWidth = saa.AcquireAnswerLabelWidth
+		For Each exercise As Exercise In Me.Items
+			labelWidth = exercise.AcquireAnswerLabelWidth
 			If labelWidth > answerlabelWidth Then
 				answerlabelWidth = labelWidth
 			End If
 		Next
 
-		For Each saa As Exercise In Me.Items
-			saa.AnswerLineWidth = answerlabelWidth
-			saa.SetAnswerLineVisibility(show)
+		For Each exercise As Exercise In Me.Items
+			exercise.AnswerLineWidth = answerlabelWidth
+			exercise.SetAnswerLineVisibility(show)
 		Next
 	End Sub
 
