@@ -403,7 +403,6 @@ Public Class PercentAdvanced
     Private Function AcquirePercentValues(ByVal rangeLow As Integer, ByVal rangeHigh As Integer) As Integer()
         Dim integerRangeLow As Integer
         Dim integerRangeHigh As Integer
-        Dim integer_ As Integer
         Dim ranges As TCollection(Of DigitRange)
         Dim percentValues(100) As Integer
 
@@ -414,8 +413,7 @@ Public Class PercentAdvanced
         ranges = Utilities.SetRanges(integerRangeLow, integerRangeHigh)
 
         For index As Integer = 0 To 100
-            integer_ = Utilities.GetDistributedRandomInteger(integerRangeLow, integerRangeHigh, Distribution, ranges)
-            percentValues(index) = integer_
+            percentValues(index) = Utilities.GetDistributedRandomInteger(integerRangeLow, integerRangeHigh, Distribution, ranges)
         Next
 
         Return percentValues
