@@ -109,8 +109,8 @@ Public Class RoundingNumbers
 
         ' This text must match the PropertyValidatorMinMax bounds on RangeHigh and RangeLow.
         Dim validRange As String = _
-        CLng(-9999999999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture) & _
-        " to " & CLng(9999999999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
+        (-9999999999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture) & _
+        " to " & 9999999999.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
 
         prop = propGrid.AppendProperty(iterator, 1, "Range High", Me, "RangeHigh", "")
         prop.Property.Comment = "Sets the high end of the value range. " & _

@@ -70,7 +70,7 @@ Public Class TableDrillAdditionAddend1
         loopPropertyEnumeratorObj = propGrid.AppendSubCategory(categoryEnum, 1, subcategoryName)
 
         ' Get the range string.
-        Dim rangeString As String = CInt(-999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture) & " to " & CInt(999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
+        Dim rangeString As String = (-999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture) & " to " & 999.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
 
         ' "RangeHigh" names the property on Me that the grid binds to, so it must match the
         ' property name.
@@ -153,7 +153,7 @@ Public Class TableDrillAdditionAddend2
         loopPropertyEnumeratorObj = propGrid.AppendSubCategory(categoryEnum, 1, subcategoryName)
 
         ' Get the range string.
-        Dim rangeString As String = CInt(-999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture) & " to " & CInt(999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
+        Dim rangeString As String = (-999).ToString("N0", System.Globalization.CultureInfo.CurrentCulture) & " to " & 999.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
 
         currentPE = propGrid.AppendProperty(loopPropertyEnumeratorObj, 1, "Range High", Me, "RangeHigh", "")
         currentPE.Property.Comment = "Sets the high end of the value range. Valid values: " & rangeString
