@@ -223,7 +223,7 @@ Public Class OrderingNumbers
                             newValue = multipliers(Utilities.GetRandomCounter100)
                             decimalPlaces = Utilities.GetNumberOfDecimalPlaces(newValue)
                             generatedValue = Decimal.Multiply(generatedValue, newValue)
-                            If Me.IsDuplicate1(generatedValue, generatedValues) = False Then
+                            If Me.IsDuplicate(generatedValue, generatedValues) = False Then
                                 generatedValues.Add(generatedValue)
                                 Exit For
                             End If
@@ -249,7 +249,7 @@ Public Class OrderingNumbers
                             ' affects only Mixed sets.
                             generatedValue = CDec(MyRandom.Next(lowGen, highGen + 1))
                             generatedValue = Decimal.Multiply(generatedValue, newValue)
-                            If Me.IsDuplicate1(generatedValue, generatedValues) = False Then
+                            If Me.IsDuplicate(generatedValue, generatedValues) = False Then
                                 generatedValues.Add(generatedValue)
                                 Exit For
                             End If
@@ -286,7 +286,7 @@ Public Class OrderingNumbers
     ''' Decimal equality compares by value, so 1.5 and 1.50 count as duplicates. The function
     ''' returns False when the set is empty or nothing matches.
     ''' </summary>
-    Private Function IsDuplicate1(ByVal generatedValue As Decimal, ByVal generatedValues As TCollection(Of Decimal)) As Boolean
+    Private Function IsDuplicate(ByVal generatedValue As Decimal, ByVal generatedValues As TCollection(Of Decimal)) As Boolean
         If generatedValues.Count > 0 Then
             For i As Integer = 0 To generatedValues.Count - 1
                 If generatedValue = generatedValues(i) Then
