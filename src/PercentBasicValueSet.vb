@@ -23,7 +23,7 @@ Public Class PercentBasicValueSet
 
     Public Property NumericValue() As Integer
         Get
-            Return CInt(Me._numericValue)
+            Return Me._numericValue
         End Get
         Set(ByVal value As Integer)
             Me._numericValue = value
@@ -32,7 +32,7 @@ Public Class PercentBasicValueSet
 
     Public Property Percent() As Integer
         Get
-            Return CInt(Me._percent)
+            Return Me._percent
         End Get
         Set(ByVal value As Integer)
             Me._percent = value
@@ -77,7 +77,7 @@ Public Class PercentBasicValueSet
 
     Public Property WidestPercent() As Integer
         Get
-            Return CInt(Me._widestPercent)
+            Return Me._widestPercent
         End Get
         Set(ByVal value As Integer)
             Me._widestPercent = value
@@ -86,7 +86,7 @@ Public Class PercentBasicValueSet
 
     Public Property WidestNumber() As Integer
         Get
-            Return CInt(Me._widestNumber)
+            Return Me._widestNumber
         End Get
         Set(ByVal value As Integer)
             Me._widestNumber = value
@@ -95,7 +95,7 @@ Public Class PercentBasicValueSet
 
     Public Property WidestAnswer() As Integer
         Get
-            Return CInt(Me._widestAnswer)
+            Return Me._widestAnswer
         End Get
         Set(ByVal value As Integer)
             Me._widestAnswer = value

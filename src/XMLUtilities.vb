@@ -292,7 +292,7 @@ Friend Module XmlUtilities
                                 ' TryParse leaves the property unchanged when the text is not an
                                 ' integer, instead of raising.
                                 If Integer.TryParse(propertyValue, dummyInt) Then
-                                    propertyInfo.SetValue(properties, CInt(dummyInt), Nothing)
+                                    propertyInfo.SetValue(properties, dummyInt, Nothing)
                                 End If
                             Case "Int64"
 
@@ -449,7 +449,7 @@ Friend Module XmlUtilities
                             Case "Int32"
 
                                 If Integer.TryParse(propertyValue, dummyInt) Then
-                                    propertyInfo.SetValue(properties, CInt(dummyInt), Nothing)
+                                    propertyInfo.SetValue(properties, dummyInt, Nothing)
                                 End If
 
                             Case "Int64"
