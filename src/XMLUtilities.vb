@@ -225,7 +225,7 @@ Friend Module XmlUtilities
                 ' that property and the loop continues. Any other exception ends the read.
                 Try
 
-                    Dim dummyInt As Integer
+                    Dim integerValue As Integer
 
                     '' Property setter/getter reflection
 
@@ -291,8 +291,8 @@ Friend Module XmlUtilities
 
                                 ' TryParse leaves the property unchanged when the text is not an
                                 ' integer, instead of raising.
-                                If Integer.TryParse(propertyValue, dummyInt) Then
-                                    propertyInfo.SetValue(properties, dummyInt, Nothing)
+                                If Integer.TryParse(propertyValue, integerValue) Then
+                                    propertyInfo.SetValue(properties, integerValue, Nothing)
                                 End If
                             Case "Int64"
 
@@ -387,7 +387,7 @@ Friend Module XmlUtilities
 
                 Try
 
-                    Dim dummyInt As Integer
+                    Dim integerValue As Integer
 
                     '' Property setter/getter reflection
 
@@ -448,8 +448,8 @@ Friend Module XmlUtilities
                                 propertyInfo.SetValue(properties, propertyValue, Nothing)
                             Case "Int32"
 
-                                If Integer.TryParse(propertyValue, dummyInt) Then
-                                    propertyInfo.SetValue(properties, dummyInt, Nothing)
+                                If Integer.TryParse(propertyValue, integerValue) Then
+                                    propertyInfo.SetValue(properties, integerValue, Nothing)
                                 End If
 
                             Case "Int64"
