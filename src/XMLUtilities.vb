@@ -56,7 +56,7 @@ Friend Module XmlUtilities
                     ' The prefix becomes the wrapper element's local name, with this namespace as
                     ' its default. ReadProperties finds the wrapper by the same name and
                     ' namespace.
-                    writer.WriteStartElement(prefix, "http://www.zallalor.com")
+                    writer.WriteStartElement(prefix, XmlSchemaURI)
 
                 Catch ex As InvalidOperationException
 
@@ -209,7 +209,7 @@ Friend Module XmlUtilities
         Dim propertyFont As Font = Nothing
         Dim propertyColor As Color = Nothing
 
-        Dim iterator1 As XPath.XPathNodeIterator = iterator.Current.SelectChildren(prefix, "http://www.zallalor.com")
+        Dim iterator1 As XPath.XPathNodeIterator = iterator.Current.SelectChildren(prefix, XmlSchemaURI)
         ' The first child with this local name in the namespace holds the property elements;
         ' WriteProperties creates it under the same name.
         iterator1.MoveNext()
@@ -368,13 +368,13 @@ Friend Module XmlUtilities
         Dim propertyFont As Font = Nothing
         Dim propertyColor As Color = Nothing
 
-        Dim iterator1 As XPath.XPathNodeIterator = iterator.Current.SelectChildren(prefix, "http://www.zallalor.com")
+        Dim iterator1 As XPath.XPathNodeIterator = iterator.Current.SelectChildren(prefix, XmlSchemaURI)
         iterator1.MoveNext()
 
         ' Count is the total number of matches, so a missing prefix element switches the lookup to
         ' altPrefix before any property is read.
         If iterator1.Count < 1 Then
-            iterator1 = iterator.Current.SelectChildren(altPrefix, "http://www.zallalor.com")
+            iterator1 = iterator.Current.SelectChildren(altPrefix, XmlSchemaURI)
             iterator1.MoveNext()
         End If
 
@@ -861,7 +861,7 @@ Friend Module XmlUtilities
 
 
         ' For SMR5 formatted XmlDocument or Version 5 navigator
-        iterator = navigator.SelectDescendants("ApplicationInfo", "http://www.zallalor.com", True)
+        iterator = navigator.SelectDescendants("ApplicationInfo", XmlSchemaURI, True)
 
         iterator.MoveNext()
 
@@ -886,7 +886,7 @@ Friend Module XmlUtilities
 
         Else
             ' For old SMR4 and SMP formatted documents or Version 4 navigator
-            iterator = navigator.SelectDescendants("Info", "http://www.zallalor.com", True)
+            iterator = navigator.SelectDescendants("Info", XmlSchemaURI, True)
             iterator.MoveNext()
 
             iterator = iterator.Current.SelectChildren(XPath.XPathNodeType.[Element])
