@@ -46,7 +46,7 @@ Public Class ScientificNotationValueSet
     Public Function WriteXml(ByVal writer As XmlTextWriter) As XmlTextWriter
         If Not writer Is Nothing Then
             writer.WriteStartElement("valueSet")
-            ' The invariant culture ensures that the pattern is read correctly, whatever the thread culture used to write the xml.
+            ' The invariant culture ensures that the number is read correctly, whatever the thread culture used to write the xml.
             writer.WriteAttributeString("number", Me.Number.ToString(CultureInfo.InvariantCulture))
             writer.WriteEndElement()
         End If
