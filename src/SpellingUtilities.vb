@@ -97,7 +97,7 @@ Module SpellingUtilities
         End With
     End Function
 
-    Private Function AcquireDictionaryFilePath() As String
+    Private Function AcquireDictionaryFolderPath() As String
         ' Dictionaries are looked up only in the Dictionaries folder beside the executable.
         Dim folderPath As String = Application.StartupPath & "\Dictionaries"
         If Directory.Exists(folderPath) Then
@@ -174,7 +174,7 @@ Module SpellingUtilities
     ''' GetAvailableSpellCheckDictionaries. An unknown name falls back to the U.S. English file.
     ''' </summary>
     Public Function GetDictionaryFilePath(ByVal dictionaryName As String) As String
-        Dim dictionaryFolderPath As String = AcquireDictionaryFilePath()
+        Dim dictionaryFolderPath As String = AcquireDictionaryFolderPath()
         If dictionaryFolderPath = String.Empty Then Return String.Empty
 
         Dim dictionaryFile As String = String.Empty
@@ -232,7 +232,7 @@ Module SpellingUtilities
 
     Public Function GetAvailableSpellCheckDictionaries() As ArrayList
         With New ArrayList
-            Dim folderName As String = AcquireDictionaryFilePath()
+            Dim folderName As String = AcquireDictionaryFolderPath()
             ' A missing Dictionaries folder yields an empty list.
             If folderName = String.Empty Then Return New ArrayList()
 
