@@ -151,14 +151,14 @@ Public MustInherit Class TableActivity
 
 
     Public Sub CreateStructure()
-        Dim i As Exercise
+        Dim exercise As Exercise
         Dim enumerator As IEnumerator(Of Item) = Nothing
 
         Try
             enumerator = Items.GetEnumerator
             Do While enumerator.MoveNext
-                i = enumerator.Current
-                i.CreateStructure()
+                exercise = enumerator.Current
+                exercise.CreateStructure()
             Loop
 
         Finally
