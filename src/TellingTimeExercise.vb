@@ -66,12 +66,12 @@ Public Class TellingTimeExercise
         If font Is Nothing = True Then font = FontUtilities.GetFullStyleSansSerifFont(12)
 
         'set active clocks
-        If ValueSet.Conversion = 0 Then          'if converting from analog to digital
-            ' Conversion 0 means analog to digital, so only the digital clock is active; any
+        If ValueSet.Conversion = 0 Then          'if converting from digital to analog
+            ' Conversion 0 means digital to analog, so only the digital clock is active; any
             ' other value makes only the analog clock active.
             AnalogClock.Active = False
             DigitalClock.Active = True
-        Else                                    'if converting from digital to analog
+        Else                                    'if converting from analog to digital
             AnalogClock.Active = True
             DigitalClock.Active = False
         End If
