@@ -338,8 +338,7 @@ Public Class TellingTime
                     v.Conversion = 1
                 Case TellingTimeConversionEnumeration.Mixed
                     'Mixed setting
-                    Dim RandomNumbers As Integer = MyRandom.Next(2)
-                    v.Conversion = RandomNumbers
+                    v.Conversion = MyRandom.Next(2)
             End Select
         Next
 
