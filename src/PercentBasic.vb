@@ -332,10 +332,10 @@ Public Class PercentBasic
     Public Sub CreateExercises()
         Me.Items.Clear()
         For I As Integer = 0 To Me.ValueSets.Count - 1
-            Dim Percent As New PercentBasicExercise(Me.ValueSets.Item(I))
+            Dim exercise As New PercentBasicExercise(Me.ValueSets.Item(I))
             ' EditItem uses this position to replace the matching answer bank entry.
-            Percent.ExerciseIndex = I
-            Me.Items.Add(Percent)
+            exercise.ExerciseIndex = I
+            Me.Items.Add(exercise)
         Next
     End Sub
 

@@ -313,11 +313,11 @@ Public Class PlaceValue : Inherits ExerciseSet
     ''' </summary>
     Public Sub CreateExercises()
         Items.Clear()
-        Dim vs As PlaceValueExercise
+        Dim exercise As PlaceValueExercise
         For i As Integer = 0 To ValueSets.Count - 1 Step 1
-            vs = New PlaceValueExercise(ValueSets(i))
-            vs.ExerciseIndex = i
-            Items.Add(vs)
+            exercise = New PlaceValueExercise(ValueSets(i))
+            exercise.ExerciseIndex = i
+            Items.Add(exercise)
         Next 'i
     End Sub
 

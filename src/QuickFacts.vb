@@ -283,10 +283,10 @@ Public Class QuickFacts
     ''' </summary>
     Public Sub RefreshStructure()
         For Each item As Items.Item In Me.Items
-            Dim document As QuickFactsExercise = CType(item, QuickFactsExercise)
-            document.Orientation = Orientation
-            document.RefreshStructureFormat(Me.Appearance.MyFont, Me.Appearance.MyColor, Me.Appearance.MyKeyColor)
-            document.RefreshExerciseNumber(Me.Numbering.MyFont, Me.Numbering.MyColor)
+            Dim exercise As QuickFactsExercise = CType(item, QuickFactsExercise)
+            exercise.Orientation = Orientation
+            exercise.RefreshStructureFormat(Me.Appearance.MyFont, Me.Appearance.MyColor, Me.Appearance.MyKeyColor)
+            exercise.RefreshExerciseNumber(Me.Numbering.MyFont, Me.Numbering.MyColor)
         Next
         SetAnswerLines()
         For Each item As Items.Item In Me.Items
