@@ -364,13 +364,13 @@ Public Class PlaceValue : Inherits ExerciseSet
     ''' collections are read by index until the loop ends.
     ''' </summary>
     Public Overrides Sub Shuffle()
-        ' Create refSorted, which sorts the references of the ValueSets
+        ' scrambledIndexes gives the new order of the ValueSets
         Dim refCollection As New TCollection(Of PlaceValueValueSet)
         Dim itemCollection As New Items.ItemCollection
-        Dim refSorted As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
+        Dim scrambledIndexes As TCollection(Of Integer) = Utilities.GetScrambledIntegers(ValueSets.Count)
         For i As Integer = 0 To ValueSets.Count - 1 Step 1
-            refCollection.Add(DirectCast(ValueSets(refSorted(i)).Clone(), PlaceValueValueSet))
-            itemCollection.Add(DirectCast(Me.Items(refSorted(i)).Clone(), Exercise))
+            refCollection.Add(DirectCast(ValueSets(scrambledIndexes(i)).Clone(), PlaceValueValueSet))
+            itemCollection.Add(DirectCast(Me.Items(scrambledIndexes(i)).Clone(), Exercise))
         Next 'i
         ' Clear the current ValueSets
         ValueSets.Clear()
