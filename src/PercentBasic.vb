@@ -162,16 +162,16 @@ Public Class PercentBasic
         Node.Property.Comment = "Sets the percent values."
 
         '-- Numbers Section
-        Dim RangeLow As String = 0.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
-        Dim RangeHigh As String = 999999999.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
+        Dim rangeLowText As String = 0.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
+        Dim rangeHighText As String = 999999999.ToString("N0", System.Globalization.CultureInfo.CurrentCulture)
         Node = propGrid.AppendSubCategory(Enumerator, 1, "Numbers")
 
         Property_ = propGrid.AppendProperty(Node, 1, "Range High", Me, "RangeHigh", "")
-        Property_.Property.Comment = "Sets the high end of the value range. Valid values: " & RangeLow & " to " & RangeHigh
+        Property_.Property.Comment = "Sets the high end of the value range. Valid values: " & rangeLowText & " to " & rangeHighText
         Property_.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
 
         Property_ = propGrid.AppendProperty(Node, 1, "Range Low", Me, "RangeLow", "")
-        Property_.Property.Comment = "Sets the low end of the value range. Valid values: " & RangeLow & " to " & RangeHigh
+        Property_.Property.Comment = "Sets the low end of the value range. Valid values: " & rangeLowText & " to " & rangeHighText
         Property_.Property.Tag = Enumerations.PropertyTagEnumeration.ExerciseSetGenerate
 
         Property_ = propGrid.AppendProperty(Node, 3, "Distribution", Me, "Distribution", "")
