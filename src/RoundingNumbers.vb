@@ -511,9 +511,9 @@ Public Class RoundingNumbers
         ValueSets.Clear()
         Items.Clear()
 
-        Dim patternSet As RoundingNumbersValueSet
-        For Each patternSet In list
-            ValueSets.Add(CType(patternSet.Clone, RoundingNumbersValueSet))
+        Dim valueSet As RoundingNumbersValueSet
+        For Each valueSet In list
+            ValueSets.Add(CType(valueSet.Clone, RoundingNumbersValueSet))
         Next
 
         Dim exercise As Exercise
