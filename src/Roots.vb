@@ -240,7 +240,7 @@ Public Class Roots
         ' previous values in place.
         If rootArray.Count = 0 Then Exit Sub
 
-        Dim duplicateCheck As Integer
+        Dim attempts As Integer
         Dim checkDuplicates As Integer
         Dim valueSet As RootsValueSet
 
@@ -254,7 +254,7 @@ Public Class Roots
 
         For i = 0 To (NumberOfExercises - 1)
             ' Counts draws for this exercise. At most 1001 draws are made.
-            duplicateCheck = 0
+            attempts = 0
 
             Do
                 ' The root is drawn first because a non-fractional value depends on it.
@@ -289,7 +289,7 @@ Public Class Roots
                 Else
                     ' After the 1000th rejected draw the duplicate is kept anyway so the slot
                     ' is filled, and DuplicateCount records it.
-                    If duplicateCheck = 1000 Then
+                    If attempts = 1000 Then
                         valueSet = New RootsValueSet()
                         valueSet.NumericValue = value
                         valueSet.Root = genRoot
@@ -299,8 +299,8 @@ Public Class Roots
                 End If
 
                 ' The count passes 1000 only after the forced add above, which ends the loop.
-                duplicateCheck = duplicateCheck + 1
-            Loop Until duplicateCheck > 1000
+                attempts = attempts + 1
+            Loop Until attempts > 1000
         Next i
 
         ' This method sets ShowDuplicates but does not clear it when there are no duplicates.
