@@ -146,7 +146,7 @@ Namespace Items
             Dim myPen As Pen
             ' The stroke scales with zoom. For example, LineWidth 2 at zoom 1.5 gives a pen 3
             ' wide.
-            Dim myWidth As Single = CSng(Me.LineWidth * zoom)
+            Dim myWidth As Single = Me.LineWidth * zoom
             ' A pen is centred on its path, so dropping the line by half its thickness keeps the
             ' stroke inside Top to Top+Height. CInt rounds half to even: 1 gives 0, 3 gives 2, 5
             ' gives 2.

@@ -75,7 +75,7 @@ Public Class EditorDenominatorsReducedControl
         Else
             ' Nothing ticked stores "2", since an empty list is not kept; the integer becomes the
             ' string "2".
-            Denominators = CInt(2)
+            Denominators = 2
         End If
 
         ' EditorService must be set before the drop-down closes.
