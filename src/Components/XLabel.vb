@@ -615,8 +615,7 @@ Namespace Components
     ''' of them disposes that font for both.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-      Dim lab As XLabel = DirectCast(Me.MemberwiseClone(), XLabel)
-      Return lab
+      Return Me.MemberwiseClone()
     End Function
 
 #Region "IDisposable Implementation"

@@ -243,8 +243,7 @@ Public Class NumberSet
     ''' numbers with the original.
     ''' </summary>
     Function Clone() As Object Implements System.ICloneable.Clone
-        Dim ns As NumberSet = CType(MemberwiseClone(), NumberSet)
-        Return ns
+        Return MemberwiseClone()
     End Function
 
 #End Region 'ICloneable implementation
@@ -403,8 +402,7 @@ Public Class Solution
 
 #Region " Clone "
     Function Clone() As Object Implements ICloneable.Clone
-        Dim sol As Solution = CType(MemberwiseClone(), Solution)
-        Return sol
+        Return MemberwiseClone()
     End Function
 
 #End Region 'ICloneable implementation
