@@ -18,7 +18,7 @@ Namespace DocData
         Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
             If propGrid Is Nothing Then Throw New ArgumentNullException("propGrid")
             Dim editorPropertyEnumerator As VisualHint.SmartPropertyGrid.PropertyEnumerator = propGrid.AppendRootCategory(1, "Section Options")
-            editorPropertyEnumerator.Property.Tag = DirectCast(PropertyTagEnumeration.Category, Object)
+            editorPropertyEnumerator.Property.Tag = PropertyTagEnumeration.Category
             Dim editorProperty As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
             ' The validator on Section.ColumnSpacing keeps this within 0 to 100, and the
             ' description text repeats that range, so change both together. In these units 25 is
