@@ -17,22 +17,22 @@ Public Class Hints : Implements ICloneable
     ''' </summary>
     Public Sub GetRandomHints(ByVal itemCount As Integer, ByVal hints As Enumerations.HintsEnumeration)
         Dim hint As Hint
-        Dim halfway As Integer
+        Dim activeCount As Integer
         Select Case hints
             Case Enumerations.HintsEnumeration.None
-                halfway = itemCount
+                activeCount = itemCount
             Case Enumerations.HintsEnumeration.Ten
-                halfway = itemCount \ 10
+                activeCount = itemCount \ 10
             Case Enumerations.HintsEnumeration.Twenty
-                halfway = itemCount \ 5
+                activeCount = itemCount \ 5
             Case Enumerations.HintsEnumeration.TwentyFive
-                halfway = itemCount \ 4
+                activeCount = itemCount \ 4
             Case Enumerations.HintsEnumeration.ThirtyThree
-                halfway = itemCount \ 3
+                activeCount = itemCount \ 3
             Case Enumerations.HintsEnumeration.Fifty
-                halfway = itemCount \ 2
+                activeCount = itemCount \ 2
             Case Enumerations.HintsEnumeration.Hundred
-                halfway = itemCount
+                activeCount = itemCount
         End Select
         Items.Clear()
         For i As Integer = 0 To itemCount - 1
@@ -42,34 +42,34 @@ Public Class Hints : Implements ICloneable
         If hints <> Enumerations.HintsEnumeration.None Then
             ' Each scrambled value is used as an index into Items, so it must lie between 0 and
             ' itemCount - 1.
-            Dim tempcoll As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(itemCount)
-            For i As Integer = 0 To halfway - 1
-                Items.Item(tempcoll.Item(i)).Active = True
+            Dim shuffledIndexes As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(itemCount)
+            For i As Integer = 0 To activeCount - 1
+                Items.Item(shuffledIndexes.Item(i)).Active = True
             Next
         End If
     End Sub
 
     ''' <summary>
-    ''' Rebuilds Items, then activates round hints. The Consecutive options use an adjacent run, for
+    ''' Rebuilds Items, then activates 2, 3 or 4 hints. The Consecutive options use an adjacent run, for
     ''' example 10 items with Consecutive3 gives three neighbouring hints. The Random options use
     ''' scattered positions.
     ''' </summary>
     Public Sub GetRandomCountingHints(ByVal itemCount As Integer, ByVal hints As Enumerations.CountingHintsEnumeration)
         Dim hint As Hint
-        Dim round As Integer
+        Dim activeCount As Integer
         Select Case hints
             Case Enumerations.CountingHintsEnumeration.Consecutive2
-                round = 2
+                activeCount = 2
             Case Enumerations.CountingHintsEnumeration.Consecutive3
-                round = 3
+                activeCount = 3
             Case Enumerations.CountingHintsEnumeration.Consecutive4
-                round = 4
+                activeCount = 4
             Case Enumerations.CountingHintsEnumeration.Random2
-                round = 2
+                activeCount = 2
             Case Enumerations.CountingHintsEnumeration.Random3
-                round = 3
+                activeCount = 3
             Case Enumerations.CountingHintsEnumeration.Random4
-                round = 4
+                activeCount = 4
         End Select
         Items.Clear()
         For i As Integer = 0 To itemCount - 1
@@ -78,15 +78,15 @@ Public Class Hints : Implements ICloneable
         Next
 
         If hints = Enumerations.CountingHintsEnumeration.Consecutive2 Or hints = Enumerations.CountingHintsEnumeration.Consecutive3 Or hints = Enumerations.CountingHintsEnumeration.Consecutive4 Then
-            ' The run ends at start + round - 1, so start must not exceed itemCount - round.
-            Dim start As Integer = MyMath.Utilities.GetRandomInteger(0, itemCount - round)
-            For i As Integer = start To start + round - 1
+            ' The run ends at start + activeCount - 1, so start must not exceed itemCount - activeCount.
+            Dim start As Integer = MyMath.Utilities.GetRandomInteger(0, itemCount - activeCount)
+            For i As Integer = start To start + activeCount - 1
                 Items.Item(i).Active = True
             Next
         Else
-            Dim tempcoll As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(itemCount)
-            For i As Integer = 0 To round - 1
-                Items.Item(tempcoll.Item(i)).Active = True
+            Dim shuffledIndexes As MyCollections.TCollection(Of Integer) = MyMath.Utilities.GetScrambledIntegers(itemCount)
+            For i As Integer = 0 To activeCount - 1
+                Items.Item(shuffledIndexes.Item(i)).Active = True
             Next
         End If
     End Sub
