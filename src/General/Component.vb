@@ -104,8 +104,7 @@ Public Class Component
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' This is a shallow copy, so the clone shares the same Font instance.
-        Dim myClone As Component = DirectCast(MemberwiseClone, Component)
-        Return myClone
+        Return MemberwiseClone()
     End Function
 
 #End Region
