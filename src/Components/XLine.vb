@@ -212,8 +212,7 @@ Namespace Components
     ''' the original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-      Dim line As XLine = DirectCast(Me.MemberwiseClone(), XLine)
-      Return line
+      Return Me.MemberwiseClone()
     End Function
 
 #Region "IDisposable Implementation"

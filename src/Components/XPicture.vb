@@ -109,8 +109,7 @@ Namespace Components
     ''' the image for both.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-      Dim newPicture As XPicture = DirectCast(Me.MemberwiseClone(), XPicture)
-      Return newPicture
+      Return Me.MemberwiseClone()
     End Function
 
 #Region "IDisposable Implementation"

@@ -77,8 +77,7 @@ Namespace Components
     ''' Every field is a value type, so this copy is fully independent of the original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-      Dim newRectangle As XRectangle = DirectCast(Me.MemberwiseClone(), XRectangle)
-      Return newRectangle
+      Return Me.MemberwiseClone()
     End Function
 
   End Class

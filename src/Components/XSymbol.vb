@@ -172,8 +172,7 @@ Namespace Components
     ''' Every field is a value type or a string, so this copy is independent of the original.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-      Dim symbol As XSymbol = DirectCast(Me.MemberwiseClone(), XSymbol)
-      Return symbol
+      Return Me.MemberwiseClone()
     End Function
 
 

@@ -134,8 +134,7 @@ Namespace Items
         Public Overrides Function Clone() As Object
             ' Every field is a value type (Integer, Color, DashStyle), so the memberwise copy
             ' shares no state with the original.
-            Dim clonedItem As LineItem = DirectCast(MyBase.MemberwiseClone(), LineItem)
-            Return clonedItem
+            Return MyBase.MemberwiseClone()
         End Function
 
         Public Overrides Sub Draw(ByVal graphics As System.Drawing.Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, ByVal zoom As Single, ByVal myStringFormat As System.Drawing.StringFormat, ByVal drawKey As Boolean)

@@ -56,8 +56,7 @@ Namespace Items
         Public Overrides Function Clone() As Object
             ' The only field added here is a Color value, so the copy shares nothing with the
             ' original.
-            Dim clonedItem As LineSpaceItem = DirectCast(MyBase.MemberwiseClone(), LineSpaceItem)
-            Return clonedItem
+            Return MyBase.MemberwiseClone()
         End Function
 
         Public Overrides Sub Draw(ByVal graphics As System.Drawing.Graphics, ByVal offsetLeft As Integer, ByVal offsetTop As Integer, ByVal zoom As Single, ByVal myStringFormat As System.Drawing.StringFormat, ByVal drawKey As Boolean)

@@ -848,8 +848,7 @@ Public Class ValuesCell
     ''' All fields are Integers, so the shallow copy is a full, independent copy.
     ''' </summary>
     Function Clone() As Object Implements System.ICloneable.Clone
-        Dim cell As ValuesCell = CType(MemberwiseClone(), ValuesCell)
-        Return cell
+        Return MemberwiseClone()
 
     End Function
 

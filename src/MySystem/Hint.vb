@@ -21,8 +21,7 @@ Public Class Hint : Implements ICloneable
     ''' Active is the only field, so MemberwiseClone gives an independent copy.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim newObj As Hint = CType(MemberwiseClone(), Hint)
-        Return newObj
+        Return MemberwiseClone()
     End Function
 
 #End Region

@@ -48,8 +48,7 @@ Namespace Properties.Common
         ''' copy shares nothing with the original.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newObj As BorderProperties = DirectCast(Me.MemberwiseClone, BorderProperties)
-            Return newObj
+            Return Me.MemberwiseClone()
         End Function
 
         ''' <summary>
@@ -310,8 +309,7 @@ Namespace Properties.Common
         ''' All fields are Integer, so the copy is independent of the original.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newObj As PaddingProperties = DirectCast(Me.MemberwiseClone, PaddingProperties)
-            Return newObj
+            Return Me.MemberwiseClone()
         End Function
 
         ''' <summary>
@@ -739,8 +737,7 @@ Namespace Properties.Common
         ''' The copy is shallow, so the clone shares the same Font object as the original.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newObj As NumberingProperties = DirectCast(Me.MemberwiseClone, NumberingProperties)
-            Return newObj
+            Return Me.MemberwiseClone()
         End Function
 
         ''' <summary>
