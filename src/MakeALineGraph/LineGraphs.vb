@@ -308,14 +308,14 @@ Namespace MakeALineGraph
 #Region "Methods - Interface - Edit"
         Public Overrides Function EditElement1() As Boolean
             Dim returnVal As Boolean
-            Dim HWINEditor As New DataItemsEditor(DataLabels)
+            Dim labelsEditor As New DataItemsEditor(DataLabels)
             Dim Result As DialogResult
-            Result = HWINEditor.ShowDialog()
+            Result = labelsEditor.ShowDialog()
             If Result = DialogResult.OK Then
                 ' The editor's label list replaces the current one, and the data is regenerated
                 ' because every value is tied to a label by its name. The function returns True
                 ' only when the dialog ends with OK.
-                _dataLabels = HWINEditor.DataLabels
+                _dataLabels = labelsEditor.DataLabels
                 ExerciseSetGenerate()
                 returnVal = True
             End If
