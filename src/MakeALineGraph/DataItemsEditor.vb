@@ -197,7 +197,7 @@ Public Class DataItemsEditor
     Private Sub GridToCollection()
 
         Me.DataGridViewX1.Update()
-        Dim myShopper As DataLabel
+        Dim myDataLabel As DataLabel
 
         Dim myDataLabels As New TCollection(Of DataLabel)
         For Each myRow As DataGridViewRow In Me.DataGridViewX1.Rows
@@ -205,13 +205,13 @@ Public Class DataItemsEditor
                 ' The placeholder row is skipped. A row with an empty cell still gives a
                 ' DataLabel, with its Name left unset.
                 If myRow.IsNewRow Then Continue For
-                myShopper = New DataLabel
+                myDataLabel = New DataLabel
                 If Not myRow.Cells(0).Value Is Nothing Then
-                    myShopper.Name = CType(myRow.Cells(0).Value, String)
+                    myDataLabel.Name = CType(myRow.Cells(0).Value, String)
                 End If
 
                 ' A row that throws NullReferenceException is left out of the list.
-                myDataLabels.Add(myShopper)
+                myDataLabels.Add(myDataLabel)
             Catch ex As NullReferenceException
             End Try
         Next
