@@ -93,7 +93,7 @@ Public Class CircleDrillAddition
     ''' </summary>
     Public Overrides Sub GenerateNewData()
         Dim range As TCollection(Of DigitRange)
-        Dim isUnique As Boolean
+        Dim duplicateFound As Boolean
         Dim factors As Decimal()
         Dim number As Decimal
         Dim rangeMin As Integer
@@ -118,9 +118,8 @@ Public Class CircleDrillAddition
             valueSet.Target = Target
             values = Nothing
             For j As Integer = 0 To 9
-                ' Despite its name, isUnique stays True only when every attempt below drew a
-                ' duplicate.
-                isUnique = True
+                ' Stays True only when every attempt below drew a duplicate.
+                duplicateFound = True
                 ' Up to 101 draws (0 To 100) are tried for a value not already in the array.
                 For i As Integer = 0 To 100
                     number = CDec(Utilities.GetDistributedRandomInteger(rangeMin, rangeMax, Distribution, range))
@@ -130,13 +129,13 @@ Public Class CircleDrillAddition
                         ' earlier ones.
                         ReDim Preserve values(j)
                         values(j) = number
-                        isUnique = False
+                        duplicateFound = False
                         Exit For
                     End If
                 Next
                 ' All attempts were duplicates, so the last draw is kept anyway; a narrow range
                 ' can therefore yield repeated values.
-                If isUnique Then
+                If duplicateFound Then
                     ReDim Preserve values(j)
                     values(j) = number
                 End If
