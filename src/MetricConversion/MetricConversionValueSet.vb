@@ -188,44 +188,44 @@ Namespace MetricConversion
         ''' is 0.
         ''' </summary>
         Private Function ConvertLengthFromMetricToUS(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "mm"
-                    intMultiplierFrom = 0.000001D
+                    dcmMultiplierFrom = 0.000001D
                 Case "cm"
-                    intMultiplierFrom = 0.00001D
+                    dcmMultiplierFrom = 0.00001D
                 Case "dm"
-                    intMultiplierFrom = 0.0001D
+                    dcmMultiplierFrom = 0.0001D
                 Case "m"
-                    intMultiplierFrom = 0.001D
+                    dcmMultiplierFrom = 0.001D
                 Case "dam"
-                    intMultiplierFrom = 0.01D
+                    dcmMultiplierFrom = 0.01D
                 Case "hm"
-                    intMultiplierFrom = 0.1D
+                    dcmMultiplierFrom = 0.1D
                 Case "km"
-                    intMultiplierFrom = 1D
+                    dcmMultiplierFrom = 1D
             End Select
 
             Select Case toUnit
                 Case "in"
-                    intMultiplierTo = 39370.078740157D
+                    dcmMultiplierTo = 39370.078740157D
                 Case "ft"
-                    intMultiplierTo = 3280.8398950131D
+                    dcmMultiplierTo = 3280.8398950131D
                 Case "yd"
-                    intMultiplierTo = 1093.6132983377D
+                    dcmMultiplierTo = 1093.6132983377D
                 Case "rd"
-                    intMultiplierTo = 198.83878151595D
+                    dcmMultiplierTo = 198.83878151595D
                 Case "mi"
-                    intMultiplierTo = 0.62137119224D
+                    dcmMultiplierTo = 0.62137119224D
             End Select
 
             ' A fromValue large enough to leave the Decimal range throws OverflowException here
             ' rather than losing precision.
-            dcmFactor = intMultiplierTo * intMultiplierFrom
+            dcmFactor = dcmMultiplierTo * dcmMultiplierFrom
             dcmOut = dcmFactor * fromValue
 
             Return dcmOut
@@ -236,44 +236,44 @@ Namespace MetricConversion
         ''' 6.6138678655464.
         ''' </summary>
         Private Function ConvertMassFromMetricToUS(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "mg"
-                    intMultiplierFrom = 0.000001D
+                    dcmMultiplierFrom = 0.000001D
                 Case "cg"
-                    intMultiplierFrom = 0.00001D
+                    dcmMultiplierFrom = 0.00001D
                 Case "dg"
-                    intMultiplierFrom = 0.0001D
+                    dcmMultiplierFrom = 0.0001D
                 Case "g"
-                    intMultiplierFrom = 0.001D
+                    dcmMultiplierFrom = 0.001D
                 Case "dag"
-                    intMultiplierFrom = 0.01D
+                    dcmMultiplierFrom = 0.01D
                 Case "hg"
-                    intMultiplierFrom = 0.1D
+                    dcmMultiplierFrom = 0.1D
                 Case "kg"
-                    intMultiplierFrom = 1D
+                    dcmMultiplierFrom = 1D
             End Select
 
             Select Case toUnit
                 Case "oz"
-                    intMultiplierTo = 35.27396194958D
+                    dcmMultiplierTo = 35.27396194958D
                 Case "lb"
-                    intMultiplierTo = 2.2046226218488D
+                    dcmMultiplierTo = 2.2046226218488D
                 Case "t"
                     Select Case Me.ConversionType
                         Case 0  'US
-                            intMultiplierTo = 0.0011023113109244D
+                            dcmMultiplierTo = 0.0011023113109244D
                         Case Else  'Imperial
-                            intMultiplierTo = 0.00098420652761106D
+                            dcmMultiplierTo = 0.00098420652761106D
                     End Select
             End Select
 
 
-            dcmFactor = intMultiplierTo * intMultiplierFrom
+            dcmFactor = dcmMultiplierTo * dcmMultiplierFrom
             dcmOut = dcmFactor * fromValue
 
             Return dcmOut
@@ -284,52 +284,52 @@ Namespace MetricConversion
         ''' 0.528344104716296.
         ''' </summary>
         Private Function ConvertVolumeFromMetricToUS(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "ml"
-                    intMultiplierFrom = 0.000001D
+                    dcmMultiplierFrom = 0.000001D
                 Case "cl"
-                    intMultiplierFrom = 0.00001D
+                    dcmMultiplierFrom = 0.00001D
                 Case "dl"
-                    intMultiplierFrom = 0.0001D
+                    dcmMultiplierFrom = 0.0001D
                 Case "l"
-                    intMultiplierFrom = 0.001D
+                    dcmMultiplierFrom = 0.001D
                 Case "dal"
-                    intMultiplierFrom = 0.01D
+                    dcmMultiplierFrom = 0.01D
                 Case "hl"
-                    intMultiplierFrom = 0.1D
+                    dcmMultiplierFrom = 0.1D
                 Case "kl"
-                    intMultiplierFrom = 1D
+                    dcmMultiplierFrom = 1D
             End Select
 
             Select Case toUnit
                 Case "drop"
-                    intMultiplierTo = 12173048.1769855D
+                    dcmMultiplierTo = 12173048.1769855D
                 Case "dash"
-                    intMultiplierTo = 3246146.17947572D
+                    dcmMultiplierTo = 3246146.17947572D
                 Case "pinch"
-                    intMultiplierTo = 1623073.08973786D
+                    dcmMultiplierTo = 1623073.08973786D
                 Case "tsp"
-                    intMultiplierTo = 202884.136209D
+                    dcmMultiplierTo = 202884.136209D
                 Case "tbsp"
-                    intMultiplierTo = 67628.0454034573D
+                    dcmMultiplierTo = 67628.0454034573D
                 Case "fl oz"
-                    intMultiplierTo = 33814.022701843D
+                    dcmMultiplierTo = 33814.022701843D
                 Case "c"
-                    intMultiplierTo = 4226.75283773D
+                    dcmMultiplierTo = 4226.75283773D
                 Case "pt"
-                    intMultiplierTo = 2113.37641886519D
+                    dcmMultiplierTo = 2113.37641886519D
                 Case "qt"
-                    intMultiplierTo = 1056.68820943259D
+                    dcmMultiplierTo = 1056.68820943259D
                 Case "gal"
-                    intMultiplierTo = 264.172052358148D
+                    dcmMultiplierTo = 264.172052358148D
             End Select
 
-            dcmFactor = intMultiplierTo * intMultiplierFrom
+            dcmFactor = dcmMultiplierTo * dcmMultiplierFrom
             dcmOut = dcmFactor * fromValue
 
             Return dcmOut
@@ -339,52 +339,52 @@ Namespace MetricConversion
         ''' Same as the US version, with Imperial targets. Only the to multipliers differ.
         ''' </summary>
         Private Function ConvertVolumeFromMetricToImperial(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "ml"
-                    intMultiplierFrom = 0.000001D
+                    dcmMultiplierFrom = 0.000001D
                 Case "cl"
-                    intMultiplierFrom = 0.00001D
+                    dcmMultiplierFrom = 0.00001D
                 Case "dl"
-                    intMultiplierFrom = 0.0001D
+                    dcmMultiplierFrom = 0.0001D
                 Case "l"
-                    intMultiplierFrom = 0.001D
+                    dcmMultiplierFrom = 0.001D
                 Case "dal"
-                    intMultiplierFrom = 0.01D
+                    dcmMultiplierFrom = 0.01D
                 Case "hl"
-                    intMultiplierFrom = 0.1D
+                    dcmMultiplierFrom = 0.1D
                 Case "kl"
-                    intMultiplierFrom = 1D
+                    dcmMultiplierFrom = 1D
             End Select
 
             Select Case toUnit
                 Case "drop"
-                    intMultiplierTo = 10136182.9630489D
+                    dcmMultiplierTo = 10136182.9630489D
                 Case "dash"
-                    intMultiplierTo = 2702982.12311441D
+                    dcmMultiplierTo = 2702982.12311441D
                 Case "pinch"
-                    intMultiplierTo = 1351491.06155721D
+                    dcmMultiplierTo = 1351491.06155721D
                 Case "tsp"
-                    intMultiplierTo = 168936.382694651D
+                    dcmMultiplierTo = 168936.382694651D
                 Case "tbsp"
-                    intMultiplierTo = 56312.1275645665D
+                    dcmMultiplierTo = 56312.1275645665D
                 Case "fl oz"
-                    intMultiplierTo = 35195.079727854D
+                    dcmMultiplierTo = 35195.079727854D
                 Case "c"
-                    intMultiplierTo = 3519.507973D
+                    dcmMultiplierTo = 3519.507973D
                 Case "pt"
-                    intMultiplierTo = 1759.7539863927D
+                    dcmMultiplierTo = 1759.7539863927D
                 Case "qt"
-                    intMultiplierTo = 879.876993196351D
+                    dcmMultiplierTo = 879.876993196351D
                 Case "gal"
-                    intMultiplierTo = 219.969248299088D
+                    dcmMultiplierTo = 219.969248299088D
             End Select
 
-            dcmFactor = intMultiplierTo * intMultiplierFrom
+            dcmFactor = dcmMultiplierTo * dcmMultiplierFrom
             dcmOut = dcmFactor * fromValue
 
             Return dcmOut
@@ -396,42 +396,42 @@ Namespace MetricConversion
         ''' 91.4400000000006, which shows as 91.44 at 2 decimal places.
         ''' </summary>
         Private Function ConvertLengthFromUSToMetric(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "in"
-                    intMultiplierFrom = 25.4000000000003D
+                    dcmMultiplierFrom = 25.4000000000003D
                 Case "ft"
-                    intMultiplierFrom = 304.800000000002D
+                    dcmMultiplierFrom = 304.800000000002D
                 Case "yd"
-                    intMultiplierFrom = 914.400000000006D
+                    dcmMultiplierFrom = 914.400000000006D
                 Case "rd"
-                    intMultiplierFrom = 5029.19999999992D
+                    dcmMultiplierFrom = 5029.19999999992D
                 Case "mi"
-                    intMultiplierFrom = 1609344.00000001D
+                    dcmMultiplierFrom = 1609344.00000001D
             End Select
 
             Select Case toUnit
                 Case "mm"
-                    intMultiplierTo = 1D
+                    dcmMultiplierTo = 1D
                 Case "cm"
-                    intMultiplierTo = 0.1D
+                    dcmMultiplierTo = 0.1D
                 Case "dm"
-                    intMultiplierTo = 0.01D
+                    dcmMultiplierTo = 0.01D
                 Case "m"
-                    intMultiplierTo = 0.001D
+                    dcmMultiplierTo = 0.001D
                 Case "dam"
-                    intMultiplierTo = 0.0001D
+                    dcmMultiplierTo = 0.0001D
                 Case "hm"
-                    intMultiplierTo = 0.00001D
+                    dcmMultiplierTo = 0.00001D
                 Case "km"
-                    intMultiplierTo = 0.000001D
+                    dcmMultiplierTo = 0.000001D
             End Select
 
-            dcmFactor = intMultiplierTo * intMultiplierFrom
+            dcmFactor = dcmMultiplierTo * dcmMultiplierFrom
             dcmOut = dcmFactor * fromValue
             Return dcmOut
         End Function
@@ -441,43 +441,43 @@ Namespace MetricConversion
         ''' = 0.90718473999999.
         ''' </summary>
         Private Function ConvertMassFromUSToMetric(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "oz"
-                    intMultiplierFrom = 28349.5231250003D
+                    dcmMultiplierFrom = 28349.5231250003D
                 Case "lb"
-                    intMultiplierFrom = 453592.369999995D
+                    dcmMultiplierFrom = 453592.369999995D
                 Case "t"
                     Select Case Me.ConversionType
                         Case 0  ' US
-                            intMultiplierFrom = 907184739.99999D
+                            dcmMultiplierFrom = 907184739.99999D
                         Case Else  ' Imperial
-                            intMultiplierFrom = 1016046908.8D
+                            dcmMultiplierFrom = 1016046908.8D
                     End Select
             End Select
 
             Select Case toUnit
                 Case "mg"
-                    intMultiplierTo = 1D
+                    dcmMultiplierTo = 1D
                 Case "cg"
-                    intMultiplierTo = 0.1D
+                    dcmMultiplierTo = 0.1D
                 Case "dg"
-                    intMultiplierTo = 0.01D
+                    dcmMultiplierTo = 0.01D
                 Case "g"
-                    intMultiplierTo = 0.001D
+                    dcmMultiplierTo = 0.001D
                 Case "dag"
-                    intMultiplierTo = 0.0001D
+                    dcmMultiplierTo = 0.0001D
                 Case "hg"
-                    intMultiplierTo = 0.00001D
+                    dcmMultiplierTo = 0.00001D
                 Case "kg"
-                    intMultiplierTo = 0.000001D
+                    dcmMultiplierTo = 0.000001D
             End Select
 
-            dcmFactor = intMultiplierTo * intMultiplierFrom
+            dcmFactor = dcmMultiplierTo * dcmMultiplierFrom
             dcmOut = dcmFactor * fromValue
             Return dcmOut
         End Function
@@ -487,52 +487,52 @@ Namespace MetricConversion
         ''' 0.473176473.
         ''' </summary>
         Private Function ConvertVolumeFromUSToMetric(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "drop"
-                    intMultiplierFrom = 0.0821486932D
+                    dcmMultiplierFrom = 0.0821486932D
                 Case "dash"
-                    intMultiplierFrom = 0.3080575996D
+                    dcmMultiplierFrom = 0.3080575996D
                 Case "pinch"
-                    intMultiplierFrom = 0.6161151992D
+                    dcmMultiplierFrom = 0.6161151992D
                 Case "tsp"
-                    intMultiplierFrom = 4.9289215938D
+                    dcmMultiplierFrom = 4.9289215938D
                 Case "tbsp"
-                    intMultiplierFrom = 14.7867647813D
+                    dcmMultiplierFrom = 14.7867647813D
                 Case "fl oz"
-                    intMultiplierFrom = 29.5735295625D
+                    dcmMultiplierFrom = 29.5735295625D
                 Case "c"
-                    intMultiplierFrom = 236.5882365D
+                    dcmMultiplierFrom = 236.5882365D
                 Case "pt"
-                    intMultiplierFrom = 473.176473D
+                    dcmMultiplierFrom = 473.176473D
                 Case "qt"
-                    intMultiplierFrom = 946.352946D
+                    dcmMultiplierFrom = 946.352946D
                 Case "gal"
-                    intMultiplierFrom = 3785.411784D
+                    dcmMultiplierFrom = 3785.411784D
             End Select
 
             Select Case toUnit
                 Case "ml"
-                    intMultiplierTo = 1D
+                    dcmMultiplierTo = 1D
                 Case "cl"
-                    intMultiplierTo = 0.1D
+                    dcmMultiplierTo = 0.1D
                 Case "dl"
-                    intMultiplierTo = 0.01D
+                    dcmMultiplierTo = 0.01D
                 Case "l"
-                    intMultiplierTo = 0.001D
+                    dcmMultiplierTo = 0.001D
                 Case "dal"
-                    intMultiplierTo = 0.0001D
+                    dcmMultiplierTo = 0.0001D
                 Case "hl"
-                    intMultiplierTo = 0.00001D
+                    dcmMultiplierTo = 0.00001D
                 Case "kl"
-                    intMultiplierTo = 0.000001D
+                    dcmMultiplierTo = 0.000001D
             End Select
 
-            dcmFactor = intMultiplierTo * intMultiplierFrom
+            dcmFactor = dcmMultiplierTo * dcmMultiplierFrom
             dcmOut = dcmFactor * fromValue
             Return dcmOut
         End Function
@@ -542,52 +542,52 @@ Namespace MetricConversion
         ''' 4.54609.
         ''' </summary>
         Private Function ConvertVolumeFromImperialToMetric(ByVal fromUnit As String, ByVal toUnit As String, ByVal fromValue As Decimal) As Decimal
-            Dim intMultiplierFrom As Decimal
-            Dim intMultiplierTo As Decimal
+            Dim dcmMultiplierFrom As Decimal
+            Dim dcmMultiplierTo As Decimal
             Dim dcmFactor As Decimal
             Dim dcmOut As Decimal
 
             Select Case fromUnit
                 Case "drop"
-                    intMultiplierFrom = 0.098656467D
+                    dcmMultiplierFrom = 0.098656467D
                 Case "dash"
-                    intMultiplierFrom = 0.3699617513D
+                    dcmMultiplierFrom = 0.3699617513D
                 Case "pinch"
-                    intMultiplierFrom = 0.7399235026D
+                    dcmMultiplierFrom = 0.7399235026D
                 Case "tsp"
-                    intMultiplierFrom = 5.9193880208D
+                    dcmMultiplierFrom = 5.9193880208D
                 Case "tbsp"
-                    intMultiplierFrom = 17.7581640625D
+                    dcmMultiplierFrom = 17.7581640625D
                 Case "fl oz"
-                    intMultiplierFrom = 28.4130625D
+                    dcmMultiplierFrom = 28.4130625D
                 Case "c"
-                    intMultiplierFrom = 284.130625D
+                    dcmMultiplierFrom = 284.130625D
                 Case "pt"
-                    intMultiplierFrom = 568.26125D
+                    dcmMultiplierFrom = 568.26125D
                 Case "qt"
-                    intMultiplierFrom = 1136.5225D
+                    dcmMultiplierFrom = 1136.5225D
                 Case "gal"
-                    intMultiplierFrom = 4546.09D
+                    dcmMultiplierFrom = 4546.09D
             End Select
 
             Select Case toUnit
                 Case "ml"
-                    intMultiplierTo = 1D
+                    dcmMultiplierTo = 1D
                 Case "cl"
-                    intMultiplierTo = 0.1D
+                    dcmMultiplierTo = 0.1D
                 Case "dl"
-                    intMultiplierTo = 0.01D
+                    dcmMultiplierTo = 0.01D
                 Case "l"
-                    intMultiplierTo = 0.001D
+                    dcmMultiplierTo = 0.001D
                 Case "dal"
-                    intMultiplierTo = 0.0001D
+                    dcmMultiplierTo = 0.0001D
                 Case "hl"
-                    intMultiplierTo = 0.00001D
+                    dcmMultiplierTo = 0.00001D
                 Case "kl"
-                    intMultiplierTo = 0.000001D
+                    dcmMultiplierTo = 0.000001D
             End Select
 
-            dcmFactor = intMultiplierFrom * intMultiplierTo
+            dcmFactor = dcmMultiplierFrom * dcmMultiplierTo
             dcmOut = dcmFactor * fromValue
             Return dcmOut
         End Function
