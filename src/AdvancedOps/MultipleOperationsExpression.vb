@@ -119,7 +119,7 @@ Namespace AdvancedOps
 						' Clearing the flags means an opener or number right after an exponent
 						' gets no "*".
 						ParseValue += "^"
-						ParseValue += CStr(oneParseComponent.Value)
+						ParseValue += oneParseComponent.Value
 						isNumber = False
 						isRightParenthesis = False
 						isRightBracket = False
@@ -128,23 +128,23 @@ Namespace AdvancedOps
 						isRightParenthesis = True
 						isRightBracket = False
 						isRightCurlyBrace = False
-						ParseValue += CStr(oneParseComponent.Value)
+						ParseValue += oneParseComponent.Value
 					Case AdvancedOpsComponentTypeEnumeration.RightBracket
 						isRightBracket = True
 						isRightParenthesis = False
 						isRightCurlyBrace = False
-						ParseValue += CStr(oneParseComponent.Value)
+						ParseValue += oneParseComponent.Value
 					Case AdvancedOpsComponentTypeEnumeration.RightCurlyBrace
 						isRightCurlyBrace = True
 						isRightParenthesis = False
 						isRightBracket = False
-						ParseValue += CStr(oneParseComponent.Value)
+						ParseValue += oneParseComponent.Value
 					Case AdvancedOpsComponentTypeEnumeration.LeftParenthesis
 						If isRightParenthesis Or isNumber Then
 							ParseValue += "*"
-							ParseValue += CStr(oneParseComponent.Value)
+							ParseValue += oneParseComponent.Value
 						Else
-							ParseValue += CStr(oneParseComponent.Value)
+							ParseValue += oneParseComponent.Value
 						End If
 						isNumber = False
 						isRightParenthesis = False
@@ -153,9 +153,9 @@ Namespace AdvancedOps
 					Case AdvancedOpsComponentTypeEnumeration.LeftBracket
 						If isRightBracket Or isNumber Then
 							ParseValue += "*"
-							ParseValue += CStr(oneParseComponent.Value)
+							ParseValue += oneParseComponent.Value
 						Else
-							ParseValue += CStr(oneParseComponent.Value)
+							ParseValue += oneParseComponent.Value
 						End If
 						isNumber = False
 						isRightParenthesis = False
@@ -164,9 +164,9 @@ Namespace AdvancedOps
 					Case AdvancedOpsComponentTypeEnumeration.LeftCurlyBrace
 						If isRightCurlyBrace Or isNumber Then
 							ParseValue += "*"
-							ParseValue += CStr(oneParseComponent.Value)
+							ParseValue += oneParseComponent.Value
 						Else
-							ParseValue += CStr(oneParseComponent.Value)
+							ParseValue += oneParseComponent.Value
 						End If
 						isNumber = False
 						isRightParenthesis = False
@@ -181,7 +181,7 @@ Namespace AdvancedOps
 							If decimalNumber < 0D Then
 								ParseValue += "(" & oneParseComponent.Value & ")"
 							Else
-								ParseValue += CStr(oneParseComponent.Value)
+								ParseValue += oneParseComponent.Value
 							End If
 							isNumber = True
 						Else
@@ -189,7 +189,7 @@ Namespace AdvancedOps
 							If decimalNumber < 0D Then
 								ParseValue += "(" & oneParseComponent.Value & ")"
 							Else
-								ParseValue += CStr(oneParseComponent.Value)
+								ParseValue += oneParseComponent.Value
 							End If
 							isNumber = True
 						End If
@@ -197,7 +197,7 @@ Namespace AdvancedOps
 						isRightBracket = False
 						isRightCurlyBrace = False
 					Case Else
-						ParseValue += CStr(oneParseComponent.Value)
+						ParseValue += oneParseComponent.Value
 						isNumber = False
 						isRightParenthesis = False
 						isRightBracket = False
@@ -257,7 +257,7 @@ Namespace AdvancedOps
 					' Allow the user to use either a comma or a decimal point.
 					ParseValue = ParseValue.Replace(",", ".")
 				End If
-				parser.Expression = CStr(ParseValue)
+				parser.Expression = ParseValue
 				' Any of the three caught exceptions leaves the text "Invalid Expression" as the
 				' solution, which is then displayed and measured like a number. Other exceptions
 				' propagate.
