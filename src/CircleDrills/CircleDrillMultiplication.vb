@@ -315,13 +315,13 @@ Public Class CircleDrillMultiplication
                         Distribution, DigitRanges))
 
                     'apply a random decimal multiplier
-                    newValue = CDec(newValue * decimalMultiplier(Utilities.GetRandomCounter100))
+                    newValue = newValue * decimalMultiplier(Utilities.GetRandomCounter100)
 
                     If Not IsDuplicate(newValue, values) Then
 
                         'copy to values array
                         ReDim Preserve values(nNumber)
-                        values(nNumber) = CDec(newValue)
+                        values(nNumber) = newValue
 
                         'this is not a duplicate
                         duplicateFound = False
@@ -337,7 +337,7 @@ Public Class CircleDrillMultiplication
                     ' The last random value is stored even though it repeats an earlier one, so a
                     ' drill always gets exactly ten values.
                     ReDim Preserve values(nNumber)
-                    values(nNumber) = CDec(newValue)
+                    values(nNumber) = newValue
 
                 End If
             Next

@@ -429,7 +429,7 @@ Public Property CircleDrillDisplaySize() As Integer
                     ' element itself.
                     iter = node.Current.SelectChildren(XPathNodeType.Element)
                     circleDrillValueSet.ReadXml(iter)
-                    ValueSets.Add(CType(circleDrillValueSet, CircleDrillValueSet))
+                    ValueSets.Add(circleDrillValueSet)
                 End While
             End If
         End If
