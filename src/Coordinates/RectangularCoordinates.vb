@@ -82,7 +82,7 @@ Namespace Coordinates
           ' The "Grid Font" grid row is bound to this text, not to the Font, so it is rewritten on
           ' every set, for example "Arial, 8, Regular". It becomes the empty string when the font
           ' is cleared.
-          Me.EditGridFont = Me._gridFont.Name & ", " & CStr(Me._gridFont.Size) & ", " & CStr(Me._gridFont.Style.ToString)
+          Me.EditGridFont = Me._gridFont.Name & ", " & CStr(Me._gridFont.Size) & ", " & Me._gridFont.Style.ToString
         Else
           Me.EditGridFont = String.Empty
         End If

@@ -45,7 +45,7 @@ Public Class SingleRectangularCoordinatesTable
         ' Each cell is sized from a sample "A = (9,9)" string plus a font-size margin on each
         ' side.
         Dim cellWidth As Integer = CInt(StringUtilities.GetBufferedStringWidth("A = (9,9)", font) + (font.Size * 2))
-        Dim cellsPerRow As Integer = Math.Max(1, CInt(Width \ cellWidth))
+        Dim cellsPerRow As Integer = Math.Max(1, Width \ cellWidth)
         ' Each coordinate is split into two equal columns, label and answer. For example, a
         ' cellWidth of 80 gives 40 per column, and a Width of 300 fits 300 \ 80 = 3 coordinates
         ' per row.
