@@ -132,7 +132,7 @@ Namespace Geometry
                     unitLength = 50
                     Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, n)
                     wholeNumberUnitsIncrement = CType(Me.LineLength / unitLength, Integer) 'in halves
-                    wholeNumberUnits = CType(wholeNumberUnitsIncrement \ 2, Integer) 'number of whole inches
+                    wholeNumberUnits = wholeNumberUnitsIncrement \ 2 'number of whole inches
                     wholeNumberSolution = CType(wholeNumberUnitsIncrement Mod 2, Integer) 'remaining halves
                     Me.Solution = New Fraction(wholeNumberSolution, 2, wholeNumberUnits)
                     Me.Solution.Normalize(True)
@@ -143,7 +143,7 @@ Namespace Geometry
                     unitLength = 25
                     Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, n)
                     wholeNumberUnitsIncrement = CType(Me.LineLength / unitLength, Integer) 'in quarters
-                    wholeNumberUnits = CType(wholeNumberUnitsIncrement \ 4, Integer) 'number of whole inches
+                    wholeNumberUnits = wholeNumberUnitsIncrement \ 4 'number of whole inches
                     wholeNumberSolution = CType(wholeNumberUnitsIncrement Mod 4, Integer) 'remaining quarters
                     Me.Solution = New Fraction(wholeNumberSolution, 4, wholeNumberUnits)
                     Me.Solution.Normalize(True)
@@ -156,7 +156,7 @@ Namespace Geometry
                     unitLength = 12.5D
                     Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, n)
                     wholeNumberUnitsIncrement = CType(Me.LineLength / unitLength, Integer) 'in eighths
-                    wholeNumberUnits = CType(wholeNumberUnitsIncrement \ 8, Integer) 'number of whole inches
+                    wholeNumberUnits = wholeNumberUnitsIncrement \ 8 'number of whole inches
                     wholeNumberSolution = CType(wholeNumberUnitsIncrement Mod 8, Integer) 'remaining eighths
                     Me.Solution = New Fraction(wholeNumberSolution, 8, wholeNumberUnits)
                     Me.Solution.Normalize(True)
@@ -167,7 +167,7 @@ Namespace Geometry
                     unitLength = 6.25D
                     Me.LineLength = CalculateLineLength(Me.RawLineLength, unitLength, n)
                     wholeNumberUnitsIncrement = CType(Me.LineLength / unitLength, Integer) 'in sixteenths
-                    wholeNumberUnits = CType(wholeNumberUnitsIncrement \ 16, Integer) 'number of whole inches
+                    wholeNumberUnits = wholeNumberUnitsIncrement \ 16 'number of whole inches
                     wholeNumberSolution = CType(wholeNumberUnitsIncrement Mod 16, Integer) 'remaining sixteenths
                     Me.Solution = New Fraction(wholeNumberSolution, 16, wholeNumberUnits)
                     Me.Solution.Normalize(True)

@@ -189,11 +189,11 @@ Namespace Geometry
                     denominator3 = HypCalculated.Denominator
             End Select
 
-            _fractionBase.SetValues(CInt(numerator1), CInt(denominator1), CDec(base1))
-            _fractionHeight.SetValues(CInt(numerator2), CInt(denominator2), CDec(height1))
+            _fractionBase.SetValues(numerator1, denominator1, base1)
+            _fractionHeight.SetValues(numerator2, denominator2, height1)
             ' Both equal sides get the same value, which keeps the triangle isosceles on the page.
-            _fractionSide1.SetValues(CInt(numerator3), CInt(denominator3), CDec(base3))
-            _fractionSide2.SetValues(CInt(numerator3), CInt(denominator3), CDec(base3))
+            _fractionSide1.SetValues(numerator3, denominator3, base3)
+            _fractionSide2.SetValues(numerator3, denominator3, base3)
         End Sub
 
         Public Overrides Sub SetMeasurementUnit(ByVal measurementUnit As String)
@@ -234,7 +234,7 @@ Namespace Geometry
             ' In the None and Decimals modes, numerator and denominator stay 0, so the answer
             ' label shows only the whole or decimal value.
             fraction = New XFractionLabel
-            fraction.SetValues(CInt(numerator), CInt(denominator), CDec(answer))
+            fraction.SetValues(numerator, denominator, answer)
             Return fraction
         End Function
 
@@ -268,7 +268,7 @@ Namespace Geometry
             End Select
 
             fraction = New XFractionLabel
-            fraction.SetValues(CInt(numerator), CInt(denominator), CDec(answer))
+            fraction.SetValues(numerator, denominator, answer)
             Return fraction
         End Function
 

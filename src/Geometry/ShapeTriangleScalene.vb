@@ -362,14 +362,14 @@ Public Class ShapeTriangleScalene
       ' Fractions base
       If (CDbl(m_triangleVertex) > (Width / 2)) Then
          _fractionHeight.SetHorizontalLeft(left + CInt(m_triangleVertex) - _fractionHeight.Width)
-         _fractionBase.SetHorizontalLeft(CInt(left + (CDec(m_triangleVertex) / 2)))
+         _fractionBase.SetHorizontalLeft(CInt(left + (m_triangleVertex / 2)))
       Else
          _fractionHeight.SetHorizontalLeft(left + CInt(m_triangleVertex))
          _fractionBase.SetHorizontalLeft(CInt((left + m_triangleVertex + ((Width - m_triangleVertex) / 2)) - _fractionBase.Width))
       End If
 
       ' Fractions sides
-      _fractionSide1.SetHorizontalLeft(CInt((left + (CDec(m_triangleVertex) / 2)) - _fractionSide1.Width))
+      _fractionSide1.SetHorizontalLeft(CInt((left + (m_triangleVertex / 2)) - _fractionSide1.Width))
       _fractionSide2.SetHorizontalLeft(CInt((left + m_triangleVertex + ((Width - m_triangleVertex) / 2))))
    End Sub
 
