@@ -160,37 +160,25 @@ Public Class MetricConversionSelector
     ''' volume.
     ''' </summary>
     Private Function GetLengthMetricCheckBoxArray() As CheckBox()
-        Dim toReturn As CheckBox()
-        toReturn = New CheckBox() {Me.CheckBox1, Me.CheckBox2, Me.CheckBox3, Me.CheckBox4, Me.CheckBox5, Me.CheckBox6, Me.CheckBox7}
-        Return toReturn
+        Return New CheckBox() {Me.CheckBox1, Me.CheckBox2, Me.CheckBox3, Me.CheckBox4, Me.CheckBox5, Me.CheckBox6, Me.CheckBox7}
     End Function
     Private Function GetLengthUSCheckBoxArray() As CheckBox()
-        Dim toReturn As CheckBox()
-        toReturn = New CheckBox() {Me.CheckBox8, Me.CheckBox9, Me.CheckBox10, Me.CheckBox11, Me.CheckBox12}
-        Return toReturn
+        Return New CheckBox() {Me.CheckBox8, Me.CheckBox9, Me.CheckBox10, Me.CheckBox11, Me.CheckBox12}
     End Function
     ''' <summary>
     ''' Runs from kg down to mg, largest first, unlike the length and volume metric arrays.
     ''' </summary>
     Private Function GetMassMetricCheckBoxArray() As CheckBox()
-        Dim toReturn As CheckBox()
-        toReturn = New CheckBox() {Me.CheckBox13, Me.CheckBox14, Me.CheckBox15, Me.CheckBox16, Me.CheckBox17, Me.CheckBox18, Me.CheckBox19}
-        Return toReturn
+        Return New CheckBox() {Me.CheckBox13, Me.CheckBox14, Me.CheckBox15, Me.CheckBox16, Me.CheckBox17, Me.CheckBox18, Me.CheckBox19}
     End Function
     Private Function GetMassUSCheckBoxArray() As CheckBox()
-        Dim toReturn As CheckBox()
-        toReturn = New CheckBox() {Me.CheckBox20, Me.CheckBox21, Me.CheckBox22}
-        Return toReturn
+        Return New CheckBox() {Me.CheckBox20, Me.CheckBox21, Me.CheckBox22}
     End Function
     Private Function GetVolumeMetricCheckBoxArray() As CheckBox()
-        Dim toReturn As CheckBox()
-        toReturn = New CheckBox() {Me.CheckBox23, Me.CheckBox24, Me.CheckBox25, Me.CheckBox26, Me.CheckBox27, Me.CheckBox28, Me.CheckBox29}
-        Return toReturn
+        Return New CheckBox() {Me.CheckBox23, Me.CheckBox24, Me.CheckBox25, Me.CheckBox26, Me.CheckBox27, Me.CheckBox28, Me.CheckBox29}
     End Function
     Private Function GetVolumeUSCheckBoxArray() As CheckBox()
-        Dim toReturn As CheckBox()
-        toReturn = New CheckBox() {Me.CheckBox30, Me.CheckBox31, Me.CheckBox32, Me.CheckBox33, Me.CheckBox34, Me.CheckBox35, Me.CheckBox36, Me.CheckBox37, Me.CheckBox38, Me.CheckBox39}
-        Return toReturn
+        Return New CheckBox() {Me.CheckBox30, Me.CheckBox31, Me.CheckBox32, Me.CheckBox33, Me.CheckBox34, Me.CheckBox35, Me.CheckBox36, Me.CheckBox37, Me.CheckBox38, Me.CheckBox39}
     End Function
 
     ''' <summary>
