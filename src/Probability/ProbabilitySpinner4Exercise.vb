@@ -96,8 +96,7 @@ Public Class ProbabilitySpinner4Exercise
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
-        Dim solution As String = String.Empty
-        Return solution
+        Return String.Empty
     End Function
 
     Public Overrides Sub ApplyFontColorChange(ByVal newColor As System.Drawing.Color)

@@ -155,9 +155,7 @@ Public Class PythagoreanTheoremExercise
     End Function
 
     Public Overrides Function AcquireFormattedSolution() As String
-        Dim str As String = "S=" & _fractionAnswer.ToString()
-
-        Return str
+        Return "S=" & _fractionAnswer.ToString()
     End Function
 
     Public Overrides Sub SetAnswerLineVisibility(ByVal visible As Boolean)
