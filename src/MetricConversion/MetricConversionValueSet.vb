@@ -135,7 +135,7 @@ Namespace MetricConversion
         ''' formatted.
         ''' </summary>
         Public Sub CalculateSolution()
-            If Me.ConversionDirection = 0 Then
+            If Me.ConversionDirection = ConversionDirectionEnum.MetricToUS Then
                 Select Case Me.UnitMetric
                     Case "mm", "cm", "dm", "m", "dam", "hm", "km"
                         Me.ValueConversion = ConvertLengthFromMetricToUS(Me.UnitMetric, Me.UnitUS, Me.ValueConvert)
