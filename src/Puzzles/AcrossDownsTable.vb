@@ -981,16 +981,16 @@ Namespace Puzzles
         End Sub
         Public Function Clone() As Object Implements System.ICloneable.Clone
             Dim clonedItem As AcrossDownsValueSet = DirectCast(Me.MemberwiseClone(), AcrossDownsValueSet)
-            Dim items2 As New TCollection(Of AcrossDownItem)
+            Dim copiedItems As New TCollection(Of AcrossDownItem)
             Dim copy As AcrossDownItem
             For Each item As AcrossDownItem In Me._items
                 copy = New AcrossDownItem
                 copy.NumericValue = item.NumericValue
                 copy.StringValue = item.StringValue
                 copy.Answer = item.Answer
-                items2.Add(copy)
+                copiedItems.Add(copy)
             Next
-            clonedItem._items = items2
+            clonedItem._items = copiedItems
             Return clonedItem
         End Function
 
