@@ -107,7 +107,6 @@ Namespace AdvancedOps
 		Public Sub SetParseValue()
 			ParseValue = String.Empty
 
-			Dim isExponent As Boolean
 			Dim isRightParenthesis As Boolean
 			Dim isRightBracket As Boolean
 			Dim isRightCurlyBrace As Boolean

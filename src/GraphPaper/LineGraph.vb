@@ -480,7 +480,6 @@ Public Class LineGraph
         Dim currentCell As Cell
         Dim currentColumn As Column
         Dim counter As Integer
-        Dim counter2 As Integer
         Dim currentRow As Row
         Dim rowCounter As Integer
         Dim columnCounter As Integer

@@ -683,7 +683,6 @@ Namespace MakeABarGraph
                 ' A new font sized for the zoom, disposed at the end of Draw. For example, 12 pt
                 ' at zoom 1.5 gives 18 pt.
                 Dim myFont As New System.Drawing.Font(Me.Font.Name, Me.Font.Size * zoom, Me.Font.Style)
-                Dim cellString As String
 
                 Dim myCellLeft As Single = Me.Left * zoom - offsetLeft
                 Dim myCellTop As Single = Me.Top * zoom - offsetTop

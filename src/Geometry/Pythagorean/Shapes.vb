@@ -175,13 +175,10 @@ Public Class ShapeTriangleRight
 
         Dim sideWhole As Integer
         Dim sideNumerator As Integer
-        Dim sideDenominator As Integer
         Dim baseWhole As Integer
         Dim baseNumerator As Integer
-        Dim baseDenominator As Integer
         Dim hypWhole As Integer
         Dim hypNumerator As Integer
-        Dim hypDenominator As Integer
 
         Dim adj As Decimal = valueSet.ValuesAdjustment
 
