@@ -678,7 +678,7 @@ Public Class MultiplicationBoxTable
             End If
 
             Dim brush As New SolidBrush(Me.Color)
-            Dim brush2 As New SolidBrush(Me.KeyColor)
+            Dim keyBrush As New SolidBrush(Me.KeyColor)
             ' The font is rebuilt at the zoomed size, so 12 at zoom 1.5 becomes 18. It is disposed
             ' at the end of this call.
             Dim zoomFont As New Font(Me.Font.Name, Me.Font.Size * zoom, Me.Font.Style)
@@ -708,14 +708,14 @@ Public Class MultiplicationBoxTable
             ' answer row, column and diagonal text is always drawn.
             If Answer Then
                 If drawKey Then
-                    graphics.DrawString(Me.Text, zoomFont, brush2, rectanglef, myStringFormat2)
+                    graphics.DrawString(Me.Text, zoomFont, keyBrush, rectanglef, myStringFormat2)
                 End If
             Else
                 graphics.DrawString(Me.Text, zoomFont, brush, rectanglef, myStringFormat2)
             End If
 
             brush.Dispose()
-            brush2.Dispose()
+            keyBrush.Dispose()
             zoomFont.Dispose()
             myStringFormat2.Dispose()
 
