@@ -399,19 +399,19 @@ Namespace GraphPaper
         End Sub
 
         Public Sub RefreshStructure()
-            Dim objLineGraphs As LineGraphsExercise
+            Dim objLineGraphsExercise As LineGraphsExercise
 
-            For Each objLineGraphs In Items
+            For Each objLineGraphsExercise In Items
                 ' The same set-level settings go to every exercise, so all the graphs in a set
                 ' match.
-                objLineGraphs.RefreshStructureFormat(Appearance.MyFont, Appearance.MyColor, Appearance.MyKeyColor, MirrorScale, GraphSize, XVisible, XStyle, XOrder, XStartPoint, XIncrement, YVisible, YStyle, YOrder, YStartPoint, YIncrement, GraphLineStyle)
-                objLineGraphs.RefreshExerciseNumber(Numbering.MyFont, Numbering.MyColor)
+                objLineGraphsExercise.RefreshStructureFormat(Appearance.MyFont, Appearance.MyColor, Appearance.MyKeyColor, MirrorScale, GraphSize, XVisible, XStyle, XOrder, XStartPoint, XIncrement, YVisible, YStyle, YOrder, YStartPoint, YIncrement, GraphLineStyle)
+                objLineGraphsExercise.RefreshExerciseNumber(Numbering.MyFont, Numbering.MyColor)
             Next
 
             ' Dimensions come from Graph.Width and Graph.Height, which depend on the formatting
             ' applied in the loop above. Measuring must therefore come after that loop.
-            For Each objLineGraphs In Items
-                objLineGraphs.CalculateDimensions()
+            For Each objLineGraphsExercise In Items
+                objLineGraphsExercise.CalculateDimensions()
             Next
 
         End Sub
