@@ -558,10 +558,10 @@ Public Class CircleDrillMultiplication
     ''' </summary>
     Public Overrides Function EditItem(ByVal item As Item) As Boolean
 
-        Dim cdVS = TryCast(item, CircleDrillExercise)
+        Dim cdExercise = TryCast(item, CircleDrillExercise)
         If item IsNot Nothing AndAlso item.ItemType = Enumerations.ItemTypeEnumeration.Exercise Then
-            If cdVS IsNot Nothing Then
-                Return cdVS.Edit()
+            If cdExercise IsNot Nothing Then
+                Return cdExercise.Edit()
             End If
         End If
 
