@@ -429,12 +429,12 @@ Namespace Puzzles
         Public Overrides Function EditItem(ByVal item As Items.Item) As Boolean
             If item Is Nothing OrElse Not item.ItemType = Enumerations.ItemTypeEnumeration.Exercise Then Return False
 
-            Dim n As MultiplicationBoxExercise = TryCast(item, MultiplicationBoxExercise)
+            Dim boxExercise As MultiplicationBoxExercise = TryCast(item, MultiplicationBoxExercise)
 
-            If n Is Nothing Then Return False
+            If boxExercise Is Nothing Then Return False
 
-            If n.Edit = True Then
-                AnswerBank.ChangeAnswerBank(n.ExerciseIndex, n.AcquireFormattedSolution)
+            If boxExercise.Edit = True Then
+                AnswerBank.ChangeAnswerBank(boxExercise.ExerciseIndex, boxExercise.AcquireFormattedSolution)
                 Return True
             End If
         End Function
