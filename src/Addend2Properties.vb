@@ -19,8 +19,7 @@ Public Class Addend2Properties
   ''' original.
   ''' </summary>
   Public Function Clone() As Object Implements ICloneable.Clone
-    Dim copy As Addend2Properties = DirectCast(Me.MemberwiseClone, Addend2Properties)
-    Return copy
+    Return Me.MemberwiseClone()
   End Function
 
   ''' <summary>

@@ -331,8 +331,7 @@ Public Class AdditionBoxValuesTable
 
 #Region " ICloneable Interface "
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newObject As AdditionBoxValuesTable.Cell = CType(MemberwiseClone(), AdditionBoxValuesTable.Cell)
-            Return newObject
+            Return MemberwiseClone()
         End Function
 #End Region
 

@@ -118,9 +118,7 @@ Public Class Angle
 
     Public Function Clone() As Object Implements ICloneable.Clone
         ' Every field is a value type, so a memberwise copy shares nothing with the original.
-        Dim copy As Angle = CType(MemberwiseClone(), Angle)
-
-        Return copy
+        Return MemberwiseClone()
     End Function
 
 #End Region

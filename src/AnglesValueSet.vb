@@ -123,9 +123,7 @@ Public Class AnglesValueSet
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
         ' All fields are value types or String, so a shallow copy is independent of the original.
-        Dim myClone As AnglesValueSet = CType(Me.MemberwiseClone, AnglesValueSet)
-
-        Return myClone
+        Return Me.MemberwiseClone()
 
     End Function
 

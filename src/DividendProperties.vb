@@ -129,7 +129,6 @@ Public Class DividendProperties
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough because every field is a value type or a string.
-        Dim prop As DividendProperties = CType(Me.MemberwiseClone(), DividendProperties)
-        Return prop
+        Return Me.MemberwiseClone()
     End Function
 End Class

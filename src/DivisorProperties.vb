@@ -120,7 +120,6 @@ Public Class DivisorProperties
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough because every field is a value type or a string.
-        Dim prop As DivisorProperties = CType(Me.MemberwiseClone(), DivisorProperties)
-        Return prop
+        Return Me.MemberwiseClone()
     End Function
 End Class

@@ -773,8 +773,7 @@ Public Class ExpandedNotationValueSet
   ''' a value type.
   ''' </summary>
   Public Function Clone() As Object Implements System.ICloneable.Clone
-    Dim retval As ExpandedNotationValueSet = CType(Me.MemberwiseClone, ExpandedNotationValueSet)
-    Return retval
+    Return Me.MemberwiseClone()
   End Function
 
 #End Region

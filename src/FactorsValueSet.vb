@@ -78,7 +78,6 @@ Public Class FactorsValueSet
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough: the fields are value types and a string.
-        Dim copy As FactorsValueSet = CType(Me.MemberwiseClone, FactorsValueSet)
-        Return copy
+        Return Me.MemberwiseClone()
     End Function
 End Class

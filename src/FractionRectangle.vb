@@ -273,8 +273,7 @@ Public Class FractionRectangle
         ''' affecting the original.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newColumn As Column = CType(Me.MemberwiseClone, Column)
-            Return newColumn
+            Return Me.MemberwiseClone()
         End Function
 
 #Region "IDisposable Support"
@@ -529,8 +528,7 @@ Public Class FractionRectangle
         End Sub
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newCell As Cell = CType(Me.MemberwiseClone, Cell)
-            Return newCell
+            Return Me.MemberwiseClone()
         End Function
 
 #Region "IDisposable Support"

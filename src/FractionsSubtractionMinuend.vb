@@ -279,9 +279,7 @@ Public Class FractionsCardinalNumberProperties
 
 #Region "Methods"
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim instance As FractionsCardinalNumberProperties = DirectCast(Me.MemberwiseClone, FractionsCardinalNumberProperties)
-
-        Return instance
+        Return Me.MemberwiseClone()
     End Function
 #End Region
 

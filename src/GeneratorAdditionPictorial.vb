@@ -8,8 +8,7 @@ Public Class PictorialAdditionAddend2
     Private _rangeLow As Integer = 1
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim NewPictorialAdditionAddend2 As PictorialAdditionAddend2 = CType(MemberwiseClone(), PictorialAdditionAddend2)
-        Return NewPictorialAdditionAddend2
+        Return MemberwiseClone()
     End Function
 
     <System.ComponentModel.Browsable(True), VisualHint.SmartPropertyGrid.PropertyValidator(GetType(VisualHint.SmartPropertyGrid.PropertyValidatorMinMax), 1, 20)> Public Property RangeHigh() As Integer
@@ -67,8 +66,7 @@ Public Class PictorialAdditionLimitSums
     Private _sumMaximum As Integer = 20
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim NewPictorialAdditionLimitSums As PictorialAdditionLimitSums = CType(MemberwiseClone(), PictorialAdditionLimitSums)
-        Return NewPictorialAdditionLimitSums
+        Return MemberwiseClone()
     End Function
 
     <System.ComponentModel.Browsable(True), VisualHint.SmartPropertyGrid.PropertyValueDisplayedAs("", "")> Public Property Limit() As Boolean
@@ -417,8 +415,7 @@ Public Class PictorialAdditionTable
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
             ' CellImage is a reference, so the clone and the original share the same Image object.
-            Dim clonedCell As Cell = CType(MemberwiseClone, Cell)
-            Return clonedCell
+            Return MemberwiseClone()
         End Function
     End Class
 End Class
@@ -500,8 +497,7 @@ Public Class PictorialAdditionValueSet
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' MyImage is shared with the original, not copied.
-        Dim clonedValueSet As PictorialAdditionValueSet = CType(MemberwiseClone(), PictorialAdditionValueSet)
-        Return clonedValueSet
+        Return MemberwiseClone()
     End Function
 
 End Class

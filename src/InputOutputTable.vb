@@ -605,9 +605,7 @@ Public Class InputOutputTable
         ''' Shallow copy: the clone shares the Font object with the original, which Draw only reads.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newCell As Cell = DirectCast(MemberwiseClone(), Cell)
-
-            Return newCell
+            Return MemberwiseClone()
         End Function
     End Class
  

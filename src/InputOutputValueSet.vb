@@ -57,7 +57,6 @@ Public Class InputOutputValueSet
     ''' adds to both.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim newValueSet As InputOutputValueSet = DirectCast(MemberwiseClone(), InputOutputValueSet)
-        Return newValueSet
+        Return MemberwiseClone()
     End Function
 End Class

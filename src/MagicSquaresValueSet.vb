@@ -149,8 +149,7 @@ Public Class MagicSquaresValueSet
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
         'Assign a shallow copy of the object
-        Dim cloneObject As MagicSquaresValueSet = CType(MemberwiseClone(), MagicSquaresValueSet)
-        Return cloneObject
+        Return MemberwiseClone()
     End Function
 
 #End Region

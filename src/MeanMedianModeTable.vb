@@ -530,8 +530,7 @@ Public Class MeanMedianModeTable
         ''' changing it.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim myObject As Cell = DirectCast(Me.MemberwiseClone(), Cell)
-            Return myObject
+            Return Me.MemberwiseClone()
         End Function
 #End Region
     End Class

@@ -311,8 +311,7 @@ Public Class MeanMedianModeValueSet
     ''' either copy show in both.
     ''' </summary>
     Public Function Clone() As System.Object Implements System.ICloneable.Clone
-        Dim myValueSet As MeanMedianModeValueSet = DirectCast(Me.MemberwiseClone(), MeanMedianModeValueSet)
-        Return myValueSet
+        Return Me.MemberwiseClone()
     End Function
 
 End Class

@@ -55,8 +55,7 @@ Public Class MultiplesValueSet
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' copy this one
-        Dim copy As MultiplesValueSet = CType(MemberwiseClone(), MultiplesValueSet)
-        Return copy
+        Return MemberwiseClone()
     End Function
 
 

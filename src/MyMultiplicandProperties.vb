@@ -12,9 +12,7 @@ Public Class MyMultiplicandProperties
     Implements ICloneable
 
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim x As MyMultiplicandProperties = CType(Me.MemberwiseClone, MyMultiplicandProperties)
-
-        Return x
+        Return Me.MemberwiseClone()
     End Function
 
 #Region "Declarations"

@@ -16,9 +16,7 @@ Public Class NoRemaindersDividendProperties
     ''' enum or Boolean.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim defProperties As NoRemaindersDividendProperties = CType(Me.MemberwiseClone, NoRemaindersDividendProperties)
-
-        Return defProperties
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>

@@ -16,9 +16,7 @@ Public Class NoRemaindersDivisorProperties
     ''' enum or Boolean.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim defProperties As NoRemaindersDivisorProperties = CType(Me.MemberwiseClone, NoRemaindersDivisorProperties)
-
-        Return defProperties
+        Return Me.MemberwiseClone()
     End Function
 
 

@@ -177,8 +177,7 @@ Public Class PercentAdvancedValueSet
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every field is a value type, so a memberwise copy is independent of the original.
-        Dim myClone As PercentAdvancedValueSet = CType(MemberwiseClone(), PercentAdvancedValueSet)
-        Return myClone
+        Return MemberwiseClone()
     End Function
 
 End Class

@@ -196,8 +196,7 @@ Public Class PercentBasicValueSet
 
         ' MemberwiseClone is enough here because every field is a value type, so the copy shares
         ' no state.
-        Dim clonedValueSet As PercentBasicValueSet = CType(Me.MemberwiseClone, PercentBasicValueSet)
-        Return clonedValueSet
+        Return Me.MemberwiseClone()
     End Function
 
 End Class

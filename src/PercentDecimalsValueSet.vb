@@ -93,8 +93,7 @@ Public Class PercentDecimalsValueSet
 #Region "Clone"
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' This is a shallow copy, so the clone shares the same Percent fraction.
-        Dim clonedValueSet As PercentDecimalsValueSet = DirectCast(MemberwiseClone(), PercentDecimalsValueSet)
-        Return clonedValueSet
+        Return MemberwiseClone()
     End Function
 #End Region
 

@@ -82,9 +82,7 @@ Public Class PictorialAdditionAddend1
 	''' </summary>
 	Public Function Clone() As Object Implements System.ICloneable.Clone
 		' The class holds only Integer fields, so the memberwise copy is fully independent.
-		Dim newObj As PictorialAdditionAddend1 = CType(Me.MemberwiseClone, PictorialAdditionAddend1)
-
-		Return newObj
+		Return Me.MemberwiseClone()
 	End Function
 #End Region
 End Class

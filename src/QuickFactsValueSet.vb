@@ -108,7 +108,6 @@ Public Class QuickFactsValueSet
     'Clone object
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' All fields are value types, so a memberwise copy is fully independent.
-        Dim newObject As QuickFactsValueSet = CType(Me.MemberwiseClone, QuickFactsValueSet)
-        Return newObject
+        Return Me.MemberwiseClone()
     End Function
 End Class

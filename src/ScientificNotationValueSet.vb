@@ -62,8 +62,7 @@ Public Class ScientificNotationValueSet
     End Sub
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim clonedSet As ScientificNotationValueSet = DirectCast(Me.MemberwiseClone(), ScientificNotationValueSet)
-        Return clonedSet
+        Return Me.MemberwiseClone()
     End Function
     Public Property DecimalPlaces() As Integer
 End Class

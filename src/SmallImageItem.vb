@@ -10,9 +10,7 @@ Public Class SmallImageItem
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
 
-        Dim item As SmallImageItem = DirectCast(MemberwiseClone, SmallImageItem)
-
-        Return item
+        Return MemberwiseClone()
 
     End Function
 

@@ -14,8 +14,7 @@ Public Class TableDrillAdditionAddend1
 
     Public Function Clone() As Object Implements ICloneable.Clone
         ' All fields are value types, so MemberwiseClone gives a fully independent copy.
-        Dim myClone As TableDrillAdditionAddend1 = CType(Me.MemberwiseClone, TableDrillAdditionAddend1)
-        Return myClone
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>
@@ -102,8 +101,7 @@ Public Class TableDrillAdditionAddend2
 
     Public Function Clone() As Object Implements ICloneable.Clone
         ' All fields are value types, so MemberwiseClone gives a fully independent copy.
-        Dim myClone As TableDrillAdditionAddend2 = CType(Me.MemberwiseClone, TableDrillAdditionAddend2)
-        Return myClone
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>

@@ -22,9 +22,7 @@ Public Class TableDrillMultiplicationMultiplier
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' First create a new object.
-        Dim Item As TableDrillMultiplicationMultiplier = CType(MemberwiseClone(), TableDrillMultiplicationMultiplier)
-
-        Return Item
+        Return MemberwiseClone()
     End Function
 
     Private _rangeHigh As Integer

@@ -217,8 +217,7 @@ Public Class TimePassagesValueSet
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every field is a value type or an immutable string, so the memberwise copy is
         ' independent of the original.
-        Dim newItem As TimePassagesValueSet = CType(MemberwiseClone, TimePassagesValueSet)
-        Return newItem
+        Return MemberwiseClone()
     End Function
 
 #End Region

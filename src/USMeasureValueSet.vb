@@ -1270,8 +1270,7 @@ Public Class USMeasureValueSet
         ' ConvertedUnit objects, so running CalculateSolution on either copy overwrites the
         ' ConvertedUnit.Value that both see. Remainder, RemainderOptions and the formatted
         ' strings belong to each copy separately.
-        Dim retVal As USMeasureValueSet = CType(Me.MemberwiseClone, USMeasureValueSet)
-        Return retVal
+        Return Me.MemberwiseClone()
     End Function
 
 End Class

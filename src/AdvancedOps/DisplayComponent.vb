@@ -188,8 +188,7 @@ Namespace AdvancedOps
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
       ' MemberwiseClone is shallow, so the copy shares the same Font instance as the original.
-      Dim ps As DisplayComponent = DirectCast(Me.MemberwiseClone(), DisplayComponent)
-      Return ps
+      Return Me.MemberwiseClone()
     End Function
 
 #End Region

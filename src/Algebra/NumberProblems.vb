@@ -55,8 +55,7 @@ Public Class NumberProblem
 	''' immutable String.
 	''' </summary>
 	Public Function Clone() As Object Implements System.ICloneable.Clone
-		Dim newValueSet As NumberProblem = CType(Me.MemberwiseClone(), NumberProblem)
-		Return newValueSet
+		Return Me.MemberwiseClone()
 	End Function
 #End Region
 

@@ -58,8 +58,7 @@ Namespace BasicNumberOperations
         ''' Every field is an Integer, so the memberwise copy shares nothing with the source.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newObject As FactFamiliesValueSet = CType(MyBase.MemberwiseClone(), FactFamiliesValueSet)
-            Return newObject
+            Return MyBase.MemberwiseClone()
         End Function
 
     End Class

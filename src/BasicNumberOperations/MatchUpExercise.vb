@@ -432,8 +432,7 @@ Public Class OperationValues
     End Sub
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim operationValues As OperationValues = DirectCast(MemberwiseClone(), OperationValues)
-        Return operationValues
+        Return MemberwiseClone()
     End Function
 
     Public Function WriteXml(ByVal writer As System.Xml.XmlTextWriter) As System.Xml.XmlTextWriter

@@ -55,9 +55,7 @@ Public Class CompoundInterestProblemTemplate
 
         ' MemberwiseClone is enough here because every field is an Integer, a Boolean or an
         ' immutable String.
-        Dim newCit As CompoundInterestProblemTemplate = CType(Me.MemberwiseClone, CompoundInterestProblemTemplate)
-
-        Return newCit
+        Return Me.MemberwiseClone()
 
     End Function
 

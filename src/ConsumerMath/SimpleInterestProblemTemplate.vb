@@ -60,8 +60,7 @@ Public Class SimpleInterestProblemTemplate
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every field is a value type or an immutable String, so this shallow copy shares no state
         ' with the original.
-        Dim sc As SimpleInterestProblemTemplate = CType(Me.MemberwiseClone(), SimpleInterestProblemTemplate)
-        Return sc
+        Return Me.MemberwiseClone()
     End Function
 
 End Class

@@ -13,9 +13,7 @@ Public Class WagesProblemTemplate
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
-        Dim temp As WagesProblemTemplate = CType(Me.MemberwiseClone, WagesProblemTemplate)
-
-        Return temp
+        Return Me.MemberwiseClone()
 
     End Function
 

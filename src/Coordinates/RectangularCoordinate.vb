@@ -24,8 +24,7 @@ Public Class RectangularCoordinate
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
 
-        Dim coordinateCopy As RectangularCoordinate = CType(Me.MemberwiseClone, RectangularCoordinate)
-        Return coordinateCopy
+        Return Me.MemberwiseClone()
 
     End Function
 

@@ -109,9 +109,7 @@ Public Class RectangularCoordinatesGrid
         ''' MemberwiseClone is a full copy here because every field is a Single.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newColumn As Column = DirectCast(Me.MemberwiseClone(), Column)
-
-            Return newColumn
+            Return Me.MemberwiseClone()
         End Function
     End Class
 
@@ -205,9 +203,7 @@ Public Class RectangularCoordinatesGrid
         End Sub
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newRow As Row = DirectCast(Me.MemberwiseClone(), Row)
-
-            Return newRow
+            Return Me.MemberwiseClone()
         End Function
     End Class
 
@@ -464,9 +460,7 @@ Public Class RectangularCoordinatesGrid
         ''' The copy shares the same Font reference as the original.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim newCell As Cell = DirectCast(Me.MemberwiseClone(), Cell)
-
-            Return newCell
+            Return Me.MemberwiseClone()
         End Function
     End Class
 

@@ -255,9 +255,7 @@ Namespace Coordinates
 
             Public Function Clone() As Object Implements ICloneable.Clone
                 ' Shallow copy: the clone shares the same Font object.
-                Dim cell As Cell = DirectCast(MemberwiseClone(), Cell)
-
-                Return cell
+                Return MemberwiseClone()
             End Function
         End Class
 

@@ -71,9 +71,7 @@ Namespace Coordinates
 
         Public Function Clone() As Object Implements ICloneable.Clone
             ' Shallow copy: the clone and the original share one Coordinates collection.
-            Dim valueSet As RectangularCoordinatesValueSet = DirectCast(MemberwiseClone(), RectangularCoordinatesValueSet)
-
-            Return valueSet
+            Return MemberwiseClone()
         End Function
     End Class
 End Namespace

@@ -424,8 +424,7 @@ Public Class SingleRectangularCoordinatesTable
         Public Function Clone() As Object Implements System.ICloneable.Clone
 
             ' MemberwiseClone shares the Font reference between the copy and the original.
-            Dim cellCopy As Cell = CType(Me.MemberwiseClone, Cell)
-            Return cellCopy
+            Return Me.MemberwiseClone()
 
         End Function
 

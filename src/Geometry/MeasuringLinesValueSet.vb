@@ -237,8 +237,7 @@ Namespace Geometry
         '############
         Public Function Clone() As Object Implements ICloneable.Clone
             ' MemberwiseClone copies the fields only; nothing is deep-copied here.
-            Dim mlVS As MeasuringLinesValueSet = CType(Me.MemberwiseClone, MeasuringLinesValueSet)
-            Return mlVS
+            Return Me.MemberwiseClone()
         End Function
         '############
 

@@ -109,9 +109,7 @@ Public Class PolygonsValueSet
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough because every field is a String or an Integer.
-        Dim clonedValueSet As PolygonsValueSet = DirectCast(Me.MemberwiseClone(), PolygonsValueSet)
-
-        Return clonedValueSet
+        Return Me.MemberwiseClone()
     End Function
 End Class
 End Namespace

@@ -1011,8 +1011,7 @@ Namespace GraphPaper
             Public Function Clone() As Object Implements ICloneable.Clone
                 ' MemberwiseClone copies field values, so the Font reference is shared between the
                 ' copy and the original.
-                Dim copiedCell As Cell = CType(Me.MemberwiseClone(), Cell)
-                Return copiedCell
+                Return Me.MemberwiseClone()
             End Function
 
         End Class

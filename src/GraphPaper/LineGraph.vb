@@ -395,8 +395,7 @@ Public Class LineGraph
         Public Function Clone() As Object Implements System.ICloneable.Clone
             ' The copy is shallow: Font is a reference type, so the clone shares the same Font
             ' object as the original.
-            Dim mClone As Cell = CType(MyBase.MemberwiseClone, Cell)
-            Return mClone
+            Return MyBase.MemberwiseClone()
         End Function
     End Class
 

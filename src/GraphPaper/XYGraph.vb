@@ -385,8 +385,7 @@ Public Class XYGraph
         ''' This is a shallow copy, so the clone shares the same Font object with the original.
         ''' </summary>
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim myClone As Cell = DirectCast(Me.MemberwiseClone(), Cell)
-            Return myClone
+            Return Me.MemberwiseClone()
         End Function
     End Class
 

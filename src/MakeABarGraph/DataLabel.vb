@@ -21,8 +21,7 @@ Namespace MakeABarGraph
         Public Function Clone() As Object Implements System.ICloneable.Clone
             ' The name is a string, and strings are immutable, so the copy can't change the
             ' original's name.
-            Dim labelCopy As DataLabel = CType(MemberwiseClone(), DataLabel)
-            Return labelCopy
+            Return MemberwiseClone()
         End Function
         Public Function WriteXml(ByVal writer As XmlTextWriter) As XmlTextWriter
             ' A null writer writes nothing and is returned unchanged, as null.

@@ -455,9 +455,7 @@ Namespace MakeALineGraph
             ''' </summary>
             Public Function Clone() As Object Implements System.ICloneable.Clone
                 'shallow copy
-                Dim myCopy As Cell = DirectCast(MyBase.MemberwiseClone, Cell)
-
-                Return myCopy
+                Return MyBase.MemberwiseClone()
 
             End Function
 

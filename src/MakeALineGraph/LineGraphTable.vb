@@ -312,8 +312,7 @@ Namespace MakeALineGraph
             ''' strings and value types.
             ''' </summary>
             Public Function Clone() As Object Implements System.ICloneable.Clone
-                Dim o As Cell = CType(Me.MemberwiseClone(), Cell)
-                Return o
+                Return Me.MemberwiseClone()
             End Function
         End Class
 #End Region

@@ -61,8 +61,7 @@ Namespace MakeALineGraph
         ''' type.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim v As LineGraphValue = CType(Me.MemberwiseClone(), LineGraphValue)
-            Return v
+            Return Me.MemberwiseClone()
         End Function
     End Class
 

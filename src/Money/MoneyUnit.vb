@@ -244,8 +244,7 @@ Public Class MoneyUnit
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' MemberwiseClone is shallow, so the clone and the original refer to the same ObverseImage
         ' and ReverseImage objects.
-        Dim ClonedItem As MoneyUnit = DirectCast(Me.MemberwiseClone(), MoneyUnit)
-        Return ClonedItem
+        Return Me.MemberwiseClone()
     End Function
 #End Region
 

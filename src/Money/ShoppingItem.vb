@@ -50,8 +50,7 @@ Namespace Money
         End Sub
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim o As ShoppingItem = CType(Me.MemberwiseClone, ShoppingItem)
-            Return o
+            Return Me.MemberwiseClone()
         End Function
 
         Public Function WriteXml(ByVal writer As XmlTextWriter) As XmlTextWriter

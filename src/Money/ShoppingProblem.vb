@@ -44,8 +44,7 @@ Public Class ShoppingProblem
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' A shallow copy is enough because the fields are an Integer, an immutable String and a
         ' Boolean.
-        Dim newProblem As ShoppingProblem = DirectCast(Me.MemberwiseClone(), ShoppingProblem)
-        Return newProblem
+        Return Me.MemberwiseClone()
     End Function
 
     ''' <summary>

@@ -145,8 +145,7 @@ Public Class ProbabilitySpinner4ValueSet
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Shallow copy: the clone shares the _values and _solutions arrays with this set.
-        Dim newObject As ProbabilitySpinner4ValueSet = CType(Me.MemberwiseClone, ProbabilitySpinner4ValueSet)
-        Return newObject
+        Return Me.MemberwiseClone()
     End Function
 
 #End Region

@@ -170,8 +170,7 @@ Partial Class AdditionBoxTable
         ''' </summary>
         Public Function Clone() As Object Implements ICloneable.Clone
 
-            Dim copy As Cell = DirectCast(Me.MemberwiseClone, Cell)
-            Return copy
+            Return Me.MemberwiseClone()
 
         End Function
 

@@ -815,9 +815,7 @@ Public Class MultiplicationBoxTable
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
             ' This is a shallow copy, so the clone refers to the same Font object.
-            Dim result As Cell = CType(MemberwiseClone(), Cell)
-
-            Return result
+            Return MemberwiseClone()
         End Function
 
 #End Region

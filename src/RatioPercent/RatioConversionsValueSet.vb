@@ -102,8 +102,7 @@ Namespace RatioPercent
 		''' </summary>
 		''' <returns>Returns the cloned object of value set.</returns>
 		Public Function Clone() As Object Implements System.ICloneable.Clone
-			Dim newRatioValueSet As RatioConversionsValueSet = CType(Me.MemberwiseClone(), RatioConversionsValueSet)
-			Return newRatioValueSet
+			Return Me.MemberwiseClone()
 		End Function
 
 #End Region

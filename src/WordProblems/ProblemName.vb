@@ -137,8 +137,7 @@ Public Class ProblemName
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
         ' Every field is a value type or an immutable string, so no further copying is needed.
-        Dim newItem As ProblemName = CType(MemberwiseClone, ProblemName)
-        Return newItem
+        Return MemberwiseClone()
     End Function
 
 #End Region

@@ -50,9 +50,7 @@ Public Class ProblemObject
 
         ' MemberwiseClone copies all three fields, and .NET strings are immutable, so setting
         ' properties on the copy never changes the original.
-        Dim lObjectCopy As ProblemObject = CType(Me.MemberwiseClone, ProblemObject)
-
-        Return lObjectCopy
+        Return Me.MemberwiseClone()
 
     End Function
 

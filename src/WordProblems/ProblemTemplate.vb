@@ -54,8 +54,7 @@ Namespace WordProblems
         ''' place, so the copy and the original stay independent.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim tempChoice As ProblemTemplate = CType(Me.MemberwiseClone(), ProblemTemplate)
-            Return tempChoice
+            Return Me.MemberwiseClone()
         End Function
 
 
