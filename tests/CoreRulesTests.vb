@@ -317,4 +317,42 @@ Public Class CoreRulesProgramTests
         Assert.Contains("name=""RestartNumbering"" type=""Boolean"" value=""False""", text.ToString())
     End Sub
 
+    <Fact>
+    Public Sub InterestSets_EachReadTheirOwnTemplatesFileAndKeepTheOther()
+        Dim simplePath As String = Path.Combine(Path.GetTempPath(), "simple-" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim compoundPath As String = Path.Combine(Path.GetTempPath(), "compound-" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim saveCollection As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Using editor As New ConsumerMath.SimpleInterestTemplateEditor(New MyCollections.TCollection(Of ConsumerMath.SimpleInterestProblemTemplate) From {New ConsumerMath.SimpleInterestProblemTemplate With {.Text = "Simple one", .Active = True}})
+            Assert.True(CBool(editor.GetType().GetMethod("SaveCollection", saveCollection).Invoke(editor, {simplePath})))
+        End Using
+        Using editor As New ConsumerMath.CompoundInterestTemplateEditor(New MyCollections.TCollection(Of ConsumerMath.CompoundInterestProblemTemplate) From {New ConsumerMath.CompoundInterestProblemTemplate With {.Text = "Compound one", .Active = True}})
+            Assert.True(CBool(editor.GetType().GetMethod("SaveCollection", saveCollection).Invoke(editor, {compoundPath})))
+        End Using
+        Dim settings As MyApplicationSettings = FormWorkspace.AppSettings
+        Dim oldSimple As String = settings.TemplatesSimpleInterestFilePath
+        Dim oldCompound As String = settings.TemplatesCompoundInterestFilePath
+        Try
+            ' Only the simple-interest file is set: a new compound set keeps its defaults and the
+            ' simple-interest setting.
+            settings.TemplatesSimpleInterestFilePath = simplePath
+            settings.TemplatesCompoundInterestFilePath = String.Empty
+            Dim compound = CType(Utilities.CreateInstance("ZallaLor.MathResourceStudio5.ConsumerMath.CompoundInterest"), ConsumerMath.CompoundInterest)
+            Assert.DoesNotContain("Compound one", compound.ProblemTemplates.Cast(Of ConsumerMath.CompoundInterestProblemTemplate).Select(Function(t) t.Text))
+            Assert.Equal(simplePath, settings.TemplatesSimpleInterestFilePath)
+
+            settings.TemplatesCompoundInterestFilePath = compoundPath
+            compound = CType(Utilities.CreateInstance("ZallaLor.MathResourceStudio5.ConsumerMath.CompoundInterest"), ConsumerMath.CompoundInterest)
+            Assert.Equal({"Compound one"}, compound.ProblemTemplates.Cast(Of ConsumerMath.CompoundInterestProblemTemplate).Select(Function(t) t.Text))
+            Dim simple = CType(Utilities.CreateInstance("ZallaLor.MathResourceStudio5.ConsumerMath.SimpleInterest"), ConsumerMath.SimpleInterest)
+            Assert.Equal({"Simple one"}, simple.ProblemTemplates.Cast(Of ConsumerMath.SimpleInterestProblemTemplate).Select(Function(t) t.Text))
+            Assert.Equal(simplePath, settings.TemplatesSimpleInterestFilePath)
+            Assert.Equal(compoundPath, settings.TemplatesCompoundInterestFilePath)
+        Finally
+            settings.TemplatesSimpleInterestFilePath = oldSimple
+            settings.TemplatesCompoundInterestFilePath = oldCompound
+            File.Delete(simplePath)
+            File.Delete(compoundPath)
+        End Try
+    End Sub
+
 End Class
