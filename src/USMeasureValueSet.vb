@@ -4,7 +4,7 @@ Public Class USMeasureValueSet
     ''' Leftover from the last whole-unit division, measured in OriginalUnit's units. It is
     ''' zeroed at the start of each conversion, and only the dividing branches set it.
     ''' </summary>
-    Private Remainder As Integer
+    Private Remainder As Decimal
     Private _originalUnit As New MeasuresUnit
     Private _convertedUnit As New MeasuresUnit
     ''' <summary>
@@ -696,9 +696,9 @@ Public Class USMeasureValueSet
                         ' cannot be used. The value is divided as Double and Int takes the
                         ' whole rods: 40 ft gives 2 rd.
                         ConvertedUnit.Value = Int(Convert.ToDouble(OriginalUnit.Value) / 16.5)
-                        ' Mod on Double gives the feet left after the whole rods: 40 Mod 16.5
-                        ' = 7, because 40 - 33 = 7.
-                        Remainder = Convert.ToDouble(OriginalUnit.Value) Mod 16.5
+                        ' Decimal.Remainder gives the feet left after the whole rods, halves
+                        ' kept: 40 Mod 16.5 = 7, because 40 - 33 = 7, and 17 ft leaves 0.5 ft.
+                        Remainder = Decimal.Remainder(OriginalUnit.Value, 16.5D)
                     Case "mi"
                         ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 5280
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 5280)
@@ -714,7 +714,7 @@ Public Class USMeasureValueSet
                         ' case: 12 yd gives 2 rd.
                         ConvertedUnit.Value = Int(Convert.ToDouble(OriginalUnit.Value) / 5.5)
                         ' 12 Mod 5.5 = 1, so the answer is 2 rd with 1 yd left.
-                        Remainder = Convert.ToDouble(OriginalUnit.Value) Mod 5.5
+                        Remainder = Decimal.Remainder(OriginalUnit.Value, 5.5D)
                     Case "mi"
                         ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 1760
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 1760)

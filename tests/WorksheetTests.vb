@@ -522,6 +522,24 @@ Public Class WorksheetTests
     End Sub
 
     <Fact>
+    Public Sub USMeasure_FeetOrYardsToRodsKeepTheHalfUnitLeftOver()
+        ' A rod is 16.5 ft or 5.5 yd: 17 ft is "1 rd 0.5 ft", 18 ft "1 rd 1.5 ft", 6 yd "1 rd 0.5 yd", 7 yd "1 rd 1.5 yd".
+        For Each rod As KeyValuePair(Of String, Decimal) In {New KeyValuePair(Of String, Decimal)("ft", 16.5D), New KeyValuePair(Of String, Decimal)("yd", 5.5D)}
+            Dim exerciseSet = Generate(Of USMeasure)("US Weights and Measures", Sub(s)
+                For Each unit As MeasuresUnit In s.Measures(3).Units : unit.Checked = (unit.Abbreviation = rod.Key OrElse unit.Abbreviation = "rd") : Next
+                s.NumberOfExercises = 2 : s.ConversionDirection = USMeasureConversionDirectionEnumeration.SmallLarge
+                s.RemainderOptions = USMeasureRemaindersEnumeration.Remainders : s.RangeLow = CLng(Int(rod.Value)) + 1 : s.RangeHigh = s.RangeLow + 1
+            End Sub)
+            Dim answers = WorksheetTests.Answers(exerciseSet)
+            For i As Integer = 0 To 1
+                Dim parts As String() = answers(i).Split(" "c)
+                Assert.Equal({"1", "rd", rod.Key}, {parts(0), parts(1), parts.Last()})
+                Assert.Equal(exerciseSet.ValueSets(i).OriginalUnit.Value - rod.Value, Parse(parts(2)))
+            Next
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MoneyInWords_ConjunctionHundredsOnRoundHundreds()
         Dim exerciseSet = Generate(Of Money.MoneyInWords)("Money in Words", Sub(s) s.ConjunctionHundreds = True)
         Dim words As New List(Of String)
