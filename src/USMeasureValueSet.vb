@@ -163,14 +163,14 @@ Public Class USMeasureValueSet
                     Case "lb"
                         ' Converting to a larger unit takes whole units by integer division
                         ' and keeps the leftover in the original unit: 35 oz gives 2 lb with 3
-                        ' oz left, shown as "2 lb 3 oz". Convert.ToInt64 rounds a fractional
-                        ' value to a whole number first, so this path expects whole-number
-                        ' input. A value outside the Int64 range throws OverflowException.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ' oz left, shown as "2 lb 3 oz". Int drops a fraction first, so 35.5 oz
+                        ' gives 2 lb with 3.5 oz left. A value outside the Int64 range throws
+                        ' OverflowException.
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                     Case "t"
                         ' There are 32000 oz in a ton, from 16 oz per lb times 2000 lb per t.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 32000
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 32000
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 32000)
                 End Select
             Case "lb"
@@ -181,7 +181,7 @@ Public Class USMeasureValueSet
                         ' OverflowException.
                         ConvertedUnit.Value = OriginalUnit.Value * 16
                     Case "t"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2000
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2000
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2000)
                 End Select
             Case "t"
@@ -203,17 +203,17 @@ Public Class USMeasureValueSet
             Case "fl oz"
                 Select Case ConvertedUnit.Abbreviation
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 32
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 32
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 32)
                     Case "gal"
                         ' 300 fl oz gives 2 gal with 44 fl oz left, since 300 - 256 = 44.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 128
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 128
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 128)
                 End Select
 
@@ -223,13 +223,13 @@ Public Class USMeasureValueSet
                         ConvertedUnit.Value = OriginalUnit.Value * 8
                     Case "pt"
                         ' 5 c gives 2 pt with 1 c left.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                 End Select
             Case "pt"
@@ -239,10 +239,10 @@ Public Class USMeasureValueSet
                     Case "c"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                 End Select
 
@@ -255,7 +255,7 @@ Public Class USMeasureValueSet
                     Case "pt"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
                 End Select
 
@@ -286,38 +286,38 @@ Public Class USMeasureValueSet
             Case "drop"
                 Select Case ConvertedUnit.Abbreviation
                     Case "pinch"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 6
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 6
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 6)
                     Case "ds"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 12
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 12
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 12)
                     Case "tsp"
                         ' There are 96 drops per tsp, from 6 × 2 × 8. 200 drops gives 2 tsp
                         ' with 8 drops left.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 96
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 96
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 96)
                     Case "tbsp"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 288
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 288
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 288)
                     Case "fl oz"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 576
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 576
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 576)
                     Case "gi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2304
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2304
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2304)
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4608
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4608
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4608)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 9216
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 9216
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 9216)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 18432
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 18432
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 18432)
                     Case "gal"
                         ' There are 73728 drops per gal, from 96 drops per tsp times 768 tsp
                         ' per gal.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 73728
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 73728
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 73728)
                 End Select
             Case "pinch"
@@ -325,31 +325,31 @@ Public Class USMeasureValueSet
                     Case "drop"
                         ConvertedUnit.Value = OriginalUnit.Value * 6
                     Case "ds"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "tsp"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                     Case "tbsp"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 48
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 48
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 48)
                     Case "fl oz"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 96
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 96
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 96)
                     Case "gi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 384
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 384
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 384)
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 768
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 768
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 768)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 1536
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 1536
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 1536)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 3072
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 3072
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 3072)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 12288
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 12288
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 12288)
                 End Select
             Case "ds"
@@ -359,28 +359,28 @@ Public Class USMeasureValueSet
                     Case "pinch"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "tsp"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                     Case "tbsp"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 24
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 24
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 24)
                     Case "fl oz"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 48
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 48
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 48)
                     Case "gi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 192
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 192
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 192)
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 384
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 384
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 384)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 768
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 768
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 768)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 1536
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 1536
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 1536)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 6144
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 6144
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 6144)
                 End Select
             Case "tsp"
@@ -392,26 +392,26 @@ Public Class USMeasureValueSet
                     Case "ds"
                         ConvertedUnit.Value = OriginalUnit.Value * 8
                     Case "tbsp"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 3
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 3
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 3)
                     Case "fl oz"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 6
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 6
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 6)
                     Case "gi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 24
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 24
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 24)
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 48
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 48
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 48)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 96
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 96
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 96)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 192
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 192
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 192)
                     Case "gal"
                         ' There are 768 tsp per gal, from 3 × 2 × 4 × 2 × 2 × 2 × 4.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 768
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 768
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 768)
                 End Select
             Case "tbsp"
@@ -425,22 +425,22 @@ Public Class USMeasureValueSet
                     Case "tsp"
                         ConvertedUnit.Value = OriginalUnit.Value * 3
                     Case "fl oz"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "gi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 32
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 32
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 32)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 64
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 64
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 64)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 256
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 256
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 256)
                 End Select
             Case "fl oz"
@@ -456,19 +456,19 @@ Public Class USMeasureValueSet
                     Case "tbsp"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "gi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 32
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 32
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 32)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 128
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 128
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 128)
                 End Select
             Case "gi"
@@ -486,16 +486,16 @@ Public Class USMeasureValueSet
                     Case "fl oz"
                         ConvertedUnit.Value = OriginalUnit.Value * 4
                     Case "c"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 32
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 32
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 32)
                 End Select
             Case "c"
@@ -515,13 +515,13 @@ Public Class USMeasureValueSet
                     Case "gi"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "pt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                 End Select
             Case "pt"
@@ -543,10 +543,10 @@ Public Class USMeasureValueSet
                     Case "c"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                 End Select
             Case "qt"
@@ -570,7 +570,7 @@ Public Class USMeasureValueSet
                     Case "pt"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "gal"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
                 End Select
             Case "gal"
@@ -609,15 +609,15 @@ Public Class USMeasureValueSet
             Case "pt"
                 Select Case ConvertedUnit.Abbreviation
                     Case "qt"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 2
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 2
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 2)
                     Case "pk"
                         ' There are 16 pt per pk, from 2 × 8.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 16
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 16
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16)
                     Case "bu"
                         ' There are 64 pt per bu, from 2 × 8 × 4.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 64
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 64
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 64)
                 End Select
             Case "qt"
@@ -625,10 +625,10 @@ Public Class USMeasureValueSet
                     Case "pt"
                         ConvertedUnit.Value = OriginalUnit.Value * 2
                     Case "pk"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 8
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 8
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 8)
                     Case "bu"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 32
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 32
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 32)
                 End Select
 
@@ -639,7 +639,7 @@ Public Class USMeasureValueSet
                     Case "qt"
                         ConvertedUnit.Value = OriginalUnit.Value * 8
                     Case "bu"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 4
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 4
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 4)
                 End Select
 
@@ -668,20 +668,20 @@ Public Class USMeasureValueSet
                 Select Case ConvertedUnit.Abbreviation
                     Case "ft"
                         ' 29 in gives 2 ft with 5 in left.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 12
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 12
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 12)
                     Case "yd"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 36
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 36
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 36)
                     Case "rd"
                         ' A rod is 198 in (12 × 16.5), which is a whole number, so integer
                         ' division works here even though the rod is not a whole number of
                         ' feet.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 198
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 198
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 198)
                     Case "mi"
                         ' There are 63360 in per mi, from 12 × 5280.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 63360
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 63360
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 63360)
                 End Select
             Case "ft"
@@ -689,7 +689,7 @@ Public Class USMeasureValueSet
                     Case "in"
                         ConvertedUnit.Value = OriginalUnit.Value * 12
                     Case "yd"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 3
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 3
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 3)
                     Case "rd"
                         ' A rod is 16.5 ft, which is not a whole number, so integer division
@@ -700,7 +700,7 @@ Public Class USMeasureValueSet
                         ' kept: 40 Mod 16.5 = 7, because 40 - 33 = 7, and 17 ft leaves 0.5 ft.
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 16.5D)
                     Case "mi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 5280
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 5280
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 5280)
                 End Select
             Case "yd"
@@ -716,7 +716,7 @@ Public Class USMeasureValueSet
                         ' 12 Mod 5.5 = 1, so the answer is 2 rd with 1 yd left.
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 5.5D)
                     Case "mi"
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 1760
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 1760
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 1760)
                 End Select
             Case "rd"
@@ -733,7 +733,7 @@ Public Class USMeasureValueSet
                         ConvertedUnit.Value = Convert.ToDouble(OriginalUnit.Value) * 5.5
                     Case "mi"
                         ' There are 320 rd per mi, from 5280 / 16.5.
-                        ConvertedUnit.Value = Convert.ToInt64(OriginalUnit.Value) \ 320
+                        ConvertedUnit.Value = Int(OriginalUnit.Value) \ 320
                         Remainder = Decimal.Remainder(OriginalUnit.Value, 320)
                 End Select
 

@@ -540,6 +540,21 @@ Public Class WorksheetTests
     End Sub
 
     <Fact>
+    Public Sub USMeasure_WithOneDecimalCountsOnlyWholeLargerUnits()
+        ' 2.6 to 2.9 ft are 0 yd and all of the feet left, not 1 yd.
+        Dim exerciseSet = Generate(Of USMeasure)("US Weights and Measures", Sub(s)
+            For Each unit As MeasuresUnit In s.Measures(3).Units : unit.Checked = (unit.Abbreviation = "ft" OrElse unit.Abbreviation = "yd") : Next
+            s.NumberOfExercises = 4 : s.ConversionDirection = USMeasureConversionDirectionEnumeration.SmallLarge : s.Decimals = "1"
+            s.RemainderOptions = USMeasureRemaindersEnumeration.Remainders : s.RangeLow = 26 : s.RangeHigh = 29
+        End Sub)
+        Dim answers = WorksheetTests.Answers(exerciseSet)
+        For i As Integer = 0 To 3
+            Dim parts As String() = answers(i).Split(" "c)
+            Assert.Equal({"0", "yd", exerciseSet.ValueSets(i).OriginalUnit.Value.ToString(CultureInfo.CurrentCulture), "ft"}, parts)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MoneyInWords_ConjunctionHundredsOnRoundHundreds()
         Dim exerciseSet = Generate(Of Money.MoneyInWords)("Money in Words", Sub(s) s.ConjunctionHundreds = True)
         Dim words As New List(Of String)
