@@ -355,4 +355,27 @@ Public Class CoreRulesProgramTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PrintMenuSettings_SavedWithTheSettings_AreReadBackOnTheNextStart()
+        Dim file As String = FileUtilities.AcquireApplicationDataPath() & "\appsettings.xml"
+        Dim kept As Byte() = If(IO.File.Exists(file), IO.File.ReadAllBytes(file), Nothing)
+        Try
+            Dim saved As New MyApplicationSettings()
+            saved.MyPrintDialogSettings.SaveCopySettings = True
+            saved.MyPrintDialogSettings.PrintDocuments = 3
+            saved.MyPrintDialogSettings.PrintAnswerKeys = 2
+            saved.MyPrintDialogSettings.Collate = False
+            saved.WriteProperties()
+
+            Dim loaded As New MyApplicationSettings()
+            loaded.ReadProperties()
+            Assert.True(loaded.MyPrintDialogSettings.SaveCopySettings)
+            Assert.Equal(3, loaded.MyPrintDialogSettings.PrintDocuments)
+            Assert.Equal(2, loaded.MyPrintDialogSettings.PrintAnswerKeys)
+            Assert.False(loaded.MyPrintDialogSettings.Collate)
+        Finally
+            If kept Is Nothing Then IO.File.Delete(file) Else IO.File.WriteAllBytes(file, kept)
+        End Try
+    End Sub
+
 End Class
