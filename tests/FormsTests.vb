@@ -189,6 +189,33 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub ShoppingItemsDefaultsTakenForAFileOfAnotherKindFillTheGrid()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "FormsTests-other.xml")
+        IO.File.WriteAllText(path, "<?xml version=""1.0""?><Other/>")
+        Dim items As New MyCollections.TCollection(Of Money.ShoppingItem)
+        items.Add(New Money.ShoppingItem With {.Singular = "kiwi", .Plural = "kiwis", .Active = True})
+        ' Answers Yes to the offer of the default items, as the user does.
+        Dim answerYes As New Timer With {.Interval = 300}
+        AddHandler answerYes.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                           box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                                       Next
+                                   End Sub
+        Using editor As New Money.ShoppingItemsEditor(items)
+            editor.Show()
+            Pump()
+            answerYes.Start()
+            ' The file the user picks in the Open dialog goes to OpenCollection.
+            GetType(Money.ShoppingItemsEditor).GetMethod("OpenCollection", AnyAccess).Invoke(editor, {path})
+            answerYes.Dispose()
+            Pump()
+            Dim shown As List(Of Object) = editor.DataGridView.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(1).Value).ToList()
+            Assert.Equal(Money.ShoppingUtilities.GetDefaultShoppingItems().Select(Function(i) CObj(i.Singular)).ToList(), shown)
+        End Using
+        IO.File.Delete(path)
+    End Sub
+
+    <Fact>
     Public Sub MainWindowRunsADocumentThroughItsCommands()
         FormWorkspace.BlockSaveAppSettings = True
         ' Application.StartupPath is the test host's folder, which has no Dictionaries folder: with

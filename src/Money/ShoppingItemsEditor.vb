@@ -247,6 +247,7 @@ Public Class ShoppingItemsEditor
                          Utilities.GetMessageBoxOptions())
         If result = Windows.Forms.DialogResult.Yes Then
             _shoppingItems = ShoppingUtilities.GetDefaultShoppingItems
+            CollectionToGrid()
         End If
     End Sub
 
