@@ -145,14 +145,16 @@ Public Class TableDrillAdditionEditor
     Public Function UpdateValuesTable() As ValuesTable
         ' Write the values from the GUI back to the ValuesTable object from which it was created.
         Dim r, c, i As Integer
+        Dim number As Integer
         Dim textBox As TableDrillTextBox
         For r = 0 To tblLayout.RowCount - 1
             For c = 0 To tblLayout.ColumnCount - 1
                 textBox = TryCast(tblLayout.Controls(i), TableDrillTextBox)
                 If Not textBox Is Nothing Then
-                    ' Blank or non-numeric text leaves that cell's stored value unchanged.
-                    If textBox.Text.Trim <> String.Empty AndAlso IsNumeric(textBox.Text) Then
-                        ValuesTable.Cells(i).Value = CInt(textBox.Text)
+                    ' Blank text, or text that is not an Integer (such as a pasted 9e9), leaves that
+                    ' cell's stored value unchanged.
+                    If textBox.Text.Trim <> String.Empty AndAlso Integer.TryParse(textBox.Text, number) Then
+                        ValuesTable.Cells(i).Value = number
                     End If
                 End If
                 i += 1

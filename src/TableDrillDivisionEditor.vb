@@ -177,12 +177,14 @@ Public Class TableDrillDivisionEditor
     End Sub
 
     ''' <summary>
-    ''' Copies box text back into the cells using the same index. Blank or non-numeric text leaves a
-    ''' cell unchanged. Returns Nothing on an out-of-range index, which Edit reports as a failure.
+    ''' Copies box text back into the cells using the same index. Blank text, or text that is not an
+    ''' Integer (such as a pasted 9e9), leaves a cell unchanged. Returns Nothing on an out-of-range
+    ''' index, which Edit reports as a failure.
     ''' </summary>
     Public Function UpdateValuesTable() As ValuesTable
         Try
             Dim counter As Integer                ' generic counter
+            Dim currentNumber As Integer          ' the box's value once it parses as an Integer
             For row As Integer = 0 To tblLayout.RowCount - 1
                 For column As Integer = 0 To tblLayout.ColumnCount - 1
                     ' Set myTextBox object equal to the current control (counter is index of the current control)
@@ -190,10 +192,10 @@ Public Class TableDrillDivisionEditor
                     If myTextBox IsNot Nothing Then
                         ' Insure that MyTextBox has been filled in
                         If myTextBox.Text.Trim <> String.Empty Then
-                            ' Insure that the input is numeric
-                            If IsNumeric(myTextBox.Text) Then
+                            ' Insure that the input is an Integer
+                            If Integer.TryParse(myTextBox.Text, currentNumber) Then
                                 ' Set the value of the data object (counter = index of the desired cell) equal to the valueof the current textbox
-                                Me.ValuesTable.Cells(counter).Value = CInt(myTextBox.Text)
+                                Me.ValuesTable.Cells(counter).Value = currentNumber
                             End If
                         End If
                     End If

@@ -138,20 +138,22 @@ Public Class TableDrillMultiplicationEditor
         Dim column As Integer
         Dim row As Integer
         Dim TextBox As TableDrillTextBox
+        Dim value As Integer
 
         Try
             ' Go through and update the displayed values.
             For row = 0 To tblLayout.RowCount - 1
                 For column = 0 To tblLayout.ColumnCount - 1
                     TextBox = TryCast(tblLayout.Controls(cell), TableDrillTextBox)
-                    ' A blank or non-numeric box leaves the cell's previous value in place.
+                    ' A blank box, or one whose text is not an Integer (such as a pasted 9e9), leaves
+                    ' the cell's previous value in place.
                     If TextBox IsNot Nothing Then
 
                         ' Set the value.
-                        If TextBox.Text.Trim <> String.Empty AndAlso IsNumeric(TextBox.Text) Then
+                        If TextBox.Text.Trim <> String.Empty AndAlso Integer.TryParse(TextBox.Text, value) Then
                             ' Writes straight into the ValuesTable given to the constructor, so
                             ' the caller's table changes in place.
-                            ValuesTable.Cells(cell).Value = CInt(TextBox.Text)
+                            ValuesTable.Cells(cell).Value = value
                         End If
                     End If
 

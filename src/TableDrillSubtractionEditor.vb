@@ -138,9 +138,9 @@ Public Class TableDrillSubtractionEditor
         Utilities.PauseForEvents(50)
     End Sub
     ''' <summary>
-    ''' Copies numeric text back into ValuesTable using the same row-major index. Blank or
-    ''' non-numeric boxes keep their previous values. Returns Nothing on IndexOutOfRangeException,
-    ''' which Edit treats as failure.
+    ''' Copies Integer text back into ValuesTable using the same row-major index. Blank boxes, and
+    ''' boxes whose text is not an Integer (such as a pasted 9e9), keep their previous values.
+    ''' Returns Nothing on IndexOutOfRangeException, which Edit treats as failure.
     ''' </summary>
     Public Function UpdateValuesTable() As MyMath.ValuesTable
         Dim cellCt As Integer
@@ -149,12 +149,13 @@ Public Class TableDrillSubtractionEditor
             Dim colCt As Integer
             Dim rowCt As Integer
             Dim txtbx As TableDrillTextBox
+            Dim val As Integer
             Try
                 For rowCt = 0 To tblLayout.RowCount - 1
                     For colCt = 0 To tblLayout.ColumnCount - 1
                         txtbx = TryCast(tblLayout.Controls(cellCt), TableDrillTextBox)
-                        If Not txtbx Is Nothing AndAlso txtbx.Text.Trim <> String.Empty AndAlso IsNumeric(txtbx.Text) Then
-                            Me.ValuesTable.Cells(cellCt).Value = CInt(txtbx.Text)
+                        If Not txtbx Is Nothing AndAlso txtbx.Text.Trim <> String.Empty AndAlso Int32.TryParse(txtbx.Text, val) Then
+                            Me.ValuesTable.Cells(cellCt).Value = val
                         End If
                         cellCt += 1
                     Next colCt

@@ -216,6 +216,26 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub TableDrillEditorsKeepTheValueOfAHeaderTooLargeForAnInteger()
+        For Each editorType As Type In {GetType(TableDrillAdditionEditor), GetType(TableDrillSubtractionEditor), GetType(TableDrillMultiplicationEditor), GetType(TableDrillDivisionEditor)}
+            Dim table As New ValuesTable
+            table.Build(Enumerations.OperationsEnumeration.Addition, 3, 3)
+            table.Cells(1).Value = 4
+            Using editor As Form = CType(Activator.CreateInstance(editorType, table), Form)
+                editor.Show()
+                Pump()
+                ' "9e9" fits the three-character box when pasted and reads as a number, but is too
+                ' large for an Integer. Enter accepts the dialog while the box still has focus, so its
+                ' Leave need not have reset the text before Edit calls UpdateValuesTable.
+                editor.Controls.Find("tblLayout", True)(0).Controls(1).Text = "9e9"
+                Dim drill As Object = editor
+                Assert.Same(table, drill.UpdateValuesTable())
+                Assert.Equal(4, table.Cells(1).Value)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MainWindowRunsADocumentThroughItsCommands()
         FormWorkspace.BlockSaveAppSettings = True
         ' Application.StartupPath is the test host's folder, which has no Dictionaries folder: with
