@@ -63,8 +63,8 @@ Public Class FractionsDivision
     End Sub
 
     ''' <summary>
-    ''' Rebuilds FractionGroups from scratch. Divisor settings shape Fractions(0) and Dividend
-    ''' settings shape Fractions(1). CalculateSolution divides Fractions(0) by Fractions(1).
+    ''' Rebuilds FractionGroups from scratch. Divisor settings shape Fractions(1) and Dividend
+    ''' settings shape Fractions(0). CalculateSolution divides Fractions(0) by Fractions(1).
     ''' </summary>
     Private Sub GenerateFractions()
         'Create a pre-generated array of denominators.
@@ -198,11 +198,11 @@ Public Class FractionsDivision
                         oFraction2.ToStandAloneWholeNumber()
                     End If
                 End If
-                'Add them to the collection of fractions.
-                oFractionGroup.Fractions.Add(oFraction1)
+                'Add them to the collection of fractions: the dividend first, then the divisor.
+                oFractionGroup.Fractions.Add(oFraction2)
                 ' Order matters: position 0 is divided by position 1, and duplicates are compared
                 ' position by position.
-                oFractionGroup.Fractions.Add(oFraction2)
+                oFractionGroup.Fractions.Add(oFraction1)
 
                 'Now check for duplicates already existing.
                 If Not CheckForDuplicates(i, oFractionGroup) Then

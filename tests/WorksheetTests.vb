@@ -408,6 +408,22 @@ Public Class WorksheetTests
     End Sub
 
     <Fact>
+    Public Sub FractionsDivision_DivisorSettingsShapeTheDivisor()
+        ' Divisor: sevenths with the whole number 5; dividend: ninths without a whole number.
+        Dim exerciseSet = Generate(Of FractionsDivision)("Fractions Division", Sub(s)
+            s.CommonDenominators = False : s.Divisor.Denominators = "7" : s.Dividend.Denominators = "9"
+            s.Divisor.CardinalNumbers.UseCardinalNumbers = True : s.Divisor.CardinalNumbers.RangeLow = 5 : s.Divisor.CardinalNumbers.RangeHigh = 5
+        End Sub)
+        For Each e As FractionsDivisionExercise In exerciseSet.Items
+            ' The first fraction shown is divided by the second.
+            Assert.Equal(9, e.FractionValueGroup.Fractions(0).Denominator)
+            Assert.Equal(0, e.FractionValueGroup.Fractions(0).CardinalNumber)
+            Assert.Equal(7, e.FractionValueGroup.Fractions(1).Denominator)
+            Assert.Equal(5, e.FractionValueGroup.Fractions(1).CardinalNumber)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub EquationWithTwoFractions_ShowsEachFractionWithItsOwnNumerator()
         ' {3} / {4} + {5} / {6}
         Dim expression As New Algebra.EquationsExpression()
