@@ -129,6 +129,15 @@ Public Class NumberPatterns
     Public Overrides Sub ExerciseSetUpdate()
         MyBase.ExerciseSetUpdate()
     End Sub
+    ''' <summary>
+    ''' Each exercise is laid out in the cell width less 10 (see AddToDisplayColumn), so a solution
+    ''' stacked below its pattern is counted in the row height.
+    ''' </summary>
+    Public Overrides Sub AdjustQuestionsToFitColumnWidth(ByVal columnWidth As Integer, ByVal numberOfItemColumns As Integer)
+        For Each newExercise As NumberPatternsExercise In Me.Items
+            newExercise.ReCalculateDimensions(columnWidth - 10)
+        Next newExercise
+    End Sub
     Public Overrides Sub GenerateNewData()
         Dim alreadyExisted As Boolean
         Dim exerciseLoopCount As Integer

@@ -70,6 +70,17 @@ Public Class NumberPatternsExercise
         CalculateInnerHeightHorizontal()
     End Sub
 
+    ''' <summary>
+    ''' newWidth is the columnWidth SetLocationLeft will get. When the pattern and solution don't fit
+    ''' in it side by side, the solution is stacked below the pattern, so its height is added.
+    ''' </summary>
+    Public Overrides Sub ReCalculateDimensions(ByVal newWidth As Integer)
+        CalculateInnerHeightHorizontal()
+        If _labels("pattern").Width + _labels("solution").Width > newWidth Then
+            Me.InnerHeight += _labels("solution").Height
+        End If
+    End Sub
+
     Private Sub CalculateInnerWidthHorizontal()
         ' Each label adds its width plus a 2-pixel gap. For example, a pattern 80 wide and a
         ' solution 30 wide give an inner width of 114.
@@ -83,7 +94,7 @@ Public Class NumberPatternsExercise
     End Sub
 
     Private Sub CalculateInnerHeightHorizontal()
-        ' Only the pattern height counts, even when the solution is stacked below it.
+        ' Only the pattern height counts here. ReCalculateDimensions adds the stacked solution.
         Me.InnerHeight = _labels("pattern").Height
     End Sub
 

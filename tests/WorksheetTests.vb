@@ -424,6 +424,19 @@ Public Class WorksheetTests
     End Sub
 
     <Fact>
+    Public Sub NumberPatterns_SolutionStackedBelowThePatternStaysInItsRow()
+        ' Six to a row in a narrow column leaves no room beside the pattern for the solution.
+        Dim exerciseSet = Generate(Of NumberPatterns)("Number Patterns", Sub(s) s.ExercisesPerRow = "6")
+        exerciseSet.Refresh()
+        exerciseSet.AddToDisplayColumn(New DisplayColumn With {.Width = 700})
+        Dim lines As FieldInfo = GetType(NumberPatternsExercise).GetField("_lines", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each e As NumberPatternsExercise In exerciseSet.Items
+            Dim solutionLine As Components.XLine = CType(lines.GetValue(e), Components.XLineCollection)("solutionLine")
+            Assert.InRange(solutionLine.Y1, e.Top, e.Top + e.Height)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub EquationWithTwoFractions_ShowsEachFractionWithItsOwnNumerator()
         ' {3} / {4} + {5} / {6}
         Dim expression As New Algebra.EquationsExpression()
