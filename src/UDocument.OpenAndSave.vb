@@ -500,8 +500,16 @@ Partial Public Class UDocument
             ' Using closes the stream on every exit from this block, including the Return.
             Using fs
 
-            ' Save the document
-            Me.SaveDocument(fs)
+            ' Save the document. On False, SaveDocument has already shown the error message, and
+            ' the path, title and recent documents are left as they were. Closing the stream
+            ' retries the write that failed, so its IOException is not reported a second time.
+            If Not Me.SaveDocument(fs) Then
+                Try
+                    fs.Close()
+                Catch ex As System.IO.IOException
+                End Try
+                Return False
+            End If
 
             ' Store the path so that the document can be saved again using the save method
             FilePath = newFilePath
