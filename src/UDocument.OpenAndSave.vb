@@ -602,8 +602,16 @@ Partial Public Class UDocument
                     End Try
                     Using fs
 
-                    ' Save the document
-                    Me.SaveDocument(fs)
+                    ' Save the document. On False, SaveDocument has already shown the error
+                    ' message. Closing the stream retries the write that failed, so its
+                    ' IOException is not reported a second time.
+                    If Not Me.SaveDocument(fs) Then
+                        Try
+                            fs.Close()
+                        Catch ex As System.IO.IOException
+                        End Try
+                        Return False
+                    End If
                     Return True
                 End Using
         End Select
