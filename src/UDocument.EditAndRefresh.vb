@@ -289,7 +289,13 @@ Partial Public Class UDocument
         If activeSection Is Nothing Then Return 0
         Dim activeElement As Element = activeSection.AcquireActiveDataElement()
         If activeElement Is Nothing Then Return 0
-        Return activeElement.ElementType
+        ' The width of the display column BuildDocument lays the element out in: the second column
+        ' of a two-column section when the element's AssignedColumnIndex is not 0, else the first.
+        Dim displaySection As DisplaySection = DocumentDisplay.Sections(activeSection.Index)
+        If activeSection.SectionType = Enumerations.SectionTypeEnumeration.TwoColumn AndAlso activeElement.AssignedColumnIndex <> 0 Then
+            Return displaySection.Columns(1).Width
+        End If
+        Return displaySection.Columns(0).Width
     End Function
 
 #Region "RESPONDS TO METHODS ON THE MAIN FORM"

@@ -366,4 +366,28 @@ Public Class EngineTests
 
 #End Region
 
+#Region "Active column"
+
+    <Fact>
+    Public Sub ActiveColumnWidthIsTheWidthOfTheColumnTheActiveElementIsLaidOutIn()
+        Dim doc As UDocument = NewDocument()
+        doc.AddSection(SectionTypeEnumeration.TwoColumn)
+        Dim section As Section = doc.AcquireActiveDataSection()
+        section.ColumnWidth = 30
+        doc.AddDesignElement("Title")
+        section.ActiveSegmentColumnIndex = 1
+        doc.AddDesignElement("Text Block")
+        doc.RefreshAllElementsAndBuild()
+
+        Dim columns As List(Of DisplayColumn) = doc.DocumentDisplay.Sections(section.Index).Columns.Cast(Of DisplayColumn).ToList()
+        Assert.True(columns(0).Width < columns(1).Width)
+        For Each column As DisplayColumn In columns
+            Dim laidOut As DisplayElement = Assert.Single(column.Elements.Cast(Of DisplayElement))
+            section.ActiveDataElementIndex = laidOut.DataElementIndex
+            Assert.Equal(column.Width, doc.AcquireActiveColumnWidth())
+        Next
+    End Sub
+
+#End Region
+
 End Class
