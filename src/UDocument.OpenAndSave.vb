@@ -401,21 +401,21 @@ Partial Public Class UDocument
                     Return False
                 End If
             Catch ex As ArgumentNullException
-                TrySaveAs()
+                Return TrySaveAs()
             Catch ex As ArgumentException
-                TrySaveAs()
+                Return TrySaveAs()
             Catch ex As UnauthorizedAccessException
-                TrySaveAs()
+                Return TrySaveAs()
             Catch ex As NotSupportedException
-                TrySaveAs()
+                Return TrySaveAs()
             Catch ex As System.IO.DirectoryNotFoundException
-                TrySaveAs()
+                Return TrySaveAs()
             Catch ex As System.IO.PathTooLongException
-                TrySaveAs()
+                Return TrySaveAs()
             Catch ex As System.IO.FileNotFoundException
-                TrySaveAs()
+                Return TrySaveAs()
             Catch ex As System.IO.IOException
-                TrySaveAs()
+                Return TrySaveAs()
             End Try
         End If
 

@@ -390,4 +390,36 @@ Public Class EngineTests
 
 #End Region
 
+#Region "Saving"
+
+    <Fact>
+    Public Sub SaveToAFolderThatIsGoneReportsTheSaveAsItFallsBackTo()
+        Dim doc As UDocument = NewDocument()
+        doc.Title = "gone.mrd"
+        doc.FilePath = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "gone.mrd")
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "saved-" & Guid.NewGuid().ToString("N") & ".mrd")
+        ' Types the new name into the Save As dialog and presses Save, as a user does.
+        Dim watch As New Timer With {.Interval = 300}
+        AddHandler watch.Tick, Sub()
+                                   For Each window As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       Dim nameBox As ComboBox = window.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.Text = "gone.mrd")
+                                       If nameBox IsNot Nothing Then
+                                           nameBox.Text = path
+                                           Dim saveButton As Button = window.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Save")
+                                           window.BeginInvoke(New Action(AddressOf saveButton.PerformClick))
+                                       End If
+                                   Next
+                               End Sub
+        watch.Start()
+        Try
+            Assert.True(doc.Save())
+        Finally
+            watch.Dispose()
+            IO.File.Delete(path)
+        End Try
+        Assert.Equal(path, doc.FilePath)
+    End Sub
+
+#End Region
+
 End Class
