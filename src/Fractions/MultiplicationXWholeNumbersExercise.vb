@@ -365,9 +365,11 @@ Public Class MultiplicationXWholeNumbersExercise : Inherits ZallaLor.MathResourc
 
     Public Overrides Function Clone() As Object
 
-        ' MemberwiseClone copies references, so the displays, part collections and exercise number
-        ' are replaced with their own clones; moving the copy then leaves the original in place.
+        ' MemberwiseClone copies references, so the value set, displays, part collections and
+        ' exercise number are replaced with their own clones; editing or moving the copy then
+        ' leaves the original as it is.
         Dim exercise As MultiplicationXWholeNumbersExercise = CType(MyBase.MemberwiseClone, MultiplicationXWholeNumbersExercise)
+        exercise.ValueSet = CType(ValueSet.Clone, MultiplicationXWholeNumbersValueSet)
         'Fractions.
         exercise.Fraction1Display = CType(Fraction1Display.Clone, XFractionLabel)
         exercise.Fraction2Display = CType(Fraction2Display.Clone, XFractionLabel)
