@@ -785,6 +785,10 @@ Public Class MultiplicationXWholeNumbers
 
         ' Clone the base object
         newSet = CType(Clone(newSet), MultiplicationXWholeNumbers)
+        ' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+        For i As Integer = 0 To newSet.Items.Count - 1
+            CType(newSet.Items(i), MultiplicationXWholeNumbersExercise).ValueSet = newSet.ValueSets(i)
+        Next
 
         Return newSet
 
