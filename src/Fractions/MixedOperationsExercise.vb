@@ -301,8 +301,9 @@ Public Class MixedOperationsExercise
         copy = DirectCast(MyBase.MemberwiseClone, MixedOperationsExercise)
 
 
-        ' MemberwiseClone shares references, so the displays, labels, lines and number are cloned
-        ' so that laying out the copy does not move the original's items.
+        ' MemberwiseClone shares references, so the value set, displays, labels, lines and number
+        ' are cloned so that editing or laying out the copy does not change the original's items.
+        copy.ValueSet = DirectCast(ValueSet.Clone, MixedOperationsValueSet)
         copy.Fraction1Display = DirectCast(Fraction1Display.Clone, XFractionLabel)
         copy.Fraction2Display = DirectCast(Fraction2Display.Clone, XFractionLabel)
         copy.SolutionDisplay = DirectCast(SolutionDisplay.Clone, XFractionLabel)
