@@ -768,6 +768,10 @@ Namespace Fractions
             Dim inst As MixedOperations = DirectCast(Me.MemberwiseClone, MixedOperations)
             inst._valueSets = DirectCast(Me.ValueSets.Clone, MyCollections.TCollection(Of MixedOperationsValueSet))
             inst = DirectCast(MyBase.Clone(inst), MixedOperations)
+            ' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+            For i As Integer = 0 To inst.Items.Count - 1
+                DirectCast(inst.Items(i), MixedOperationsExercise).ValueSet = inst.ValueSets(i)
+            Next
 
             Return inst
 
