@@ -332,12 +332,13 @@ Public Class FractionsDecimalsExercise
 #If NETCF <> True Then
 
     ''' <summary>
-    ''' MemberwiseClone shares references. The display parts are copied separately so the clone can
-    ''' be laid out and colored without moving this exercise.
+    ''' MemberwiseClone shares references. The value set and display parts are copied separately so
+    ''' the clone can be edited, laid out and colored without changing this exercise.
     ''' </summary>
     Public Overrides Function Clone() As Object
         Dim newObject As FractionsDecimalsExercise
         newObject = DirectCast(MemberwiseClone(), FractionsDecimalsExercise)
+        newObject.ValueSet = DirectCast(ValueSet.Clone(), FractionsDecimalsValueSet)
         newObject.FractionDisplay = DirectCast(FractionDisplay.Clone(), Components.XFractionLabel)
         newObject._labels = DirectCast(_labels.Clone(), Components.XLabelCollection)
         newObject._lines = DirectCast(_lines.Clone(), Components.XLineCollection)
