@@ -312,11 +312,12 @@ Namespace Fractions
         End Function
 
         ''' <summary>
-        ''' MemberwiseClone shares references, so each drawable part is cloned to let the copy be
-        ''' moved on its own. ValueSet is not cloned, so the copy and the original share it.
+        ''' MemberwiseClone shares references, so the value set and each drawable part are cloned to
+        ''' let the copy be edited and moved on its own.
         ''' </summary>
         Public Overrides Function Clone() As Object
             Dim other As FractionRectanglesExercise = DirectCast(Me.MemberwiseClone, FractionRectanglesExercise)
+            other.ValueSet = DirectCast(ValueSet.Clone, FractionRectanglesValueSet)
             other.m_rectangle = DirectCast(m_rectangle.Clone, FractionRectangle)
             other.m_fractionLabel = DirectCast(m_fractionLabel.Clone, XFractionLabel)
             other.m_labels = DirectCast(m_labels.Clone, XLabelCollection)
