@@ -286,10 +286,10 @@ Namespace Fractions
         End Function
 
         Public Overrides Function Clone() As Object
-            ' MemberwiseClone copies references, so the displays, collections and number label are
-            ' cloned for the copy to lay out on its own. _valueSet is not cloned and stays shared
-            ' with the copy.
+            ' MemberwiseClone copies references, so the value set, displays, collections and number
+            ' label are cloned for the copy to be edited and laid out on its own.
             Dim dwne As DivisionWholeNumbersExercise = CType(Me.MemberwiseClone(), DivisionWholeNumbersExercise)
+            dwne._valueSet = CType(_valueSet.Clone(), DivisionWholeNumbersValueSet)
 
             dwne._fraction1Display = CType(_fraction1Display.Clone(), XFractionLabel)
             dwne._fraction2Display = CType(_fraction2Display.Clone(), XFractionLabel)
