@@ -286,11 +286,12 @@ Public Class EquivalentFractionsExercise
 
 
     ''' <summary>
-    ''' MemberwiseClone leaves the clone pointing at the same ValueSet object. Only the display
+    ''' MemberwiseClone leaves the clone pointing at the same objects, so the ValueSet, the display
     ''' labels and the numbering label are copied.
     ''' </summary>
     Public Overrides Function Clone() As Object
         Dim clonedObject As EquivalentFractionsExercise = DirectCast(MemberwiseClone(), EquivalentFractionsExercise)
+        clonedObject.ValueSet = DirectCast(ValueSet.Clone, EquivalentFractionsValueSet)
 
         ' Clone fractions
         Dim clonedFractions As New MyCollections.TCollection(Of XFractionLabel)
