@@ -295,9 +295,10 @@ Namespace Fractions
 
     Public Overrides Function Clone() As Object
 
-      ' MemberwiseClone shares references, so each drawing part is cloned to let the copy be
-      ' placed without moving the original. ValueSet is not copied here.
+      ' MemberwiseClone shares references, so the value set and each drawing part are cloned to
+      ' let the copy be edited or placed without changing the original.
       Dim myClone As FractionGridsExercise = DirectCast(MemberwiseClone(), FractionGridsExercise)
+      myClone.ValueSet = DirectCast(ValueSet.Clone, FractionGridsValueSet)
       myClone.m_grid = DirectCast(m_grid.Clone, FractionGrid)
       myClone.m_fractionLabel = DirectCast(m_fractionLabel.Clone, XFractionLabel)
       myClone.m_labels = DirectCast(m_labels.Clone, XLabelCollection)
