@@ -501,6 +501,10 @@ Public Class FractionsDecimals
         copy._valueSets = CType(Me.ValueSets.Clone, TCollection(Of FractionsDecimalsValueSet))
 
         copy = CType(Clone(copy), FractionsDecimals)
+        ' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+        For i As Integer = 0 To copy.Items.Count - 1
+            DirectCast(copy.Items(i), FractionsDecimalsExercise).ValueSet = copy.ValueSets(i)
+        Next
 
         Return copy
     End Function
