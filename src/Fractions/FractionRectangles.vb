@@ -442,6 +442,10 @@ Namespace Fractions
             Dim fr As FractionRectangles = CType(Me.MemberwiseClone, FractionRectangles)
             fr._valueSets = CType(Me.ValueSets.Clone, TCollection(Of FractionRectanglesValueSet))
             fr = CType(MyBase.Clone(fr), FractionRectangles)
+            ' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+            For i As Integer = 0 To fr.Items.Count - 1
+                CType(fr.Items(i), FractionRectanglesExercise).ValueSet = fr.ValueSets(i)
+            Next
             Return fr
         End Function
 #End Region
