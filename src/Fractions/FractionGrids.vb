@@ -513,6 +513,10 @@ Public Class FractionGrids
         newFractionGrids._valueSets = CType(Me.ValueSets.Clone, TCollection(Of FractionGridsValueSet))
 
         newFractionGrids = CType(MyBase.Clone(newFractionGrids), FractionGrids)
+        ' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+        For i As Integer = 0 To newFractionGrids.Items.Count - 1
+            CType(newFractionGrids.Items(i), FractionGridsExercise).ValueSet = newFractionGrids.ValueSets(i)
+        Next
 
         Return newFractionGrids
 
