@@ -369,6 +369,10 @@ Namespace Fractions
                 ._valueSets = CType(ValueSets.Clone, TCollection(Of EquivalentFractionsValueSet))
                 clonedSet = CType(MyBase.Clone(clonedSet), EquivalentFractions)
             End With
+            ' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+            For i As Integer = 0 To clonedSet.Items.Count - 1
+                CType(clonedSet.Items(i), EquivalentFractionsExercise).ValueSet = clonedSet.ValueSets(i)
+            Next
             Return clonedSet
         End Function
 
