@@ -414,6 +414,10 @@ Namespace Fractions
 			' MemberwiseClone shares the collection, so the copy gets its own clone of ValueSets.
 			copy._valueSets = CType(Me.ValueSets.Clone, MyCollections.TCollection(Of DivisionWholeNumbersValueSet))
 			copy = CType(Clone(copy), DivisionWholeNumbers)
+			' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+			For i As Integer = 0 To copy.Items.Count - 1
+				CType(copy.Items(i), DivisionWholeNumbersExercise)._valueSet = copy.ValueSets(i)
+			Next
 			Return copy
 		End Function
 	End Class

@@ -17,7 +17,7 @@ Namespace Fractions
         Private _fraction1Display As New XFractionLabel()
         Private _fraction2Display As New XFractionLabel()
         Private _solutionDisplay As New XFractionLabel()
-        Private _valueSet As New DivisionWholeNumbersValueSet()
+        Friend _valueSet As New DivisionWholeNumbersValueSet()
 
         Public Sub New(ByVal valueSet As DivisionWholeNumbersValueSet)
             _valueSet = valueSet
@@ -27,7 +27,7 @@ Namespace Fractions
         ''' <summary>
         ''' Copies the numerator, denominator and whole number of each fraction into its display
         ''' label. Throws ArgumentNullException when valueSet is Nothing. The set is not stored
-        ''' here; the exercise keeps the set given to the constructor.
+        ''' here; the exercise keeps the set given to the constructor, or to a copy by its set's Clone.
         ''' </summary>
         Public Sub UpdateValues(ByVal valueSet As DivisionWholeNumbersValueSet)
             If valueSet Is Nothing Then
