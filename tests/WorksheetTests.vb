@@ -664,6 +664,56 @@ Public Class WorksheetTests
         Assert.Equal(answer, originalTable.Cells(originalTable.Columns + 1).Value)
     End Sub
 
+    ''' <summary>The set as a saved document holds it.</summary>
+    Private Shared Function Saved(ByVal exerciseSet As DocData.ExerciseSet) As String
+        Dim text As New IO.StringWriter()
+        Dim writer As New System.Xml.XmlTextWriter(text)
+        writer.WriteStartElement("X", "http://www.zallalor.com")
+        exerciseSet.WriteElement(writer)
+        writer.WriteEndElement()
+        writer.Flush()
+        Return text.ToString()
+    End Function
+
+    <Theory>
+    <InlineData("Counting Table", "TextBox1")>
+    <InlineData("Table Drill Addition", "tblLayout")>
+    <InlineData("Multiplication with Whole Numbers", "txtWhl")>
+    <InlineData("Mixed Operations with Fractions", "txtNum1")>
+    <InlineData("Fractions and Decimals", "txtDen1")>
+    <InlineData("Fraction Identification - Rectangles", "txtDen1")>
+    <InlineData("Fraction Identification - Grids", "txtDen1")>
+    <InlineData("Division with Whole Numbers", "txtDen")>
+    <InlineData("Equivalent Fractions", "txtDen1")>
+    Public Sub Copies_AnEditedCopyKeepsItsEditAndLeavesTheOriginal(ByVal listName As String, ByVal boxName As String)
+        Dim original As DocData.ExerciseSet = Generate(Of DocData.ExerciseSet)(listName)
+        Dim before As String = Saved(original)
+        Dim answersBefore As List(Of String) = Answers(original)
+        ' A copy, as paste makes it, then a click on its first exercise: the box in the editor
+        ' gets one more than it shows (a table: its first column header) and OK is pressed.
+        Dim copy As DocData.ExerciseSet = CType(original.Clone(), DocData.ExerciseSet)
+        Using press As New Timer With {.Interval = 200}
+            AddHandler press.Tick, Sub()
+                                       Dim editor As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal)
+                                       If editor Is Nothing Then Return
+                                       press.Stop()
+                                       Dim box As Control = editor.Controls.Find(boxName, True)(0)
+                                       If TypeOf box Is TableLayoutPanel Then box = box.Controls(1)
+                                       box.Text = CStr(Val(box.Text) + 1)
+                                       CType(editor.AcceptButton, Button).PerformClick()
+                                   End Sub
+            press.Start()
+            Assert.True(copy.EditItem(copy.Items(0)))
+        End Using
+        copy.Refresh()
+        original.Refresh()
+
+        ' The original saves and answers as before; the copy saves its edit.
+        Assert.Equal(before, Saved(original))
+        Assert.Equal(answersBefore, Answers(original))
+        Assert.NotEqual(before, Saved(copy))
+    End Sub
+
 #End Region
 
 End Class
