@@ -70,8 +70,10 @@ Namespace Coordinates
         End Sub
 
         Public Function Clone() As Object Implements ICloneable.Clone
-            ' Shallow copy: the clone and the original share one Coordinates collection.
-            Return MemberwiseClone()
+            ' MemberwiseClone alone would leave both sets holding the same Coordinates collection.
+            Dim valueSet As RectangularCoordinatesValueSet = DirectCast(MemberwiseClone(), RectangularCoordinatesValueSet)
+            valueSet.Coordinates = DirectCast(Coordinates.Clone(), MyCollections.TCollection(Of RectangularCoordinate))
+            Return valueSet
         End Function
     End Class
 End Namespace
