@@ -523,6 +523,10 @@ Public Class PercentDecimals
         Dim ps As PercentDecimals = CType(MemberwiseClone(), PercentDecimals)
         ps._valueSets = CType(ValueSets.Clone, TCollection(Of PercentDecimalsValueSet))
         ps = CType(Clone(ps), PercentDecimals)
+        ' Point each copied exercise at the copy's own value set, so edits to the copy reach ValueSets.
+        For i As Integer = 0 To ps.Items.Count - 1
+            CType(ps.Items(i), PercentDecimalsExercise).ValueSet = ps.ValueSets(i)
+        Next
 
         Return ps
 

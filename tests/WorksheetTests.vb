@@ -685,6 +685,7 @@ Public Class WorksheetTests
     <InlineData("Fraction Identification - Grids", "txtDen1")>
     <InlineData("Division with Whole Numbers", "txtDen")>
     <InlineData("Equivalent Fractions", "txtDen1")>
+    <InlineData("Percent and Decimals", "txtDen1")>
     Public Sub Copies_AnEditedCopyKeepsItsEditAndLeavesTheOriginal(ByVal listName As String, ByVal boxName As String)
         Dim original As DocData.ExerciseSet = Generate(Of DocData.ExerciseSet)(listName)
         Dim before As String = Saved(original)
