@@ -500,16 +500,8 @@ Partial Public Class UDocument
             ' Using closes the stream on every exit from this block, including the Return.
             Using fs
 
-            ' Save the document. On False, SaveDocument has already shown the error message, and
-            ' the path, title and recent documents are left as they were. Closing the stream
-            ' retries the write that failed, so its IOException is not reported a second time.
-            If Not Me.SaveDocument(fs) Then
-                Try
-                    fs.Close()
-                Catch ex As System.IO.IOException
-                End Try
-                Return False
-            End If
+            ' Save the document. On False the path, title and recent documents are left as they were.
+            If Not Me.SaveDocumentOrCloseQuietly(fs) Then Return False
 
             ' Store the path so that the document can be saved again using the save method
             FilePath = newFilePath
@@ -602,21 +594,25 @@ Partial Public Class UDocument
                     End Try
                     Using fs
 
-                    ' Save the document. On False, SaveDocument has already shown the error
-                    ' message. Closing the stream retries the write that failed, so its
-                    ' IOException is not reported a second time.
-                    If Not Me.SaveDocument(fs) Then
-                        Try
-                            fs.Close()
-                        Catch ex As System.IO.IOException
-                        End Try
-                        Return False
-                    End If
-                    Return True
+                    ' Save the document
+                    Return Me.SaveDocumentOrCloseQuietly(fs)
                 End Using
         End Select
         dialog.Dispose()
 
+    End Function
+
+    ''' <summary>
+    ''' On False, SaveDocument has already shown the error message. Closing the stream retries the
+    ''' write that failed, so its IOException is not reported a second time.
+    ''' </summary>
+    Private Function SaveDocumentOrCloseQuietly(ByVal fs As System.IO.FileStream) As Boolean
+        If Me.SaveDocument(fs) Then Return True
+        Try
+            fs.Close()
+        Catch ex As System.IO.IOException
+        End Try
+        Return False
     End Function
 
     Private Function SaveDocument(ByVal fs As System.IO.FileStream) As Boolean
