@@ -687,7 +687,9 @@ Public Class WorksheetTests
     <InlineData("Equivalent Fractions", "txtDen1")>
     <InlineData("Percent and Decimals", "txtDen1")>
     Public Sub Copies_AnEditedCopyKeepsItsEditAndLeavesTheOriginal(ByVal listName As String, ByVal boxName As String)
-        Dim original As DocData.ExerciseSet = Generate(Of DocData.ExerciseSet)(listName)
+        ' The Percent and Decimals editor takes no whole percent (its fraction is 0/0), so that set
+        ' draws fractions only.
+        Dim original As DocData.ExerciseSet = Generate(Of DocData.ExerciseSet)(listName, Sub(s) If TypeOf s Is PercentDecimals Then CType(s, PercentDecimals).Denominators = "2|4|5|10")
         Dim before As String = Saved(original)
         Dim answersBefore As List(Of String) = Answers(original)
         ' A copy, as paste makes it, then a click on its first exercise: the box in the editor
