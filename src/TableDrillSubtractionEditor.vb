@@ -149,13 +149,13 @@ Public Class TableDrillSubtractionEditor
             Dim colCt As Integer
             Dim rowCt As Integer
             Dim txtbx As TableDrillTextBox
-            Dim val As Integer
+            Dim value As Integer
             Try
                 For rowCt = 0 To tblLayout.RowCount - 1
                     For colCt = 0 To tblLayout.ColumnCount - 1
                         txtbx = TryCast(tblLayout.Controls(cellCt), TableDrillTextBox)
-                        If Not txtbx Is Nothing AndAlso txtbx.Text.Trim <> String.Empty AndAlso Int32.TryParse(txtbx.Text, val) Then
-                            Me.ValuesTable.Cells(cellCt).Value = val
+                        If Not txtbx Is Nothing AndAlso txtbx.Text.Trim <> String.Empty AndAlso Integer.TryParse(txtbx.Text, value) Then
+                            Me.ValuesTable.Cells(cellCt).Value = value
                         End If
                         cellCt += 1
                     Next colCt

@@ -86,7 +86,7 @@ Public Class PersistenceTests
     ''' may move a colour by a unit, which the page comparison allows), its exercises with their
     ''' answers, and its answer bank.
     ''' </summary>
-    Private Shared Function Describe(ByVal element As Element) As String
+    Friend Shared Function Describe(ByVal element As Element) As String
         Dim text As New StringWriter()
         Dim writer As New XmlTextWriter(text)
         writer.WriteStartElement("X", "http://www.zallalor.com")

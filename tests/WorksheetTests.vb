@@ -664,17 +664,6 @@ Public Class WorksheetTests
         Assert.Equal(answer, originalTable.Cells(originalTable.Columns + 1).Value)
     End Sub
 
-    ''' <summary>The set as a saved document holds it.</summary>
-    Private Shared Function Saved(ByVal exerciseSet As DocData.ExerciseSet) As String
-        Dim text As New IO.StringWriter()
-        Dim writer As New System.Xml.XmlTextWriter(text)
-        writer.WriteStartElement("X", "http://www.zallalor.com")
-        exerciseSet.WriteElement(writer)
-        writer.WriteEndElement()
-        writer.Flush()
-        Return text.ToString()
-    End Function
-
     <Theory>
     <InlineData("Counting Table", "TextBox1")>
     <InlineData("Table Drill Addition", "tblLayout")>
@@ -690,7 +679,7 @@ Public Class WorksheetTests
         ' The Percent and Decimals editor takes no whole percent (its fraction is 0/0), so that set
         ' draws fractions only.
         Dim original As DocData.ExerciseSet = Generate(Of DocData.ExerciseSet)(listName, Sub(s) If TypeOf s Is PercentDecimals Then CType(s, PercentDecimals).Denominators = "2|4|5|10")
-        Dim before As String = Saved(original)
+        Dim before As String = PersistenceTests.Describe(original)
         Dim answersBefore As List(Of String) = Answers(original)
         ' A copy, as paste makes it, then a click on its first exercise: the box in the editor
         ' gets one more than it shows (a table: its first column header) and OK is pressed.
@@ -712,9 +701,9 @@ Public Class WorksheetTests
         original.Refresh()
 
         ' The original saves and answers as before; the copy saves its edit.
-        Assert.Equal(before, Saved(original))
+        Assert.Equal(before, PersistenceTests.Describe(original))
         Assert.Equal(answersBefore, Answers(original))
-        Assert.NotEqual(before, Saved(copy))
+        Assert.NotEqual(before, PersistenceTests.Describe(copy))
     End Sub
 
 #End Region
